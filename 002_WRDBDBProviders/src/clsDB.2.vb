@@ -28,6 +28,9 @@ Public Class DbSqlException
 	Public Sub New(ErrorMsg As String, SQLString As String)
 		MyBase.New(String.Format("{0}\n\nThe SQL string was:\n\n{1}", ErrorMsg, FormatSQL(SQLString)))
 	End Sub
+	Public Sub New(ErrorMsg As String, SQLString As String, ByRef ex As Exception)
+		MyBase.New(String.Format("{0}{1}\n\nThe SQL string was:\n\n{2}", TimeoutMsg(ex), ErrorMsg, FormatSQL(SQLString)), ex)
+	End Sub
 	Public Shared Function TimeoutMsg(ex As Exception) As String
 		' Walks the whole InnerException chain, so a timeout wrapped several levels deep still
 		' adds the warning. ex must not be Nothing on entry.

@@ -871,6 +871,9 @@ Public MustInherit Class clsDB
     Excel = 10
     Text = 11
     CSV = 12
+    MSAccess = Access
+    MSAccess2007 = Access
+    MSSQL = SQL_Server
   End Enum
 
   Public Event Progress(ByRef DB As clsDB, ByVal Value As Integer, ByVal MaxValue As Integer, ByVal ProgressText As String)
@@ -3025,7 +3028,7 @@ Public MustInherit Class clsDB
   ''' <param name="TableNames">The list of tablenames to be checked for existence.</param>
   ''' <returns>Returns true if all tablenames exist, and false if any table does
   ''' not exist.</returns>
-  Public Function TableExists(ByVal TableNames As String()) As Boolean
+  Public Function TableExists(ByVal ParamArray TableNames As String()) As Boolean
     Dim TableList As List(Of String) = GetTableList()
     For Each TableName As String In TableNames
       If Not TableList.Contains(Proper(RemoveBrackets(TableName))) Then Return False

@@ -7,19 +7,19 @@ Friend Class clsParadoxField
         fName = _fName
         fType = _fType
         Select Case fType
-            Case enumFieldType.String
+            Case enumFieldType.pxfAlpha
                 ' Only text columns use the passed size; other types ignore it, so the zero
                 ' default reaches only text columns.
                 fSize = _fSize
-            Case enumFieldType.Date
+            Case enumFieldType.pxfTimestamp
                 fSize = 8
-            Case enumFieldType.Number
+            Case enumFieldType.pxfNumber
                 fSize = 8
-            Case enumFieldType.Logic
+            Case enumFieldType.pxfLogical
                 fSize = 1
-            Case enumFieldType.Longint
+            Case enumFieldType.pxfLong
                 fSize = 4
-            Case enumFieldType.Short
+            Case enumFieldType.pxfShort
                 fSize = 2
             Case Else
                 ' Unlisted types throw, so no field is built without a size.

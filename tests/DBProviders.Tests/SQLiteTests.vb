@@ -1,0 +1,40 @@
+Imports System.IO
+Imports WRDB.DBProviders
+Imports Xunit
+
+Public Class SQLiteTests
+
+    Private Shared Function NewDatabase() As clsDB
+        Dim dir As String = Path.Combine(Path.GetTempPath, "wrdbtest_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim file As String = Path.Combine(dir, "test.sqlite")
+        Dim db As clsDB = clsDB.GetDataProvider(clsDB.enumDBType.SQLite, file)
+        Assert.True(db.CreateDatabase(file))
+        Return db
+    End Function
+
+    Private Shared Function Template() As DataTable
+        Dim dt As New DataTable("Template")
+        dt.Columns.Add("Station_ID", GetType(String)).MaxLength = 25
+        dt.Columns.Add("Result", GetType(Double))
+        Return dt
+    End Function
+
+    <Fact>
+    Public Sub CreateInsertQueryListAndDrop()
+        Dim db As clsDB = NewDatabase()
+        Assert.True(db.CreateTable("Data", Template()))
+        db.ExecuteNonQuery("INSERT INTO Data (Station_ID, Result) VALUES ('{0}', {1})", "A", 1.5)
+        db.ExecuteNonQuery("INSERT INTO Data (Station_ID, Result) VALUES ('{0}', {1})", "B", 2.5)
+        Assert.Equal(2L, CLng(db.ExecuteScalar("SELECT COUNT(*) FROM Data")))
+        Dim dt As New DataTable
+        Assert.True(db.AddTable(dt, "SELECT * FROM Data ORDER BY Station_ID"))
+        Assert.Equal("B", dt.Rows(1)("Station_ID"))
+        Assert.Equal(4.0, CDbl(db.ExecuteScalar("SELECT SUM(Result) FROM Data")))
+        Assert.Contains("Data", db.GetTableList())
+        Assert.Contains("RESULT", db.GetColumnList("Data"))
+        db.DropTable("Data")
+        Assert.False(db.TableExists("Data"))
+    End Sub
+
+End Class
