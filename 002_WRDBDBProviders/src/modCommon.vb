@@ -178,4 +178,21 @@ Namespace Global.WRDB
 
   End Module
 
+  ''' <summary>Kinds of least-squares fit (modProbability.ComputeLeastSquares); Power and Logarithmic name the
+  ''' power curve y = b x^m (Log10), Exponential the curve y = b e^(mx) (SemiLogY).</summary>
+  Public Enum enumCurveFit
+    Linear = 0
+    Log10 = 1
+    SemiLogY = 2
+    Power = Log10
+    Logarithmic = Log10
+    Exponential = SemiLogY
+  End Enum
+
+  ''' <summary>Result of a least-squares fit.</summary>
+  Public Structure structFitStats
+    Public NumPoints As Integer
+    Public XMin, XMax, YMin, YMax, Slope, Intercept, CorrCoef As Double
+  End Structure
+
 End Namespace

@@ -9,13 +9,13 @@ Partial Public Class frmSeries
 
 #Region " Utilities "
 
-    Friend Shared Sub ComputeScatterFit(ByVal FitType As modGraph.enumCurveFit, _
+    Friend Shared Sub ComputeScatterFit(ByVal FitType As enumCurveFit, _
                                         ByRef basecrv As LineItem, _
                                         ByRef newcrv As LineItem, _
                                         ByRef FitStats As String)
 
         Try
-            Dim Stats As modGraph.structFitStats
+            Dim Stats As structFitStats
             If ComputeLeastSquares(basecrv, FitType, Stats) Then
                 Dim StartVal As Double = Stats.XMin
                 Dim EndVal As Double = Stats.XMax
@@ -24,15 +24,15 @@ Partial Public Class frmSeries
                 Dim Increment As Double = (Stats.XMax - Stats.XMin) / 1000
                 For x As Double = StartVal To EndVal Step Increment
                     Select Case FitType
-                        Case modGraph.enumCurveFit.Linear
+                        Case enumCurveFit.Linear
                             newcrv.AddPoint(x, Stats.Intercept + (Stats.Slope * x))
 
-                        Case modGraph.enumCurveFit.Logarithmic
+                        Case enumCurveFit.Logarithmic
                             ' This is a power curve, y = e^Intercept * x^Slope. X stays positive
                             ' here because the fit rejected non-positive X.
                             newcrv.AddPoint(x, Math.Exp(Stats.Intercept + (Stats.Slope * Math.Log(x))))
 
-                        Case modGraph.enumCurveFit.Exponential
+                        Case enumCurveFit.Exponential
                             newcrv.AddPoint(x, Math.Exp(Stats.Intercept + (Stats.Slope * x)))
                     End Select
                 Next
@@ -53,8 +53,8 @@ Partial Public Class frmSeries
     End Sub
 
     Friend Shared Function ComputeLeastSquares(ByVal SourceCurve As LineItem, _
-                                               ByVal FitType As modGraph.enumCurveFit, _
-                                               ByRef Stats As modGraph.structFitStats) As Boolean
+                                               ByVal FitType As enumCurveFit, _
+                                               ByRef Stats As structFitStats) As Boolean
 
         Try
             Dim i As Integer
@@ -84,7 +84,7 @@ Partial Public Class frmSeries
 
                 Select Case FitType
 
-                    Case modGraph.enumCurveFit.Logarithmic
+                    Case enumCurveFit.Logarithmic
                         ' A logarithmic fit needs both X and Y positive. The first non-positive
                         ' point ends the fit with False.
                         If X <= 0 Or Y <= 0 Then
@@ -95,7 +95,7 @@ Partial Public Class frmSeries
                             Y = Math.Log(Y)
                         End If
 
-                    Case modGraph.enumCurveFit.Exponential
+                    Case enumCurveFit.Exponential
                         If Y <= 0 Then
                             modCommon.ErrorMsg("Cannot fit logarithmic data to non-positive data", Nothing)
                             Return False
@@ -141,10 +141,10 @@ Partial Public Class frmSeries
                     ' transformed values. Non-positive points already returned False in the first
                     ' pass.
                     Select Case FitType
-                        Case modGraph.enumCurveFit.Logarithmic
+                        Case enumCurveFit.Logarithmic
                             X = Math.Log(X)
                             Y = Math.Log(Y)
-                        Case modGraph.enumCurveFit.Exponential
+                        Case enumCurveFit.Exponential
                             Y = Math.Log(Y)
                     End Select
 
