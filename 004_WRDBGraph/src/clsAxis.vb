@@ -162,16 +162,18 @@ Imports ZedGraph
                     .Scale.MinAuto = ldstAxis.AutoMinLog
                     .Scale.MaxAuto = ldstAxis.AutoMaxLog
                 End If
+                SetProbabilityAxis(_Axis, value = enumScaleType.Probability)
                 Select Case value
                     Case enumScaleType.Date, enumScaleType.Date_Julian
                         .Scale.Format = MyDateFormat()
-                        .Type = value
+                        .Type = AxisType.Date
                     Case enumScaleType.Date_Adaptive
                         ' Date_Adaptive is drawn as a date-as-ordinal axis with a month-day
                         ' format. The Tag still records Date_Adaptive, so the getter returns the
                         ' requested type, not the drawing type.
                         .Type = AxisType.DateAsOrdinal
                         .Scale.Format = MyMonthDayFormat()
+                    Case enumScaleType.Probability
                     Case Else
                         .Scale.Format = ""
                         .Scale.FormatAuto = True

@@ -259,14 +259,14 @@ Partial Friend Class clsGraphTab
                                 ' The text is centred on the midpoint of the two clicks. An
                                 ' empty entry or Cancel leaves GraphObj Nothing, so nothing is
                                 ' added, but drawing mode still ends below.
-                                If TempString <> "" Then GraphObj = New TextObj(TempString, (X1 + X2) / 2, (Y1 + Y2) / 2, CoordType.AxisFraction, AlignH.Center, AlignV.Center)
+                                If TempString <> "" Then GraphObj = New TextObj(TempString, (X1 + X2) / 2, (Y1 + Y2) / 2, CoordType.ChartFraction, AlignH.Center, AlignV.Center)
                         End Select
 
                         If GraphObj IsNot Nothing Then
                             ' This matches the fractions computed above. The object then stays
                             ' at the same place on the chart rectangle when the axes are
                             ' zoomed or panned.
-                            GraphObj.Location.CoordinateFrame = CoordType.AxisFraction
+                            GraphObj.Location.CoordinateFrame = CoordType.ChartFraction
                             .GraphObjList.Add(GraphObj)
                         End If
                         _Zed.Refresh()
@@ -1522,7 +1522,6 @@ Partial Friend Class clsGraphTab
                             .Scale.IsReverse = False
                         Case enumGraphType.Probability
                             .Title.Text = "Probability"
-                            .Type = AxisType.Probability
                             .Scale.Format = ""
                             .Scale.FormatAuto = True
                             .Scale.IsReverse = False
@@ -1538,6 +1537,7 @@ Partial Friend Class clsGraphTab
                             .Scale.Max = 100
 
                     End Select
+                    SetProbabilityAxis(CType(Choose(k, Zed.GraphPane.XAxis, Zed.GraphPane.X2Axis), Axis), _GraphType = enumGraphType.Probability)
 
                     ti = New clsAxis(_Zed, CType(Choose(k, clsAxis.enumAxis.XAxis, clsAxis.enumAxis.X2Axis), _
                         clsAxis.enumAxis), 0, _GraphOptions.FontScaleFactor)

@@ -151,7 +151,7 @@ Friend Class clsSeriesProbability
             ' Greater-than options plot the complement, so the smallest value gets the highest
             ' probability.
             If _ProbOptions = enumProbOption.GreaterThan_Decr Or _ProbOptions = enumProbOption.GreaterThan_Incr Then prob = 1 - prob
-            zc.AddPoint(prob, d)
+            zc.AddPoint(modProbability.NormalInv(prob), d)
             ' Keeps the form repainting during long loads.
             Application.DoEvents()
         Next

@@ -737,7 +737,7 @@ Friend MustInherit Class clsSeries
                         ' leave a small margin from the edges.
                         .Location = New Location(0.02, 0.02, ZedGraph.CoordType.ChartFraction, ZedGraph.AlignH.Left, ZedGraph.AlignV.Top)
 
-                    Case modGraph.enumNotePosition.Top
+                    Case modGraph.enumNotePosition.TopCenter
                         .Location = New Location(0.5, 0.02, ZedGraph.CoordType.ChartFraction, ZedGraph.AlignH.Center, ZedGraph.AlignV.Top)
 
                     Case modGraph.enumNotePosition.TopRight
@@ -746,7 +746,7 @@ Friend MustInherit Class clsSeries
                     Case modGraph.enumNotePosition.BottomLeft
                         .Location = New Location(0.02, 0.98, ZedGraph.CoordType.ChartFraction, ZedGraph.AlignH.Left, ZedGraph.AlignV.Bottom)
 
-                    Case modGraph.enumNotePosition.Bottom
+                    Case modGraph.enumNotePosition.BottomCenter
                         .Location = New Location(0.5, 0.98, ZedGraph.CoordType.ChartFraction, ZedGraph.AlignH.Center, ZedGraph.AlignV.Bottom)
 
                     Case modGraph.enumNotePosition.BottomRight

@@ -213,7 +213,7 @@ Friend Class clsSeriesTimeSeries
                     ' Walk back to the nearest leap year at or before the first sample's year.
                     ' Julian mode rebuilds each date in this one year, so 29 February must
                     ' exist in it or New Date throws.
-                    While Not DateTime.IsLeapYear(iFirstYear)
+                    While Not Date.IsLeapYear(iFirstYear)
                         iFirstYear = iFirstYear - 1
                     End While
                     For i As Integer = 0 To dt_Station.DefaultView.Count - 1
@@ -263,8 +263,8 @@ Friend Class clsSeriesTimeSeries
                         ' These are the plotted X values. In bar mode the minimum is the start
                         ' of the first bar, and on a Julian scale the year is the substituted
                         ' leap year.
-                        MinDate = DateTime.FromOADate(ln.Points(0).X)
-                        MaxDate = DateTime.FromOADate(ln.Points(ln.NPts - 1).X)
+                        MinDate = Date.FromOADate(ln.Points(0).X)
+                        MaxDate = Date.FromOADate(ln.Points(ln.NPts - 1).X)
                     End If
 
                     ' Math.Max(..., 1) avoids dividing by zero. For example, NumExceed 3 with

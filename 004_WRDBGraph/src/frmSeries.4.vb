@@ -213,7 +213,7 @@ Partial Public Class frmSeries
                         Dim Graph As clsGraphTab = GraphForm.TabGraph.TabPages(iTab).Tag
                         ' Iterate backwards so RemoveAt does not skip the series that follows a
                         ' removed one.
-                        For s = Graph.Series.Count - 1 To 0 Step -1
+                        For s As Integer = Graph.Series.Count - 1 To 0 Step -1
                             ' Calculated series are kept even when they were derived from this
                             ' table.
                             If Graph.Series(s).IsCalc = False AndAlso Graph.Series(s).Table.Equals(t) Then
@@ -244,7 +244,7 @@ Partial Public Class frmSeries
 
             'Clear the table selection form
             dgSeries.Rows.Clear()
-            For Each s In ActiveGraphTab.Series
+            For Each s As clsSeries In ActiveGraphTab.Series
                 Call AddSeriesToGrid(s)
             Next
             cboBranch.Items.Clear()

@@ -10,7 +10,7 @@ Partial Public Class frmSeries
         StaIX
         PCodX
         StaID
-        PCode
+        PCodY
         Dates
         TmWin
         TblNm
@@ -24,6 +24,41 @@ Partial Public Class frmSeries
         SSize
         SFill
         Label
+        'the same columns under the names frmSeries.6 uses
+        iXStation = StaIX
+        iXPCode = PCodX
+        iYStation = StaID
+        iYPCode = PCodY
+        iDate = Dates
+        iTimeWindow = TmWin
+        iSource = TblNm
+        iVisible = Visbl
+        iYAxis = YAxis
+        iYIndex = YIndx
+        iColor = LColr
+        iLine = LStyl
+        iWidth = LWdth
+        iSymbol = SType
+        iSize = SSize
+        iFill = SFill
+        iLabel = Label
+        'and under the names frmSeries.7 uses (PCode is the X PCode there; Units is the text column of series labels)
+        StationID = StaIX
+        PCode = PCodX
+        BranchID = StaID
+        PCodeY = PCodY
+        Time = Dates
+        DataWindow = TmWin
+        Table = TblNm
+        Show = Visbl
+        Axis = YAxis
+        AxisIndex = YIndx
+        Color = LColr
+        LineStyle = LStyl
+        LineWidth = LWdth
+        Symbol = SType
+        Size = SSize
+        Units = Label
     End Enum
 #End Region
 
