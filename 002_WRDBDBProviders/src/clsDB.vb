@@ -841,6 +841,10 @@ Public MustInherit Class clsDB
     DateTime
     Integer_
     Boolean_
+    None
+    [Double] = Number
+    Bit = Boolean_
+    Int = Integer_
   End Enum
 
   Public Enum enumColType
@@ -857,23 +861,41 @@ Public MustInherit Class clsDB
     YYYYMM
   End Enum
 
+  ''' <summary>Kinds of database. Other parts' names for a kind are aliases with its value. Members stand in value order, and
+  ''' each kind's own name stands where Enum.ToString's binary search over the sorted names lands, so ToString gives it.</summary>
   Public Enum enumDBType
     Paradox = 0
+    MSAccess = Access
+    MSAccess2007 = Access
     Access = 1
+    eAccess2003 = Access
+    Access_DBQD = Access
+    MSSQL = SQL_Server
     SQL_Server = 2
+    SQLServer = SQL_Server
+    SQL_Server_2000 = SQL_Server
+    MSSQL_DBQD = SQL_Server
     SQL_Server_CE = 3
+    SqlCe = SQL_Server_CE
+    SSCEServer = SQL_Server_CE
+    Oracle_10g = Oracle
     Oracle = 4
+    Firebird_4 = Firebird
+    FireBirdSQL = Firebird
+    InterBase = Firebird
     Firebird = 5
     Firebird_Embedded = 6
     MySQL = 7
+    MySQL_4_5 = MySQL
     SQLite = 8
+    OleDB = SQLite
     DBase = 9
+    dBaseIV = DBase
     Excel = 10
     Text = 11
     CSV = 12
-    MSAccess = Access
-    MSAccess2007 = Access
-    MSSQL = SQL_Server
+    dbSqlObdc = 13
+    Unknown = 14
   End Enum
 
   Public Event Progress(ByRef DB As clsDB, ByVal Value As Integer, ByVal MaxValue As Integer, ByVal ProgressText As String)
@@ -888,6 +910,9 @@ Public MustInherit Class clsDB
     Dim cast As String = ""
 
     Select Case CastType
+
+      Case enumCastType.None
+        Return FieldName
 
       Case enumCastType.String_
 
