@@ -815,13 +815,13 @@ Public MustInherit Class clsDB
 
     Select Case dbType
 
-      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
         Return "&"
 
       Case enumDBType.SQL_Server, enumDBType.SQL_Server_CE
         Return "+"
 
-      Case enumDBType.Firebird, enumDBType.Firebird_Embedded, enumDBType.Oracle, enumDBType.MySQL, enumDBType.SQLite
+      Case enumDBType.Firebird, enumDBType.Firebird_Embedded, enumDBType.Oracle, enumDBType.MySQL, enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
         Return "||"
 
       Case Else
@@ -1492,10 +1492,10 @@ Public MustInherit Class clsDB
 
       Select Case dbType
 
-        Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+        Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
           Return String.Format("#{0:MM/dd/yyyy HH:mm}#", CDate(DateTimeValue)) 'For correct format, see help file "Date/Time Values in Access"
 
-        Case enumDBType.SQLite
+        Case enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
           Return String.Format("'{0:yyyy-MM-dd HH:mm:ss.fffffff}'", CDate(DateTimeValue))
 
         Case enumDBType.Oracle
@@ -1565,9 +1565,9 @@ Public MustInherit Class clsDB
   ''' <returns>Returns the SQL expression which formats the field.</returns>
   Public Function DateFormat(ByVal DateTimeFieldName As String) As String
     Select Case dbType
-      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
         Return String.Format("FORMAT({0},'MM/DD/YYYY')", DateTimeFieldName)
-      Case enumDBType.SQLite
+      Case enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
         Return String.Format("strftime('%m/%d/%Y',{0})", DateTimeFieldName)
       Case enumDBType.Firebird, enumDBType.Firebird_Embedded
         Return String.Format(
@@ -1592,7 +1592,7 @@ Public MustInherit Class clsDB
     Dim sFormat As String = ""
     Dim Num, Style As Integer
     Select Case dbType
-      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
         Select Case Format
           Case enumDateFormat.MMDDYYYY
             sFormat = "MM/DD/YYYY"
@@ -1602,7 +1602,7 @@ Public MustInherit Class clsDB
             sFormat = "YYYYMM"
         End Select
         Return String.Format("FORMAT({0},'{1}')", DateTimeFieldName, sFormat)
-      Case enumDBType.SQLite
+      Case enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
         Select Case Format
           Case enumDateFormat.MMDDYYYY
             sFormat = "%m/%d/%Y"
@@ -1665,9 +1665,9 @@ Public MustInherit Class clsDB
   Public Function NumberFormat(ByVal NumericFieldName As String, ByVal NumDecimals As Integer) As String
 
     Select Case dbType
-      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
         Return String.Format("FORMAT({0},'#.{1}')", NumericFieldName, "0".PadRight(NumDecimals, CChar("0")))
-      Case enumDBType.SQLite
+      Case enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
         Return String.Format("ROUND({0},2)", NumericFieldName)
       Case enumDBType.Firebird, enumDBType.Firebird_Embedded
         Return String.Format("CAST(CAST({0} AS DECIMAL(20,{1})) AS VARCHAR(20))", NumericFieldName, NumDecimals)
@@ -2822,14 +2822,14 @@ Public MustInherit Class clsDB
   Public Overridable Function ParameterName(ByVal ColumnName As String) As String
     Select Case dbType
 
-      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
         'Note: when using ODBC provider, it does not matter what you put as the parameter name as it is generic.
         Return "?"
 
       Case enumDBType.Oracle
         Return ":" & ColumnName
 
-      Case enumDBType.Firebird, enumDBType.Firebird_Embedded, enumDBType.SQL_Server, enumDBType.SQL_Server_CE, enumDBType.SQLite
+      Case enumDBType.Firebird, enumDBType.Firebird_Embedded, enumDBType.SQL_Server, enumDBType.SQL_Server_CE, enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
         Return "@" & ColumnName
 
       Case enumDBType.MySQL
@@ -3200,7 +3200,7 @@ Public MustInherit Class clsDB
   ''' <returns>Returns 'UCASE' for databases that use it and 'UPPER' otherwise</returns>
   Public Function UCase() As String
     Select Case DatabaseType
-      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
         Return "UCASE"
       Case Else
         Return "UPPER"

@@ -30,11 +30,29 @@ Public Class SQLiteTests
         Dim dt As New DataTable
         Assert.True(db.AddTable(dt, "SELECT * FROM Data ORDER BY Station_ID"))
         Assert.Equal("B", dt.Rows(1)("Station_ID"))
+        Using rdr = db.ExecuteReader("SELECT Result FROM Data WHERE Station_ID='{0}'", "A")
+            Assert.True(rdr.Read())
+            Assert.Equal(1.5, rdr.GetDouble(0))
+        End Using
         Assert.Equal(4.0, CDbl(db.ExecuteScalar("SELECT SUM(Result) FROM Data")))
         Assert.Contains("Data", db.GetTableList())
         Assert.Contains("RESULT", db.GetColumnList("Data"))
         db.DropTable("Data")
         Assert.False(db.TableExists("Data"))
+    End Sub
+
+    <Fact>
+    Public Sub ImportTextThenExport()
+        Dim db As clsDB = NewDatabase()
+        Dim dir As String = Path.GetDirectoryName(db.DataSource)
+        Dim src As String = Path.Combine(dir, "in.txt")
+        Dim lines As String() = {"Station_ID" & vbTab & "Result", "A" & vbTab & "1.5", "B" & vbTab & "2.25", "C" & vbTab & ""}
+        File.WriteAllLines(src, lines)
+        Assert.True(db.ImportTable("Imported", src, Template()))
+        Assert.Equal(3, db.GetRecordCount("Imported"))
+        Dim dest As String = Path.Combine(dir, "out.txt")
+        Assert.True(db.ExportTable("Imported", dest, "SELECT * FROM Imported ORDER BY Station_ID"))
+        Assert.Equal(lines, File.ReadAllLines(dest))
     End Sub
 
 End Class
