@@ -47,9 +47,9 @@ Namespace Global.WRDB.IniFile
                     Lines.Add("[" & Section & "]")
                     Lines.Add(s)
                 Else
-                    ' After the section's last non-blank line
+                    ' After the section's last key (blank and comment lines before the next header stay with it)
                     i = SectionEnd(sec)
-                    Do While i > sec + 1 AndAlso Lines(i - 1).Trim = ""
+                    Do While i > sec + 1 AndAlso (Lines(i - 1).Trim = "" OrElse Lines(i - 1).TrimStart.StartsWith(";"))
                         i -= 1
                     Loop
                     Lines.Insert(i, s)

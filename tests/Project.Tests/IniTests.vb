@@ -67,6 +67,7 @@ Public Class IniTests
         ini.SetKeyText("Graph0", "Notes", "line 1" & vbCrLf & "line 2")
         ini.SetKeyText("Graphs", "ApplyToAll", True)
         ini.Save()
+        Assert.Contains("ApplyToAll=True" & Environment.NewLine & "; Graph0" & Environment.NewLine & "[Graph0]", IO.File.ReadAllText(file))
 
         ini = New clsIniFile(file, False)
         Assert.Equal({"Graphs", "Graph0"}, ini.GetSectionNames.ToArray)
