@@ -103,7 +103,7 @@ Public Class clsDataBMD
 				mItems.Add(.SegmentNames(_SegmentNum))
 				mItems.Add(.Time(_TimeNum).ToString(MyDateTimeFormat))
 
-				Dim aArray() As Single = .Value(_SegmentNum, _TimeNum)
+				Dim aArray() As Single = .Conc(_SegmentNum, _TimeNum)
 				For v As Integer = 0 To .NumVars - 1
 					mItems.Add(CStr(aArray(v)))
 				Next v
@@ -150,7 +150,7 @@ Public Class clsDataBMD
 					aRow(0) = .SegmentName(s)
 					aRow(1) = .Time(t).ToString(MyDateTimeFormat)
 					For v2 As Integer = 0 To .NumVars - 1
-						aRow(v2 + 2) = .Value(v2, s, t)
+						aRow(v2 + 2) = .Conc(v2, s, t)
 					Next v2
 					aDataTable.Rows.Add(aRow)
 				Next t
@@ -180,7 +180,7 @@ Public Class clsDataBMD
 		With _BMD
 			Dim aResult As Single
 			For t As Integer = 0 To .NumTimes - 1
-				aResult = .Value(aPCodeIndex, aStationIndex, t)
+				aResult = .Conc(aPCodeIndex, aStationIndex, t)
 				' The check runs only in debug builds.
 				System.Diagnostics.Debug.Assert(Not Single.IsNaN(aResult))
 				aDataTable.Rows.Add(New Object() {.Time(t), aResult})
@@ -216,7 +216,7 @@ Public Class clsDataBMD
 			For t As Integer = 0 To .NumTimes - 1
 				' One time step is fetched for all segments at once, so each step is read a single
 				' time. Rows come out ordered by time, then by station.
-				aResults = .Value(t, False)
+				aResults = .Conc(t, False)
 				aTime = .Time(t)
 				For s As Integer = 0 To aIndex.Length - 1
 					aResult = aResults(aIndex(s), aPCodeIndex)
@@ -255,7 +255,7 @@ Public Class clsDataBMD
 			Dim aMaxIndex As Integer = .TimeIndex(MaxDate)
 			' Both time indexes are inclusive.
 			For t As Integer = aMinIndex To aMaxIndex
-				aResults = .Value(t, t = aMinIndex)
+				aResults = .Conc(t, t = aMinIndex)
 				Dim aTime As Date = .Time(t)
 				Dim aResult As Single
 				For s As Integer = 0 To aIndex.Length - 1

@@ -42,7 +42,7 @@ Public Class clsDataLspcOut
         End Get
         Set(ByVal Value As String)
             MyBase.ActiveStationID = Value
-            Open(String.Format("{0}\{1}{2}", IO.Path.GetDirectoryName(mFilename), mActiveStationID, IO.Path.GetExtension(mFilename)))
+            Open(IO.Path.Combine(IO.Path.GetDirectoryName(mFilename), mActiveStationID & IO.Path.GetExtension(mFilename)))
         End Set
     End Property
 
@@ -192,6 +192,16 @@ Public Class clsDataLspcOut
             lDataTable.Rows.Add(lDate, lResult)
         End While
         Return lDataTable
+    End Function
+
+    ''' <summary>
+    ''' Reads the next record; gives its date and the value of the PCode at PCodeIndex (an index into PCodes).
+    ''' </summary>
+    Private Function ReadItem(ByVal PCodeIndex As Integer, ByRef ItemDate As Date, ByRef ItemResult As Single) As Boolean
+        If Not Read() Then Return False
+        ItemDate = MyCDate(mItems(1))
+        ItemResult = CSng(Val(mItems(PCodeIndex + 2)))
+        Return True
     End Function
 
     '<Summary>
