@@ -161,7 +161,7 @@ Public Class clsDataBMD
 		Return aDataTable
 	End Function
 
-	Public Overloads Function GetDataTable(ByVal StationID As String, ByVal PCode As String) As DataTable
+	Public Overrides Function GetDataTable(ByVal StationID As String, ByVal PCode As String) As DataTable
 		Dim aStationIndex As Integer = -1
 		Dim aPCodeIndex As Integer = -1
 		If mStationIDs.Contains(StationID) Then

@@ -85,16 +85,15 @@ Public Class clsDataCuahsiSta
 
     Public Overrides Function Read() As Boolean 'Reads in the next record and tests to see if there is a record after that. Return false on error or no more data
         Try
-            If Not MyBase.Read Or mDataTable.Rows.Count = 0 Then
+            If Not MyBase.Read Or mRecordNum > mDataTable.Rows.Count - 1 Then
                 Return False
             End If
             mItems.Clear()
             For lItemNum As Integer = 0 To mDataTable.Columns.Count - 1
                 mItems.Add(mDataTable.Rows.Item(mRecordNum).Item(lItemNum))
             Next
-            ' True only when another row follows, so the last row is already in mItems when
-            ' False is returned here.
-            Return mRecordNum < mDataTable.Rows.Count - 1
+            ' The row just filled is a record, the last one too.
+            Return True
         Catch ex As Exception
             ErrorMsg("", ex)
         End Try

@@ -15,6 +15,7 @@ Public Class clsDataEFDC
     Private _CalendarYear As Integer = 2000
 
     Public Overrides Sub Initialize(ByVal _Filename As String)
+        MyBase.Initialize(_Filename)
         mDataType = clsData.enumDataType.EFDC
         Open(_Filename)
     End Sub

@@ -159,7 +159,7 @@ Public Class clsDataLspcOut
         End Try
     End Function
 
-    Public Function GetDataTable(ByVal StationID As String) As DataTable
+    Public Overloads Function GetDataTable(ByVal StationID As String) As DataTable
         Dim lDataTable As DataTable = SetupDataTable(enumDataTableColumns.All)
 
         ActiveStationID = StationID
@@ -174,7 +174,7 @@ Public Class clsDataLspcOut
         Return lDataTable
     End Function
 
-    Public Function GetDataTable(ByVal StationID As String, ByVal PCode As String) As DataTable
+    Public Overrides Function GetDataTable(ByVal StationID As String, ByVal PCode As String) As DataTable
         Dim lDate As Date = Nothing
         Dim lResult As Single = Nothing
         Dim lLocationIndex As Integer = -1

@@ -94,7 +94,7 @@ Public Class clsDataStoretStaXML
     Public Overrides Function Read() As Boolean
         Try
             'do this first to read the first line
-            If Not MyBase.Read Or mDataTable.Rows.Count = 0 Then Return False 'NO MORE DATA
+            If Not MyBase.Read Or mRecordNum > mDataTable.Rows.Count - 1 Then Return False 'NO MORE DATA
 
             mItems.Clear()
 
@@ -103,9 +103,8 @@ Public Class clsDataStoretStaXML
                 mItems.Add(CStr(mDataTable.Rows(Me.mRecordNum).Item(I)))
             Next
 
-            ' True means another row follows. For the last row the items are filled but the call
-            ' returns False.
-            Return mRecordNum < mDataTable.Rows.Count - 1
+            ' The row just filled is a record, the last one too.
+            Return True
         Catch ex As Exception
             ErrorMsg("", ex)
             Return False

@@ -136,16 +136,15 @@ Public Class clsDataStoretXML
 
     Public Overrides Function Read() As Boolean
         Try
-            If Not MyBase.Read() Or mDataTable.Rows.Count = 0 Then Return False
+            If Not MyBase.Read() Or mRecordNum > mDataTable.Rows.Count - 1 Then Return False
 
             mItems.Clear()
             For iCol As Integer = 0 To mDataTable.Columns.Count - 1
                 mItems.Add(CStr(mDataTable.Rows(mRecordNum)(iCol)))
             Next
 
-            ' Returns True while rows remain after the current one. The last row is loaded but
-            ' returns False.
-            Read = mRecordNum < mDataTable.Rows.Count - 1
+            ' The row just loaded is a record, the last one too.
+            Read = True
         Catch ex As Exception
             ErrorMsg("", ex)
             Return False

@@ -287,13 +287,12 @@ Public Class clsDataText
             Dim maxDat As Date
             Rewind()
             If Read() Then
-                With csv
-                    ' The last record read is taken as the latest date, which also relies on date
-                    ' order.
-                    While .ReadNextRecord()
-                        maxDat = CDate(.Item("Date_Time"))
-                    End While
-                End With
+                ' The last record read is taken as the latest date, which also relies on date
+                ' order. Read, not the CsvReader, so files split on several delimiters and EFDC
+                ' files (which read their own lines) are scanned too.
+                Do
+                    maxDat = CDate(Me("Date_Time"))
+                Loop While Read()
                 Return maxDat
             Else
                 Return MyBase.MaxDate
@@ -309,7 +308,7 @@ Public Class clsDataText
         Open(mFilename, mDelimiters, mHasHeaders, mIsTabular, True)
     End Sub
 
-    Public Shadows Function GetDataTable(ByVal StationID As String, ByVal PCode As String) As System.Data.DataTable
+    Public Overrides Function GetDataTable(ByVal StationID As String, ByVal PCode As String) As System.Data.DataTable
         If Not StationIDs().Contains(StationID) Then
             Throw New ApplicationException("Text file does not contain the station: " & StationID)
         End If
