@@ -19,6 +19,7 @@ Public Class clsDataLspcAir
         sr = New IO.StreamReader(_FileName, System.Text.Encoding.ASCII, False, cBufferSize)
         mFileLength = sr.BaseStream.Length
         mFieldNames.Clear()
+        mPCodes.Clear()
 
         'Find constituent names
         mLastLineRead = ""

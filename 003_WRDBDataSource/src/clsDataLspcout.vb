@@ -229,7 +229,8 @@ Public Class clsDataLspcOut
                 With csv
                     ' Later rows come straight from csv, so only the current file is scanned.
                     Do While .ReadNextRecord()
-                        lLastDate = MyCDate((String.Format("{0}/{1}/{2} {3:00}:{4:00}", .Item(2), .Item(3), .Item(1), .Item(4), .Item(5)))) 'DATE_TIME
+                        ' Built from its parts, so hour 24 rolls over to the next day as in Read.
+                        lLastDate = New Date(CInt(.Item(1)), CInt(.Item(2)), CInt(.Item(3))).AddHours(CInt(.Item(4))).AddMinutes(CInt(.Item(5))) 'DATE_TIME
                     Loop
                 End With
                 Return lLastDate
