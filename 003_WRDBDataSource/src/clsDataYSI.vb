@@ -178,8 +178,11 @@ Public Class clsDataYSI
     Public Overrides Sub Rewind()
         MyBase.Rewind()
         _br.Close()
-        ' Reopening and re-reading the header leaves the stream at the first record.
+        ' Reopening and re-reading the header leaves the stream at the first record. The date
+        ' range found so far survives the base Initialize, which would reset it.
+        Dim aMinDate As Date = mMinDate, aMaxDate As Date = mMaxDate
         Initialize(FileName)
+        mMinDate = aMinDate : mMaxDate = aMaxDate
     End Sub
 
     Public Overrides Function PercentComplete() As Double
