@@ -21,6 +21,8 @@ Public Class clsExcel
   Public Cancel As Boolean                                         '...if TRUE, then cancel IMPORT/EXPORT data
 
   Friend Const InvalidExcelChars As String = ":\/?[]"
+  ' Stock ZedGraph 5.2.1 has no AxisType.Probability; 004's clsAxis stores its enumScaleType.Probability (8) in Axis.Type.
+  Friend Const AxisTypeProbability As ZedGraph.AxisType = CType(8, ZedGraph.AxisType)
 
   Private App As Microsoft.Office.Interop.Excel.Application
   Private Book As Workbook
@@ -255,11 +257,11 @@ Public Class clsExcel
         If (XLine.Line.IsVisible) Or (XLine.Symbol.IsVisible) Then
           ' The header row reads "<label> X", a tab, then "<label> Y", and rows end with vbCr for
           ' the paste to split on.
-          Dim cf As String = XLine.Label.Text & " X" & vbTab & XLine.Label.Text & " Y" & IIf(Zed.GraphPane.XAxis.Type = ZedGraph.AxisType.Probability, " (SND)", "") & vbCr
+          Dim cf As String = XLine.Label.Text & " X" & vbTab & XLine.Label.Text & " Y" & IIf(Zed.GraphPane.XAxis.Type = AxisTypeProbability, " (SND)", "") & vbCr
           For qp As Integer = 0 To XLine.Points.Count - 1
             Dim pt As PointPair = XLine.Points(qp)
             Dim Xfld
-            If Zed.GraphPane.XAxis.Type = ZedGraph.AxisType.Probability Then
+            If Zed.GraphPane.XAxis.Type = AxisTypeProbability Then
               ' On a probability axis, X is turned into a standard normal deviate, and " (SND)"
               ' marks the header. This matches the fixed -3 to 3 scale set for probability axes
               ' below.
@@ -404,7 +406,7 @@ Public Class clsExcel
             axis.HasTitle = True
             If AxisID = 1 Then
               Dim ExAxis As ZedGraph.Axis = CType(Choose(Loc, Pane.XAxis, Pane.X2Axis), ZedGraph.Axis)
-              axis.AxisTitle.Text = ExAxis.Title.Text & IIf(Zed.GraphPane.XAxis.Type = ZedGraph.AxisType.Probability, " (SND)", "")
+              axis.AxisTitle.Text = ExAxis.Title.Text & IIf(Zed.GraphPane.XAxis.Type = AxisTypeProbability, " (SND)", "")
               If ExAxis.Type = AxisType.Date Then axis.TickLabels.NumberFormat = MyDateFormat().ToLower
             Else
               Dim aLabels As String = ""
@@ -462,7 +464,7 @@ Public Class clsExcel
 
             axis.MinimumScaleIsAuto = False
             axis.MaximumScaleIsAuto = False
-            If cA.Scale.Type = ZedGraph.AxisType.Probability Then
+            If cA.Scale.Type = AxisTypeProbability Then
               axis.MinimumScale = -3
               axis.MaximumScale = 3
             Else
