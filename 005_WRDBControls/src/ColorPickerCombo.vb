@@ -40,7 +40,7 @@ Public Class ColorPickerCombo
         End Function
     End Class
 
-    Private Function SortedColors() As List(Of Color)
+    Friend Shared Function SortedColors() As List(Of Color)
         Dim ColorList As New List(Of Color)
         Dim ColorType As Type = GetType(Color)
 

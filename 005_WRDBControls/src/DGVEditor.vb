@@ -116,6 +116,10 @@ Public Class DGVEditor
         Link
         Button
         ColorPicker
+        ' Names 004 uses for the same column kinds.
+        List = ComboBox
+        Color = ColorPicker
+        SplitButtonColumn = Button
     End Enum
     Public Enum enumReportScaling
         None
@@ -1358,25 +1362,17 @@ Public Class DGVEditor
                     ' ReportScaling controls the printout. None keeps the grid's column
                     ' widths. Stretched makes columns proportional. Multiline adds word wrap,
                     ' and ScaledFonts shrinks the font to fit.
-                    Dim dp As New DGVPrinter(dgv, printdoc)
+                    Dim dp As New clsReport(printdoc)
                     With dp
-                        .ProportionalColumns = ReportScaling <> enumReportScaling.None
-                        .AllowWordWrap = ReportScaling = enumReportScaling.Multiline
-                        .AutoReduceFont = ReportScaling = enumReportScaling.ScaledFonts
-                        .CellFormatFlags = 0
-                        .PageNumberFont = New Font(.PageNumberFont, FontStyle.Italic)
-                        .PageNumberAlignment = StringAlignment.Near
-                        .PageNumberInHeader = False
-                        .FooterAlignment = StringAlignment.Far
-                        .FooterFont = New Font(.PageNumberFont, FontStyle.Italic)
-                        ' The footer shows the day of printing, written out with the month
-                        ' name.
-                        .Footer = Now.ToString("MMMM d, yyyy")
+                        .AddDataGridView(dgv, ReportScaling <> enumReportScaling.None, ReportScaling = enumReportScaling.ScaledFonts, ReportScaling = enumReportScaling.Multiline)
+                        ' The footer shows the page number on the left and, on the right, the
+                        ' day of printing, written out with the month name.
+                        .AddTextbox("Page %p\t\t" & Now.ToString("MMMM d, yyyy"), New Font(dgv.DefaultCellStyle.Font, FontStyle.Italic), Drawing.Color.Black, HorizontalAlignment.Left, clsReport.enumRepeatAllPages.Footer)
                         Application.UseWaitCursor = True
                         If c = "PDF" Then
-                            .PrintDataGridViewToPDF(True, "")
+                            .PrintReportToPDF(True)
                         Else
-                            .PrintDataGridView(True)
+                            .PrintReport(True)
                         End If
 
                     End With

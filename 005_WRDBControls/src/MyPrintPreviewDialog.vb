@@ -20,7 +20,7 @@ Public Class MyPrintPreviewDialog : Inherits PrintPreviewDialog
         ' also requires changing the Select Case in mnuPreview_Click.
         Dim click As New EventHandler(AddressOf mnuPreview_Click)
         Dim mnuPrint As ToolStripMenuItem = _
-            New ToolStripMenuItem("&Print...", My.Resources.PrintHS, click, Keys.Control + Keys.P)
+            New ToolStripMenuItem("&Print...", My.Resources.PrintHS, click, Keys.Control Or Keys.P)
         mnuPrint.ToolTipText = "Show printer dialog box and then print"
 
         Dim mnuQuickPrint As ToolStripMenuItem = _

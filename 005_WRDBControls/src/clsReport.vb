@@ -329,8 +329,8 @@ Public Class clsReport
 
 			If rpt.sendToPDF Then
 				Dim g1 As XGraphics = g
-				g1.DrawRectangle(bgBrush, rect1)
-				g1.DrawRectangle(myPen, rect1)
+				g1.DrawRectangle(rpt.GetBrush(bgBrush), rpt.GetRect(rect1))
+				g1.DrawRectangle(rpt.GetPen(myPen), rpt.GetRect(rect1))
 				g1 = Nothing
 			Else
 				Dim g1 As Graphics = g
@@ -345,13 +345,13 @@ Public Class clsReport
 				format = rpt.ManageStringFormat(col.HeaderCell.InheritedStyle.Alignment, False)
 
 				For Each txt As String In col.HeaderText.Replace(vbCrLf, vbCr).Split(vbCr)
-					g.DrawString(txt, rpt.GetFont(hf), fgBrush, rect, format)
+					g.DrawString(txt, rpt.GetFont(hf), rpt.GetBrush(fgBrush), rpt.GetRect(rect), format)
 					rect.Offset(0, rpt.MeasureString(g, txt, hf, format).Height)
 				Next
 
 				If dgv.ColumnHeadersBorderStyle <> DataGridViewHeaderBorderStyle.None Then
 					If rpt.sendToPDF Then
-						CType(g, XGraphics).DrawRectangle(myPen, colLeft, pos, colWidths(i), colheaderheight)
+						CType(g, XGraphics).DrawRectangle(rpt.GetPen(myPen), colLeft, pos, colWidths(i), colheaderheight)
 					Else
 						CType(g, Graphics).DrawRectangle(myPen, colLeft, pos, colWidths(i), colheaderheight)
 					End If
@@ -382,8 +382,8 @@ Public Class clsReport
 			rowRect = New RectangleF(colLeft, pos, coltotalwidth, rowHeights(LastRowPrinted))
 
 			If rpt.sendToPDF Then
-				rowbrush = New XSolidBrush(fg)
-				cellbrush = New XSolidBrush(bg)
+				rowbrush = rpt.GetBrush(New SolidBrush(fg))
+				cellbrush = rpt.GetBrush(New SolidBrush(bg))
 			Else
 				rowbrush = New SolidBrush(fg)
 				cellbrush = New SolidBrush(bg)
@@ -393,8 +393,8 @@ Public Class clsReport
 
 			If rpt.sendToPDF Then
 				Dim g1 As XGraphics = g
-				g1.DrawRectangle(cellbrush, rowRect)
-				g1.DrawRectangle(gridPen, rowRect)
+				g1.DrawRectangle(cellbrush, rpt.GetRect(rowRect))
+				g1.DrawRectangle(rpt.GetPen(gridPen), rpt.GetRect(rowRect))
 				g1 = Nothing
 			Else
 				Dim g1 As Graphics = g
@@ -407,11 +407,11 @@ Public Class clsReport
 
 				Dim rect2 As New RectangleF(colLeft, pos, RowHeaderWidth, rowHeights(LastRowPrinted))
 				Dim rowhf As Object = rpt.GetFont(r.HeaderCell.InheritedStyle.Font)
-				g.DrawString(r.HeaderCell.EditedFormattedValue.ToString(), rowhf, rowbrush, rect2, format)
+				g.DrawString(r.HeaderCell.EditedFormattedValue.ToString(), rowhf, rowbrush, rpt.GetRect(rect2), format)
 
 				If dgv.RowHeadersBorderStyle <> DataGridViewHeaderBorderStyle.None Then
 					If rpt.sendToPDF Then
-						CType(g, XGraphics).DrawRectangle(gridPen, colLeft, pos, RowHeaderWidth, rowHeights(LastRowPrinted))
+						CType(g, XGraphics).DrawRectangle(rpt.GetPen(gridPen), colLeft, pos, RowHeaderWidth, rowHeights(LastRowPrinted))
 					Else
 						CType(g, Graphics).DrawRectangle(gridPen, colLeft, pos, RowHeaderWidth, rowHeights(LastRowPrinted))
 					End If
@@ -426,7 +426,7 @@ Public Class clsReport
 				' marked as overflow.
 				If dgv.CellBorderStyle <> DataGridViewCellBorderStyle.None And Not Me.IsOverflowCell(0, r.Index) Then
 					If rpt.sendToPDF Then
-						CType(g, XGraphics).DrawRectangle(gridPen, xpos, pos, colWidths(i), rowHeights(LastRowPrinted))
+						CType(g, XGraphics).DrawRectangle(rpt.GetPen(gridPen), xpos, pos, colWidths(i), rowHeights(LastRowPrinted))
 					Else
 						CType(g, Graphics).DrawRectangle(gridPen, xpos, pos, colWidths(i), rowHeights(LastRowPrinted))
 					End If
@@ -457,7 +457,7 @@ Public Class clsReport
 					fillRect.Offset(gridPen.Width, gridPen.Width)
 					If rpt.sendToPDF Then
 						Dim g1 As XGraphics = g
-						g1.DrawRectangle(cellbrush, fillRect)
+						g1.DrawRectangle(cellbrush, rpt.GetRect(fillRect))
 					Else
 						CType(g, Graphics).FillRectangle(cellbrush, fillRect)
 					End If
@@ -465,7 +465,7 @@ Public Class clsReport
 
 				If Not (r.Cells(col.Index).EditedFormattedValue Is Nothing) Then
 					For Each txt As String In cellvalue.Replace(vbCrLf, vbCr).Split(vbCr)
-						g.DrawString(txt, rpt.GetFont(f), rowbrush, cellRect, format)
+						g.DrawString(txt, rpt.GetFont(f), rowbrush, rpt.GetRect(cellRect), format)
 						cellRect.Offset(0, rpt.MeasureString(g, txt, f, format).Height)
 					Next
 				End If
@@ -529,7 +529,7 @@ Public Class clsReport
 			parts = rows(LastRowPrinted).Split(vbTab)
 			If parts.Length = 1 Then
 				If Not String.IsNullOrEmpty(parts(0)) Then
-					g.DrawString(parts(0), rpt.GetFont(txt.Font), New SolidBrush(txt.ForeColor), rect, format)
+					g.DrawString(parts(0), rpt.GetFont(txt.Font), rpt.GetBrush(New SolidBrush(txt.ForeColor)), rpt.GetRect(rect), format)
 				End If
 			Else
 				For i As Integer = 0 To parts.Length - 1
@@ -539,7 +539,7 @@ Public Class clsReport
 					Dim sformat As StringAlignment = Choose(i + 1, StringAlignment.Near, StringAlignment.Center, StringAlignment.Far)
 					format = rpt.ManageStringFormat(sformat, False)
 					If Not String.IsNullOrEmpty(parts(i)) Then
-						g.DrawString(parts(i), rpt.GetFont(txt.Font), New SolidBrush(txt.ForeColor), rect, format)
+						g.DrawString(parts(i), rpt.GetFont(txt.Font), rpt.GetBrush(New SolidBrush(txt.ForeColor)), rpt.GetRect(rect), format)
 					End If
 				Next
 			End If
@@ -759,6 +759,7 @@ Public Class clsReport
 				Dim cont As Boolean = True
 				' From here on, every measure, format and font call goes through the XGraphics
 				' branches.
+				If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso PdfSharp.Fonts.GlobalFontSettings.FontResolver Is Nothing Then PdfSharp.Fonts.GlobalFontSettings.FontResolver = New DejaVuFontResolver
 				Me.sendToPDF = True
 				For Each s As clsSection In sectionList
 					s.SetupPrint()
@@ -873,7 +874,7 @@ Public Class clsReport
 		End If
 
 		format.Alignment = alignment
-		If Not wordwrap Then format.formatflags = StringFormatFlags.NoWrap
+		If Not wordwrap AndAlso Not sendToPDF Then format.formatflags = StringFormatFlags.NoWrap
 		Return format
 	End Function
 
@@ -897,7 +898,7 @@ Public Class clsReport
 			format.Alignment = StringAlignment.Near
 		End If
 
-		If wordwrap Then
+		If wordwrap AndAlso Not sendToPDF Then
 			format.FormatFlags = StringFormatFlags.NoWrap
 		End If
 
@@ -922,7 +923,7 @@ Public Class clsReport
 			format.Alignment = StringAlignment.Near
 		End If
 
-		If Not wordwrap Then
+		If Not wordwrap AndAlso Not sendToPDF Then
 			format.FormatFlags = StringFormatFlags.NoWrap
 		End If
 
@@ -931,7 +932,7 @@ Public Class clsReport
 
 	Private Function MeasureString(ByVal g As Object, ByVal Text As String, ByVal Font As Font, ByVal Format As Object) As SizeF
 		If sendToPDF Then
-			Return CType(g, XGraphics).MeasureString(Text, CType(GetFont(Font), XFont), CType(Format, XStringFormat)).ToSizeF
+			Return ToSizeF(CType(g, XGraphics).MeasureString(Text, CType(GetFont(Font), XFont), CType(Format, XStringFormat)))
 		Else
 			' GDI+ measurement is bounded by printWidth, so long text is measured as wrapped at
 			' the printable width. The PDF branch is unbounded.
@@ -941,7 +942,7 @@ Public Class clsReport
 
 	Private Function MeasureString(ByVal g As Object, ByVal Text As String, ByVal Font As Font) As SizeF
 		If sendToPDF Then
-			Return CType(g, XGraphics).MeasureString(Text, CType(GetFont(Font), XFont), CType(ManageStringFormat(StringAlignment.Near, True), XStringFormat)).ToSizeF
+			Return ToSizeF(CType(g, XGraphics).MeasureString(Text, CType(GetFont(Font), XFont), CType(ManageStringFormat(StringAlignment.Near, True), XStringFormat)))
 		Else
 			Return CType(g, Graphics).MeasureString(Text, Font, printWidth, CType(ManageStringFormat(StringAlignment.Near, True), StringFormat))
 		End If
@@ -951,7 +952,7 @@ Public Class clsReport
 	Private Function MeasureStringHeight(ByVal g As Object, ByVal Text As String, ByVal Font As Font, ByVal PrintWidth As Integer) As Single
 		If sendToPDF Then
 			' In the PDF branch the width argument is not used.
-			Return CType(g, XGraphics).MeasureString(Text, CType(GetFont(Font), XFont)).ToSizeF.Height
+			Return ToSizeF(CType(g, XGraphics).MeasureString(Text, CType(GetFont(Font), XFont))).Height
 		Else
 			Return CType(g, Graphics).MeasureString(Text, Font, PrintWidth).Height
 		End If
@@ -1083,6 +1084,26 @@ Public Class clsReport
 		Else
 			Return Font
 		End If
+	End Function
+
+	' PDFsharp's core build takes no GDI+ brushes, pens or rectangles: the PDF branch gets X versions.
+	Private Function GetBrush(ByVal Brush As Object) As Object
+		If sendToPDF AndAlso TypeOf Brush Is SolidBrush Then Return New XSolidBrush(XColor.FromArgb(CType(Brush, SolidBrush).Color.ToArgb))
+		Return Brush
+	End Function
+
+	Private Function GetPen(ByVal Pen As Pen) As Object
+		If sendToPDF Then Return New XPen(XColor.FromArgb(Pen.Color.ToArgb), Pen.Width)
+		Return Pen
+	End Function
+
+	Private Function GetRect(ByVal Rect As RectangleF) As Object
+		If sendToPDF Then Return New XRect(Rect.X, Rect.Y, Rect.Width, Rect.Height)
+		Return Rect
+	End Function
+
+	Private Shared Function ToSizeF(ByVal Size As XSize) As SizeF
+		Return New SizeF(Size.Width, Size.Height)
 	End Function
 
 End Class
