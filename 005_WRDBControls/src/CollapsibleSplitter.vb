@@ -352,6 +352,20 @@ Public Class CollapsibleSplitter
             End If
         End If
     End Sub
+    'paint the bar in the middle of the splitter, the part a click collapses
+    Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
+        MyBase.OnPaint(e)
+        Dim r As Rectangle = Me.SplitterRectangle
+        If Me.Orientation = Orientation.Vertical Then
+            rectBar = New Rectangle(r.X, r.Y + (r.Height - 80) \ 2, r.Width, 80)
+        Else
+            rectBar = New Rectangle(r.X + (r.Width - 80) \ 2, r.Y, 80, r.Height)
+        End If
+        Using b As New SolidBrush(IIf(hot, hotColor, IIf(Me.Enabled, SystemColors.Highlight, SystemColors.ControlDark)))
+            e.Graphics.FillRectangle(b, rectBar)
+        End Using
+        If m_visualStyle = VisualStyles.XP Then ControlPaint.DrawBorder3D(e.Graphics, rectBar, Border3DStyle.RaisedInner)
+    End Sub
     'invalidate on resize
     Private Sub CollapsibleSplitter_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Invalidate()

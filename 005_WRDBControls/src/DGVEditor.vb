@@ -469,13 +469,14 @@ Public Class DGVEditor
                 End If
                 If Not .ReadOnly Then
                     If e.Control AndAlso e.KeyCode = Keys.Add Then
-                        ' PerformClick sends the key through mnu_ItemClicked, so the Before
-                        ' and After events and the undo entries are the same as for the menu.
-                        mnu.Items("Insert").PerformClick()
+                        ' The key goes through mnu_ItemClicked (called directly: Mono's PerformClick
+                        ' raises no ItemClicked), so the Before and After events and the undo
+                        ' entries are the same as for the menu.
+                        mnu_ItemClicked(mnu, New ToolStripItemClickedEventArgs(mnu.Items("Insert")))
                         e.Handled = True
                     End If
                     If e.Control AndAlso e.KeyCode = Keys.Subtract Then
-                        mnu.Items("DeleteRows").PerformClick()
+                        mnu_ItemClicked(mnu, New ToolStripItemClickedEventArgs(mnu.Items("DeleteRows")))
                         e.Handled = True
                     End If
                 End If
@@ -603,7 +604,8 @@ Public Class DGVEditor
                 End If
                 If CurrentRow > .RowCount - 1 Then Exit Sub
             End While
-            .CurrentCell = .Item(CurrentCol, CurrentRow)
+            ' Mono re-raises SelectionChanged when the current cell is set to itself.
+            If .CurrentCell IsNot .Item(CurrentCol, CurrentRow) Then .CurrentCell = .Item(CurrentCol, CurrentRow)
         End With
 
     End Sub
@@ -1913,7 +1915,7 @@ Public Class DGVEditor
             Dim cell As DataGridViewCell = dgv.Item(ColumnIndex, RowIndex)
             Dim BypassRangeCheck As Boolean = False
             Dim BypassValidationCheck As Boolean = False
-            If Not (TypeOf cell.Tag Is clsValidation) Then Exit Sub
+            If Not (TypeOf cell.Tag Is clsValidation OrElse TypeOf dgv.Columns(ColumnIndex).Tag Is clsValidation) Then Exit Sub
 
             Dim x As clsValidation = CType(cell.Tag, clsValidation)
             ' Validate cell entries.

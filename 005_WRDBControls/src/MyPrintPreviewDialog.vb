@@ -5,6 +5,7 @@ Public Class MyPrintPreviewDialog : Inherits PrintPreviewDialog
     Private printDoc As PrintDocument = Nothing
 
     Public Sub New(ByRef _PrintDoc As PrintDocument)
+        InitializeComponent()
         ' With no document passed, the print and page setup dialogs work on a new empty
         ' PrintDocument.
         If _PrintDoc Is Nothing Then

@@ -1,13 +1,12 @@
 ''' <summary>
-''' A ToolStrip that, with ClickThrough, acts on the click that also activates its window, instead of the
-''' first click only activating the window.
+''' A ToolStrip that, with ClickThrough, answers the mouse-activate message with "activate" (not "activate and
+''' eat"), so the click that activates its window also presses the item.
 ''' </summary>
 Public Class ToolStripEx
     Inherits ToolStrip
 
     Friend Const WM_MOUSEACTIVATE As Integer = &H21
     Friend Const MA_ACTIVATE As Integer = 1
-    Friend Const MA_ACTIVATEANDEAT As Integer = 2
 
     Public Property ClickThrough As Boolean = False
 
@@ -17,7 +16,7 @@ Public Class ToolStripEx
 
     Protected Overrides Sub WndProc(ByRef m As Message)
         MyBase.WndProc(m)
-        If ClickThrough AndAlso m.Msg = WM_MOUSEACTIVATE AndAlso m.Result = New IntPtr(MA_ACTIVATEANDEAT) Then m.Result = New IntPtr(MA_ACTIVATE)
+        If ClickThrough AndAlso m.Msg = WM_MOUSEACTIVATE Then m.Result = New IntPtr(MA_ACTIVATE)
     End Sub
 End Class
 
@@ -29,6 +28,6 @@ Public Class MenuStripEx
 
     Protected Overrides Sub WndProc(ByRef m As Message)
         MyBase.WndProc(m)
-        If ClickThrough AndAlso m.Msg = ToolStripEx.WM_MOUSEACTIVATE AndAlso m.Result = New IntPtr(ToolStripEx.MA_ACTIVATEANDEAT) Then m.Result = New IntPtr(ToolStripEx.MA_ACTIVATE)
+        If ClickThrough AndAlso m.Msg = ToolStripEx.WM_MOUSEACTIVATE Then m.Result = New IntPtr(ToolStripEx.MA_ACTIVATE)
     End Sub
 End Class
