@@ -116,6 +116,10 @@ Public Class DGVEditor
         Link
         Button
         ColorPicker
+        ' Names 004 uses for the same column kinds.
+        List = ComboBox
+        Color = ColorPicker
+        SplitButtonColumn = Button
     End Enum
     Public Enum enumReportScaling
         None
@@ -465,13 +469,14 @@ Public Class DGVEditor
                 End If
                 If Not .ReadOnly Then
                     If e.Control AndAlso e.KeyCode = Keys.Add Then
-                        ' PerformClick sends the key through mnu_ItemClicked, so the Before
-                        ' and After events and the undo entries are the same as for the menu.
-                        mnu.Items("Insert").PerformClick()
+                        ' The key goes through mnu_ItemClicked (called directly: Mono's PerformClick
+                        ' raises no ItemClicked), so the Before and After events and the undo
+                        ' entries are the same as for the menu.
+                        mnu_ItemClicked(mnu, New ToolStripItemClickedEventArgs(mnu.Items("Insert")))
                         e.Handled = True
                     End If
                     If e.Control AndAlso e.KeyCode = Keys.Subtract Then
-                        mnu.Items("DeleteRows").PerformClick()
+                        mnu_ItemClicked(mnu, New ToolStripItemClickedEventArgs(mnu.Items("DeleteRows")))
                         e.Handled = True
                     End If
                 End If
@@ -599,7 +604,8 @@ Public Class DGVEditor
                 End If
                 If CurrentRow > .RowCount - 1 Then Exit Sub
             End While
-            .CurrentCell = .Item(CurrentCol, CurrentRow)
+            ' Mono re-raises SelectionChanged when the current cell is set to itself.
+            If .CurrentCell IsNot .Item(CurrentCol, CurrentRow) Then .CurrentCell = .Item(CurrentCol, CurrentRow)
         End With
 
     End Sub
@@ -1358,25 +1364,17 @@ Public Class DGVEditor
                     ' ReportScaling controls the printout. None keeps the grid's column
                     ' widths. Stretched makes columns proportional. Multiline adds word wrap,
                     ' and ScaledFonts shrinks the font to fit.
-                    Dim dp As New DGVPrinter(dgv, printdoc)
+                    Dim dp As New clsReport(printdoc)
                     With dp
-                        .ProportionalColumns = ReportScaling <> enumReportScaling.None
-                        .AllowWordWrap = ReportScaling = enumReportScaling.Multiline
-                        .AutoReduceFont = ReportScaling = enumReportScaling.ScaledFonts
-                        .CellFormatFlags = 0
-                        .PageNumberFont = New Font(.PageNumberFont, FontStyle.Italic)
-                        .PageNumberAlignment = StringAlignment.Near
-                        .PageNumberInHeader = False
-                        .FooterAlignment = StringAlignment.Far
-                        .FooterFont = New Font(.PageNumberFont, FontStyle.Italic)
-                        ' The footer shows the day of printing, written out with the month
-                        ' name.
-                        .Footer = Now.ToString("MMMM d, yyyy")
+                        .AddDataGridView(dgv, ReportScaling <> enumReportScaling.None, ReportScaling = enumReportScaling.ScaledFonts, ReportScaling = enumReportScaling.Multiline)
+                        ' The footer shows the page number on the left and, on the right, the
+                        ' day of printing, written out with the month name.
+                        .AddTextbox("Page %p\t\t" & Now.ToString("MMMM d, yyyy"), New Font(dgv.DefaultCellStyle.Font, FontStyle.Italic), Drawing.Color.Black, HorizontalAlignment.Left, clsReport.enumRepeatAllPages.Footer)
                         Application.UseWaitCursor = True
                         If c = "PDF" Then
-                            .PrintDataGridViewToPDF(True, "")
+                            .PrintReportToPDF(True)
                         Else
-                            .PrintDataGridView(True)
+                            .PrintReport(True)
                         End If
 
                     End With
@@ -1917,7 +1915,7 @@ Public Class DGVEditor
             Dim cell As DataGridViewCell = dgv.Item(ColumnIndex, RowIndex)
             Dim BypassRangeCheck As Boolean = False
             Dim BypassValidationCheck As Boolean = False
-            If Not (TypeOf cell.Tag Is clsValidation) Then Exit Sub
+            If Not (TypeOf cell.Tag Is clsValidation OrElse TypeOf dgv.Columns(ColumnIndex).Tag Is clsValidation) Then Exit Sub
 
             Dim x As clsValidation = CType(cell.Tag, clsValidation)
             ' Validate cell entries.
