@@ -83,7 +83,7 @@ Public Class clsLayerPolygon
                 If Map.Enabled = True Then Map.Refresh()
             End If
             ' PreviousColor is updated even when there is no symbolizer to paint.
-            PreviousColor = value
+            If value <> Color.Transparent Then PreviousColor = value
         End Set
     End Property
 

@@ -66,6 +66,7 @@ Public Module modGIS
                 Else
                     'Save data to new file
                     sf.SaveAs(TargetFileName, True)
+                    ShapeFileName = TargetFileName
                 End If
             End If
         End With
