@@ -160,7 +160,7 @@ Partial Public Class frmGraph
             End If
             If GraphForm IsNot Nothing Then
                 GraphForm.Dispose()
-                TableForm = Nothing
+                GraphForm = Nothing
             End If
             GC.Collect()
             ' An empty ShutdownCommandline means nothing is started.

@@ -1,0 +1,145 @@
+Partial Public Class frmGraph
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Enables the Graph menu items and toolbar buttons that apply to the active tab's graph type
+    ''' and checks its type, plot-versus and time-window items.
+    ''' </summary>
+    Friend Sub EnableGraphMenus()
+        Try
+            If ActiveGraphTab() Is Nothing Then Exit Sub
+            With ActiveGraphTab()
+                Dim Profile As Boolean = (.GraphType = enumGraphType.LongProfile Or .GraphType = enumGraphType.Depth Or .GraphType = enumGraphType.Width)
+                mnuGraphTimeRange.Enabled = (.GraphType = enumGraphType.TimeSeries)
+                mnuGraphPlotVersus.Enabled = (.GraphType = enumGraphType.LongProfile)
+                mnuGraphRMileRange.Enabled = (.GraphType = enumGraphType.LongProfile And .ProfileXPlot = clsGraphTab.enumProfileXPlot.RiverMile)
+                mnuGraphDateTime.Enabled = Profile Or .GraphType = enumGraphType.Scatter
+                mnuGraphTimeWindow.Enabled = Profile Or .GraphType = enumGraphType.Scatter
+                mnuGraphIntervals.Enabled = (.GraphType = enumGraphType.Histogram)
+                tbTimeRange.Enabled = mnuGraphTimeRange.Enabled
+                tbPlotVersus.Enabled = mnuGraphPlotVersus.Enabled
+                tbRMileRange.Enabled = mnuGraphRMileRange.Enabled
+                tbDateTime.Enabled = mnuGraphDateTime.Enabled
+                tbTimeWindow.Enabled = mnuGraphTimeWindow.Enabled
+                tbIntervals.Enabled = mnuGraphIntervals.Enabled
+                CheckDropDownItem(mnuGraphType, CInt(.GraphType))
+                CheckDropDownItem(tbGraphType, CInt(.GraphType))
+                CheckDropDownItem(mnuGraphPlotVersus, CInt(.ProfileXPlot))
+                CheckDropDownItem(tbPlotVersus, CInt(.ProfileXPlot))
+                CheckDropDownItem(mnuGraphTimeWindow, CInt(.AnimationInfo.TimeWindow))
+                CheckDropDownItem(tbTimeWindow, CInt(.AnimationInfo.TimeWindow))
+            End With
+        Catch ex As Exception
+            ErrorMsg("", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Sets the animation date range (and, for BMD time series, the last node) from the active tab's
+    ''' series tables, keeps the animation date inside it and resets the slider step.
+    ''' </summary>
+    Friend Sub ResetAnimationLimits()
+        Try
+            If ActiveGraphTab() Is Nothing Then Exit Sub
+            Dim MinDate As Date = Date.MaxValue, MaxDate As Date = Date.MinValue, MaxNode As Integer = 0
+            For Each S As clsSeries In ActiveGraphTab.Series
+                If S.IsCalc OrElse S.Table Is Nothing Then Continue For
+                Dim dtMin, dtMax As Date
+                If S.Table.GetDateRange(dtMin, dtMax) Then
+                    If dtMin < MinDate Then MinDate = dtMin
+                    If dtMax > MaxDate Then MaxDate = dtMax
+                End If
+                If S.StationList <> "" Then MaxNode = Math.Max(MaxNode, S.StationList.Split(";"c).Length - 1)
+            Next
+            With ActiveGraphTab.AnimationInfo
+                If MinDate <= MaxDate Then
+                    .MinDate = MinDate
+                    .MaxDate = MaxDate
+                End If
+                .MaxNode = MaxNode
+                If .DateTime < .MinDate Or .DateTime > .MaxDate Then .DateTime = .MinDate
+            End With
+            SetAnimationTimeStep(ActiveGraphTab.AnimationInfo.TimeStep)
+        Catch ex As Exception
+            ErrorMsg("", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Sets the animation time step (minutes) of the active tab; one slider step (SmallChange) then
+    ''' moves the animation by that many minutes, or by one node for time series.
+    ''' </summary>
+    Friend Sub SetAnimationTimeStep(ByVal TimeStep As Integer)
+        Try
+            If ActiveGraphTab() Is Nothing Then Exit Sub
+            With ActiveGraphTab.AnimationInfo
+                .TimeStep = TimeStep
+                Dim Steps As Double
+                If ActiveGraphTab.GraphType = enumGraphType.TimeSeries Then
+                    Steps = .MaxNode
+                Else
+                    Steps = .MaxDate.Subtract(.MinDate).TotalMinutes / Math.Max(TimeStep, 1)
+                End If
+                trkAnim.SmallChange = CInt(Math.Max(1, Math.Min(trkAnim.Maximum - trkAnim.Minimum, (trkAnim.Maximum - trkAnim.Minimum) / Math.Max(Steps, 1))))
+                trkAnim.LargeChange = trkAnim.SmallChange
+            End With
+        Catch ex As Exception
+            ErrorMsg("", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Each graph tab's tooltip names its graph type and lists its series.
+    ''' </summary>
+    Friend Sub SetTabTooltip()
+        Try
+            For i As Integer = 0 To TabGraph.TabCount - 2
+                Dim GraphTab As clsGraphTab = TryCast(TabGraph.TabPages(i).Tag, clsGraphTab)
+                If GraphTab Is Nothing Then Continue For
+                Dim Tip As String = ""
+                If CInt(GraphTab.GraphType) < mnuGraphType.DropDownItems.Count Then Tip = mnuGraphType.DropDownItems(CInt(GraphTab.GraphType)).Text.Replace("&", "")
+                For Each S As clsSeries In GraphTab.Series
+                    Tip &= vbCrLf & S.Label
+                Next
+                TabGraph.TabPages(i).ToolTipText = Tip
+            Next
+        Catch ex As Exception
+            ErrorMsg("", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Opens the .graph file picked from the recent-files menu (as File | Open does for a .graph file).
+    ''' </summary>
+    Private Sub RecentFileHandler(ByVal number As Integer, ByVal filename As String)
+        Try
+            If _IsModified AndAlso Not PromptSave() Then Exit Sub
+            If Not My.Computer.FileSystem.FileExists(filename) Then
+                WarningMsg("The file {0} was not found and will be removed from the recent files list.", filename)
+                mru.RemoveFile(number)
+                Exit Sub
+            End If
+            GroupFileName = filename
+            ResetTitleBar()
+            LoadSettings(filename, False, CBool(GetSetting("WRDBGRAPH", "General", "ConfirmTables", False.ToString)))
+            mru.AddFile(filename)
+        Catch ex As Exception
+            ErrorMsg("", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Applies the user's default graph formatting (Default.graph, saved by Options | Set as Default)
+    ''' to the active tab, or the program defaults when there is none.
+    ''' </summary>
+    Friend Sub LoadSettings()
+        Dim DefaultFile As String = My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & "\Default.graph"
+        If My.Computer.FileSystem.FileExists(DefaultFile) Then
+            LoadSettings(DefaultFile, True, False)
+        ElseIf ActiveGraphTab() IsNot Nothing Then
+            ActiveGraphTab.GraphOptions.Reset()
+            ActiveGraphTab.Reset()
+        End If
+    End Sub
+
+End Class
