@@ -42,7 +42,7 @@ Public Class clsDataLspcOut
         End Get
         Set(ByVal Value As String)
             MyBase.ActiveStationID = Value
-            Open(String.Format("{0}\{1}{2}", IO.Path.GetDirectoryName(mFilename), mActiveStationID, IO.Path.GetExtension(mFilename)))
+            Open(IO.Path.Combine(IO.Path.GetDirectoryName(mFilename), mActiveStationID & IO.Path.GetExtension(mFilename)))
         End Set
     End Property
 
@@ -159,7 +159,7 @@ Public Class clsDataLspcOut
         End Try
     End Function
 
-    Public Function GetDataTable(ByVal StationID As String) As DataTable
+    Public Overloads Function GetDataTable(ByVal StationID As String) As DataTable
         Dim lDataTable As DataTable = SetupDataTable(enumDataTableColumns.All)
 
         ActiveStationID = StationID
@@ -174,7 +174,7 @@ Public Class clsDataLspcOut
         Return lDataTable
     End Function
 
-    Public Function GetDataTable(ByVal StationID As String, ByVal PCode As String) As DataTable
+    Public Overrides Function GetDataTable(ByVal StationID As String, ByVal PCode As String) As DataTable
         Dim lDate As Date = Nothing
         Dim lResult As Single = Nothing
         Dim lLocationIndex As Integer = -1
@@ -192,6 +192,16 @@ Public Class clsDataLspcOut
             lDataTable.Rows.Add(lDate, lResult)
         End While
         Return lDataTable
+    End Function
+
+    ''' <summary>
+    ''' Reads the next record; gives its date and the value of the PCode at PCodeIndex (an index into PCodes).
+    ''' </summary>
+    Private Function ReadItem(ByVal PCodeIndex As Integer, ByRef ItemDate As Date, ByRef ItemResult As Single) As Boolean
+        If Not Read() Then Return False
+        ItemDate = MyCDate(mItems(1))
+        ItemResult = CSng(Val(mItems(PCodeIndex + 2)))
+        Return True
     End Function
 
     '<Summary>
@@ -219,7 +229,8 @@ Public Class clsDataLspcOut
                 With csv
                     ' Later rows come straight from csv, so only the current file is scanned.
                     Do While .ReadNextRecord()
-                        lLastDate = MyCDate((String.Format("{0}/{1}/{2} {3:00}:{4:00}", .Item(2), .Item(3), .Item(1), .Item(4), .Item(5)))) 'DATE_TIME
+                        ' Built from its parts, so hour 24 rolls over to the next day as in Read.
+                        lLastDate = New Date(CInt(.Item(1)), CInt(.Item(2)), CInt(.Item(3))).AddHours(CInt(.Item(4))).AddMinutes(CInt(.Item(5))) 'DATE_TIME
                     Loop
                 End With
                 Return lLastDate
