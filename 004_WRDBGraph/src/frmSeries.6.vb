@@ -168,7 +168,7 @@ Partial Public Class frmSeries
         End Try
     End Function
 
-    Public Shared Sub ComputeProbFit(ByVal FitType As modGraph.enumProbFit, _
+    Friend Shared Sub ComputeProbFit(ByVal FitType As modGraph.enumProbFit, _
                                      ByVal ProbOptions As modGraph.enumProbOption, _
                                      ByRef basecrv As LineItem, _
                                      ByRef newcrv As LineItem, _
@@ -266,7 +266,7 @@ Partial Public Class frmSeries
         End Try
     End Sub
 
-    Public Shared Sub ComputeProbStats(ByVal SourceCurve As LineItem, _
+    Friend Shared Sub ComputeProbStats(ByVal SourceCurve As LineItem, _
                                        ByVal FitType As modGraph.enumProbFit, _
                                        ByRef Stats As modGraph.structProbStats)
 
