@@ -1496,7 +1496,7 @@ Public MustInherit Class clsDB
           Return String.Format("#{0:MM/dd/yyyy HH:mm}#", CDate(DateTimeValue)) 'For correct format, see help file "Date/Time Values in Access"
 
         Case enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
-          Return String.Format("'{0:yyyy-MM-dd HH:mm:ss.fffffff}'", CDate(DateTimeValue))
+          Return String.Format("'{0:yyyy-MM-dd HH:mm:ss.FFFFFFF}'", CDate(DateTimeValue))
 
         Case enumDBType.Oracle
           Return String.Format("TIMESTAMP '{0:yyyy-MM-dd HH:mm:00}'", CDate(DateTimeValue))

@@ -117,7 +117,7 @@ Public Class clsDBText
                         Select Case types(j)
                             Case "INT" : o = Integer.Parse(v, CultureInfo.InvariantCulture)
                             Case "DOUBLE" : o = Double.Parse(v, CultureInfo.InvariantCulture)
-                            Case "DATETIME" : o = Date.Parse(v, us).ToString("yyyy-MM-dd HH:mm:ss.fffffff") 'as clsDB.DateTime writes SQLite dates
+                            Case "DATETIME" : o = Date.Parse(v, us).ToString("yyyy-MM-dd HH:mm:ss.FFFFFFF") 'as clsDB.DateTime writes SQLite dates
                             Case Else : o = v
                         End Select
                     End If

@@ -42,6 +42,8 @@ Public Class ProjectTests
         Assert.Equal("Avg", r.GetString(8))
         Assert.False(r.Read)
         r.Close()
+        'a date range that starts on the record's own time keeps it (clsDB.DateTime writes SQLite dates as they are stored)
+        Assert.Equal(1L, CLng(prj.DB.ExecuteScalar("SELECT COUNT(*) FROM {0} WHERE Date_Time BETWEEN {1} AND {2}", tbl, prj.DB.DateTime(#5/1/2020 10:30:00 AM#), prj.DB.DateTime(#5/2/2020#))))
     End Sub
 
     <Fact>
