@@ -1,6 +1,9 @@
 Partial Public Class frmGraph
     Inherits System.Windows.Forms.Form
 
+    'Lists of the table last shown in Manage Series (frmSeries reuses them instead of querying the table again)
+    Friend SeriesLists As structSeriesLists
+
     ''' <summary>
     ''' Enables the Graph menu items and toolbar buttons that apply to the active tab's graph type
     ''' and checks its type, plot-versus and time-window items.

@@ -275,7 +275,7 @@ Partial Public Class frmGraph
                         sFile = CType(GetSetting("WRDBGRAPH", "SendToImage", "Directory", AppDataPath), String) & "\" & GraphForm.TabGraph.TabPages(j).Text & ".jpg"
 
                         If ExpertMode And j <> FirstTab Then
-                            Zed.SaveIn(sFile)
+                            Zed.MasterPane.GetImage().Save(sFile, System.Drawing.Imaging.ImageFormat.Jpeg)
 
                         Else
                             ' An empty result leaves the remembered directory unchanged, and the

@@ -36,7 +36,7 @@ Partial Public Class frmSeries
             If GraphTab.GraphType = modGraph.enumGraphType.Profile Then
                 'Add each p-code distinct combo selected as a series to the graph
                 Dim cbo As ComboBox = cboBranch
-                Dim sbBranchList As New Text.StringBuilder
+                Dim sbBranchList As New System.Text.StringBuilder
                 For i As Integer = 1 To cbo.Items.Count - 1
                     sbBranchList.Append(IIf(i = 0, "", ";") & cbo.Items(i))
                 Next
@@ -66,7 +66,7 @@ Partial Public Class frmSeries
                 'Add each station/p-code combination selected as a series to the graph
                 Dim lstStation As ListBox = lstStations
                 'sbStationList will be a distinct list of all station IDs selected
-                Dim sbStationList As New Text.StringBuilder
+                Dim sbStationList As New System.Text.StringBuilder
                 For i As Integer = 0 To lstStation.Items.Count - 1
                     ' List items read "ID - Name"; only the text before " - " is kept as the
                     ' station ID.

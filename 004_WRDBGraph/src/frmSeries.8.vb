@@ -251,7 +251,7 @@ Partial Public Class frmSeries
     ''' <summary>Save the grid after cells are changed by the context menu</summary>
     Private Sub dgvSeries_AfterContextMenu(sender As Object, e As ContextMenuEventArgs) Handles dgvSeries.AfterContextMenu
         Select Case e.ContextMenuType
-            Case Controls.ContextMenuEventArgs.ContextMenuTypeEnum.PasteClipboard, Controls.ContextMenuEventArgs.ContextMenuTypeEnum.Cut, Controls.ContextMenuEventArgs.ContextMenuTypeEnum.Paste
+            Case WRDB.Controls.ContextMenuEventArgs.ContextMenuTypeEnum.PasteClipboard, WRDB.Controls.ContextMenuEventArgs.ContextMenuTypeEnum.Cut, WRDB.Controls.ContextMenuEventArgs.ContextMenuTypeEnum.Paste
 
                 ' SaveGrid works on the current cell, so each pasted or cut cell is made current
                 ' in turn before saving.
