@@ -145,4 +145,100 @@ Partial Public Class frmGraph
         End If
     End Sub
 
+    ''' <summary>
+    ''' View menu items (the toolbar's Copy, Refresh, Zoom, Gridlines, Legend, Table and Stats buttons
+    ''' click them too). This event comes before a CheckOnClick item turns its check over, so the new
+    ''' state of Animate, Gridlines and Legend is the opposite of Checked.
+    ''' </summary>
+    Private Sub mnuView_DropDownItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuView.DropDownItemClicked
+        Try
+            If ActiveGraphTab() Is Nothing Then Exit Sub
+            With ActiveGraphTab()
+                If e.ClickedItem Is mnuViewCopy Then
+                    ClipboardMetafileHelper.CopyToClip(.Zed.GraphPane)
+                ElseIf e.ClickedItem Is mnuViewRefresh Then
+                    .Refresh()
+                ElseIf e.ClickedItem Is mnuViewZoomPrev Then
+                    .ZoomPrevious()
+                ElseIf e.ClickedItem Is mnuViewZoomLimits Then
+                    .ZoomLimits()
+                ElseIf e.ClickedItem Is mnuViewZoomAll Then
+                    .ZoomExtents()
+                ElseIf e.ClickedItem Is mnuViewAnimate Then
+                    'show the animation toolbar and play or pause as its Play button does
+                    If Not mnuViewAnimate.Checked Then tbAnim.Visible = True
+                    If tbAnimPlay.Checked = mnuViewAnimate.Checked Then tbAnimPlay.PerformClick()
+                ElseIf e.ClickedItem Is mnuViewGridlines Then
+                    For Each Axis As ZedGraph.Axis In New ZedGraph.Axis() {.Zed.GraphPane.XAxis, .Zed.GraphPane.YAxis, .Zed.GraphPane.Y2Axis}
+                        Axis.MajorGrid.IsVisible = Not mnuViewGridlines.Checked
+                        Axis.MinorGrid.IsVisible = Not mnuViewGridlines.Checked
+                    Next
+                    .Zed.Refresh()
+                    _IsModified = True
+                ElseIf e.ClickedItem Is mnuViewLegend Then
+                    .GraphOptions.LegendVisible = Not mnuViewLegend.Checked
+                    pgGraphOptions.Refresh()
+                    .Zed.Refresh()
+                    _IsModified = True
+                ElseIf e.ClickedItem Is mnuViewData Then
+                    If TableForm Is Nothing Then TableForm = New frmTable
+                    TableForm.SetGraphTab(ActiveGraphTab)
+                    TableForm.Show(Me)
+                    TableForm.Refresh()
+                ElseIf e.ClickedItem Is mnuViewStats Then
+                    If StatsForm Is Nothing Then StatsForm = New frmStats
+                    StatsForm.Show(Me)
+                    StatsForm.Refresh()
+                End If
+            End With
+        Catch ex As Exception
+            ErrorMsg("", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Saves the animation as an uncompressed AVI movie: the slider is stepped from its start to its
+    ''' end, and the graph drawn at each step is one frame, at the animation speed's frame rate.
+    ''' </summary>
+    Private Sub mnuFileMovie_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileMovie.Click
+        Dim Avi As AviFile.AviManager = Nothing
+        Try
+            If ActiveGraphTab() Is Nothing Then Exit Sub
+            tbAnimPause.PerformClick()
+            Dim FileName As String
+            Using dlg As New SaveFileDialog
+                dlg.AddExtension = True
+                dlg.DefaultExt = ".avi"
+                dlg.Filter = "AVI Movie Files (*.avi)|*.avi"
+                dlg.InitialDirectory = GetSetting("WRDBGRAPH", "General", "LastOpenDir", AppDataPath)
+                dlg.OverwritePrompt = True
+                dlg.Title = "Save Animation Movie"
+                If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+                FileName = dlg.FileName
+            End Using
+            Avi = New AviFile.AviManager(FileName, False)
+            Dim Video As AviFile.VideoStream = Nothing
+            Dim Value As Integer = trkAnim.Minimum
+            Do
+                trkAnim.Value = Value
+                Application.DoEvents()
+                Using Frame As Bitmap = ActiveGraphTab.Zed.MasterPane.GetImage()
+                    If Video Is Nothing Then
+                        Video = Avi.AddVideoStream(False, 1000 / AnimTimer.Interval, Frame)
+                    Else
+                        Video.AddFrame(Frame)
+                    End If
+                End Using
+                WriteProgress(Me, Value - trkAnim.Minimum, trkAnim.Maximum - trkAnim.Minimum, "Saving movie frame {0}...", Video.CountFrames)
+                If Value >= trkAnim.Maximum Then Exit Do
+                Value = Math.Min(trkAnim.Maximum, Value + trkAnim.SmallChange)
+            Loop
+        Catch ex As Exception
+            ErrorMsg("Unable to save the animation movie.", ex)
+        Finally
+            If Avi IsNot Nothing Then Avi.Close()
+            WriteProgress(Me)
+        End Try
+    End Sub
+
 End Class

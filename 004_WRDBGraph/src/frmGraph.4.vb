@@ -447,7 +447,7 @@ Partial Public Class frmGraph
 
     End Sub
 
-    Private Sub mnuGraphRMileRange_DropDownItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuGraphRMileRange.DropDownItemClicked
+    Private Sub mnuGraphRMileRange_DropDownItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuGraphRMileRange.DropDownItemClicked, tbRMileRange.DropDownItemClicked
 
         Try
 
@@ -473,7 +473,7 @@ Partial Public Class frmGraph
 
     End Sub
 
-    Private Sub mnuGraphTimeRange_DropDownItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuGraphTimeRange.DropDownItemClicked
+    Private Sub mnuGraphTimeRange_DropDownItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuGraphTimeRange.DropDownItemClicked, tbTimeRange.DropDownItemClicked
         Try
 
             Dim i As Integer = DirectCast(sender, ToolStripDropDownItem).DropDownItems.IndexOf(e.ClickedItem)
@@ -497,7 +497,7 @@ Partial Public Class frmGraph
 
     End Sub
 
-    Private Sub mnuGraphTimeWindow_DropDownItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuGraphTimeWindow.DropDownItemClicked
+    Private Sub mnuGraphTimeWindow_DropDownItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuGraphTimeWindow.DropDownItemClicked, tbTimeWindow.DropDownItemClicked
         Try
 
             With ActiveGraphTab.AnimationInfo
@@ -520,7 +520,7 @@ Partial Public Class frmGraph
 
     End Sub
 
-    Private Sub mnuGraphType_DropDownItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuGraphType.DropDownItemClicked
+    Private Sub mnuGraphType_DropDownItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles mnuGraphType.DropDownItemClicked, tbGraphType.DropDownItemClicked
         ' A successful type change leaves the graph empty, so Manage Series opens straight away.
         If ChangeGraphType(CType(DirectCast(sender, ToolStripDropDownItem).DropDownItems.IndexOf(e.ClickedItem), enumGraphType)) Then mnuToolsManage.PerformClick()
 

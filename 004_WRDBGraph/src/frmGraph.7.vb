@@ -378,7 +378,7 @@ Partial Public Class frmGraph
         End Try
     End Function
 
-    Private Sub tbAnim_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs)
+    Private Sub tbAnim_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles tbAnim.ItemClicked
         Try
             If Not CheckAnimationBMDSeries() Then Exit Sub
             With trkAnim
@@ -432,13 +432,13 @@ Partial Public Class frmGraph
     ''' <summary>
     ''' Keeps the track bar drawn above the toolbar it sits on.
     ''' </summary>
-    Private Sub tbAnim_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub tbAnim_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles tbAnim.Paint
         With trkAnim
             Call .BringToFront()
         End With
     End Sub
 
-    Private Sub tbAnim_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tbAnim_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbAnim.VisibleChanged
         If ActiveGraphTab() IsNot Nothing Then
             ' Toolbar visibility is stored per graph, so each tab restores its own state.
             ActiveGraphTab.AnimationInfo.ToolbarVisible = tbAnim.Visible

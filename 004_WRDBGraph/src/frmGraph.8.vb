@@ -136,7 +136,7 @@ Partial Public Class frmGraph
     End Sub
 
     'Sender clicked on a tab menu.
-    Private Sub mnuTabGraph_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTabGraphAdd.Click, mnuTabGraphRemoveAllButThis.Click, mnuTabGraphRename.Click, mnuTabGraphCopy.Click, mnuTabGraphApplyAll.Click, mnuTabAdd.Click, mnuTabCopy.Click, mnuTabRemove.Click, mnuTabRemoveAllButThis.Click, mnuTabRename.Click, mnuTabApplyAll.Click, mnuTabRemoveAll.Click, mnuTabGraphRemoveAll.Click
+    Private Sub mnuTabGraph_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTabGraphAdd.Click, mnuTabGraphRemoveAllButThis.Click, mnuTabGraphRename.Click, mnuTabGraphCopy.Click, mnuTabGraphApplyAll.Click, mnuTabAdd.Click, mnuTabCopy.Click, mnuTabRemove.Click, mnuTabRemoveAllButThis.Click, mnuTabRename.Click, mnuTabApplyAll.Click, mnuTabRemoveAll.Click, mnuTabGraphRemoveAll.Click, mnuTabGraphRemove.Click
 
         Try
             With TabGraph
