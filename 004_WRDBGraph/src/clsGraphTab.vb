@@ -2248,7 +2248,7 @@ Partial Friend Class clsGraphTab
     <DebuggerStepThrough()> _
     Private Sub InitializeWDM(ByVal tbl As clsTable)
         If (tbl.TableType = clsTable.enumTableType.WRDBData) AndAlso _
-            (tbl.dsData.DataType = DataSource.clsData.enumDataType.HEC_WatershedDataManagement) Then
+            (tbl.dsData.DataType = DataSource.clsData.enumDataType.WDM) Then
             Try
                 ' Errors from Process.Start are ignored, so a file that cannot be opened gives
                 ' no message.

@@ -126,6 +126,27 @@ Public Class clsTable
         WRDBData            'WRDBData file
         Calibration         'pulled from WRDB 5 Calibration files
         External            'outside data from SQL or other connection
+        'other names the files use for the same kinds
+        WRDB = WRDB5
+        Null = WRDB4
+        MDB = Database
+        ADO = Database
+        dBase = Folder
+        DBF = Folder
+        TXT = Folder
+        CSV = Folder
+        NCDC = WRDBData
+        Excel = External
+        ODBC = External
+        DSN = External
+        Imported = External
+        'model result tables that no table here is (their series stay empty)
+        CalibTarget = 100
+        SWLTargetVolumes = 101
+        Categorical = 102
+        Surrogate = 103
+        Water_Budget = 104
+        Sediment_Results = 105
     End Enum
 
     ''' <summary>
@@ -1524,7 +1545,7 @@ Public Class clsTable
                         ' both flags are required before those ordinals are read.
                         If HasDepths AndAlso HasOBJECTTYPE Then
                             Dim OBJECTTYPE As String = TestNull(dr.GetValue(9), "")
-                            If WRDB.DBProviders.clsBlob.ObjectType(OBJECTTYPE) = WRDB.DBProviders.clsBlob.enumObjectType.B_Line AndAlso
+                            If WRDB.DBProviders.clsBlob.ObjectType(OBJECTTYPE) = WRDB.DBProviders.clsBlob.enumObjectType.TimeSeries AndAlso
                                 Not dr.IsDBNull(10) Then
 
                                 buff = dr.GetValue(10)
