@@ -65,6 +65,14 @@ Public Class ModelOutputTests
         d.Close()
     End Sub
 
+    <Fact>
+    Public Sub NotABmdFileIsRefused()
+        Dim f As String = Path.ChangeExtension(TextReaderTests.NewFile("fake.tmp", "this is text, not model output"), ".bmd")
+        File.Move(Path.ChangeExtension(f, ".tmp"), f)
+        Dim ex As Exception = Assert.Throws(Of ApplicationException)(Sub() clsData.Instantiate(f))
+        Assert.Contains("Not a BMD file", ex.Message)
+    End Sub
+
     Private Shared Function LspcLines(ByVal Station As String, ByVal ParamArray Values() As String) As String()
         Dim lines As New List(Of String) From {"TT LSPC model output", "TT Label", "TT FLOW cfs", "TT WATER_TEMPERATURE degC", "TT"}
         For Each v As String In Values

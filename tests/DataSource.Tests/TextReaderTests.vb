@@ -91,4 +91,18 @@ Public Class TextReaderTests
         d.Close()
     End Sub
 
+    <Fact>
+    Public Sub CsvWithoutHeaderRowKeepsItsFirstRecord()
+        Dim f As String = NewFile("nohdr.csv", "S1,01/01/2020 00:00,1.5", "S2,01/02/2020 00:00,2.5")
+        Dim d As New clsDataText
+        d.Initialize(f, ",", False, True)
+        Assert.Equal({"", "", ""}, d.FieldNames.ToArray)
+        Assert.True(d.Read())
+        Assert.Equal("S1", d(0))
+        Assert.True(d.Read())
+        Assert.Equal("2.5", d(2))
+        Assert.False(d.Read())
+        d.Close()
+    End Sub
+
 End Class
