@@ -815,13 +815,13 @@ Public MustInherit Class clsDB
 
     Select Case dbType
 
-      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
         Return "&"
 
       Case enumDBType.SQL_Server, enumDBType.SQL_Server_CE
         Return "+"
 
-      Case enumDBType.Firebird, enumDBType.Firebird_Embedded, enumDBType.Oracle, enumDBType.MySQL, enumDBType.SQLite
+      Case enumDBType.Firebird, enumDBType.Firebird_Embedded, enumDBType.Oracle, enumDBType.MySQL, enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
         Return "||"
 
       Case Else
@@ -841,6 +841,10 @@ Public MustInherit Class clsDB
     DateTime
     Integer_
     Boolean_
+    None
+    [Double] = Number
+    Bit = Boolean_
+    Int = Integer_
   End Enum
 
   Public Enum enumColType
@@ -857,23 +861,41 @@ Public MustInherit Class clsDB
     YYYYMM
   End Enum
 
+  ''' <summary>Kinds of database. Other parts' names for a kind are aliases with its value. Members stand in value order, and
+  ''' each kind's own name stands where Enum.ToString's binary search over the sorted names lands, so ToString gives it.</summary>
   Public Enum enumDBType
     Paradox = 0
+    MSAccess = Access
+    MSAccess2007 = Access
     Access = 1
+    eAccess2003 = Access
+    Access_DBQD = Access
+    MSSQL = SQL_Server
     SQL_Server = 2
+    SQLServer = SQL_Server
+    SQL_Server_2000 = SQL_Server
+    MSSQL_DBQD = SQL_Server
     SQL_Server_CE = 3
+    SqlCe = SQL_Server_CE
+    SSCEServer = SQL_Server_CE
+    Oracle_10g = Oracle
     Oracle = 4
+    Firebird_4 = Firebird
+    FireBirdSQL = Firebird
+    InterBase = Firebird
     Firebird = 5
     Firebird_Embedded = 6
     MySQL = 7
+    MySQL_4_5 = MySQL
     SQLite = 8
+    OleDB = SQLite
     DBase = 9
+    dBaseIV = DBase
     Excel = 10
     Text = 11
     CSV = 12
-    MSAccess = Access
-    MSAccess2007 = Access
-    MSSQL = SQL_Server
+    dbSqlObdc = 13
+    Unknown = 14
   End Enum
 
   Public Event Progress(ByRef DB As clsDB, ByVal Value As Integer, ByVal MaxValue As Integer, ByVal ProgressText As String)
@@ -888,6 +910,9 @@ Public MustInherit Class clsDB
     Dim cast As String = ""
 
     Select Case CastType
+
+      Case enumCastType.None
+        Return FieldName
 
       Case enumCastType.String_
 
@@ -1467,11 +1492,11 @@ Public MustInherit Class clsDB
 
       Select Case dbType
 
-        Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+        Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
           Return String.Format("#{0:MM/dd/yyyy HH:mm}#", CDate(DateTimeValue)) 'For correct format, see help file "Date/Time Values in Access"
 
-        Case enumDBType.SQLite
-          Return String.Format("'{0:yyyy-MM-dd HH:mm:ss.fffffff}'", CDate(DateTimeValue))
+        Case enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
+          Return String.Format("'{0:yyyy-MM-dd HH:mm:ss.FFFFFFF}'", CDate(DateTimeValue))
 
         Case enumDBType.Oracle
           Return String.Format("TIMESTAMP '{0:yyyy-MM-dd HH:mm:00}'", CDate(DateTimeValue))
@@ -1540,9 +1565,9 @@ Public MustInherit Class clsDB
   ''' <returns>Returns the SQL expression which formats the field.</returns>
   Public Function DateFormat(ByVal DateTimeFieldName As String) As String
     Select Case dbType
-      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
         Return String.Format("FORMAT({0},'MM/DD/YYYY')", DateTimeFieldName)
-      Case enumDBType.SQLite
+      Case enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
         Return String.Format("strftime('%m/%d/%Y',{0})", DateTimeFieldName)
       Case enumDBType.Firebird, enumDBType.Firebird_Embedded
         Return String.Format(
@@ -1567,7 +1592,7 @@ Public MustInherit Class clsDB
     Dim sFormat As String = ""
     Dim Num, Style As Integer
     Select Case dbType
-      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
         Select Case Format
           Case enumDateFormat.MMDDYYYY
             sFormat = "MM/DD/YYYY"
@@ -1577,7 +1602,7 @@ Public MustInherit Class clsDB
             sFormat = "YYYYMM"
         End Select
         Return String.Format("FORMAT({0},'{1}')", DateTimeFieldName, sFormat)
-      Case enumDBType.SQLite
+      Case enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
         Select Case Format
           Case enumDateFormat.MMDDYYYY
             sFormat = "%m/%d/%Y"
@@ -1640,9 +1665,9 @@ Public MustInherit Class clsDB
   Public Function NumberFormat(ByVal NumericFieldName As String, ByVal NumDecimals As Integer) As String
 
     Select Case dbType
-      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
         Return String.Format("FORMAT({0},'#.{1}')", NumericFieldName, "0".PadRight(NumDecimals, CChar("0")))
-      Case enumDBType.SQLite
+      Case enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
         Return String.Format("ROUND({0},2)", NumericFieldName)
       Case enumDBType.Firebird, enumDBType.Firebird_Embedded
         Return String.Format("CAST(CAST({0} AS DECIMAL(20,{1})) AS VARCHAR(20))", NumericFieldName, NumDecimals)
@@ -2797,14 +2822,14 @@ Public MustInherit Class clsDB
   Public Overridable Function ParameterName(ByVal ColumnName As String) As String
     Select Case dbType
 
-      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
         'Note: when using ODBC provider, it does not matter what you put as the parameter name as it is generic.
         Return "?"
 
       Case enumDBType.Oracle
         Return ":" & ColumnName
 
-      Case enumDBType.Firebird, enumDBType.Firebird_Embedded, enumDBType.SQL_Server, enumDBType.SQL_Server_CE, enumDBType.SQLite
+      Case enumDBType.Firebird, enumDBType.Firebird_Embedded, enumDBType.SQL_Server, enumDBType.SQL_Server_CE, enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
         Return "@" & ColumnName
 
       Case enumDBType.MySQL
@@ -3175,7 +3200,7 @@ Public MustInherit Class clsDB
   ''' <returns>Returns 'UCASE' for databases that use it and 'UPPER' otherwise</returns>
   Public Function UCase() As String
     Select Case DatabaseType
-      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase, enumDBType.Text, enumDBType.CSV
+      Case enumDBType.Paradox, enumDBType.Access, enumDBType.Excel, enumDBType.DBase
         Return "UCASE"
       Case Else
         Return "UPPER"
