@@ -142,10 +142,11 @@ Public Class clsCuahsi
 
         Me.Cancelled = False
 
-        ' The quick count adds the catalog ValueCount of each selected series to whatever the
-        ' base count set.
+        ' The quick count is the sum of the catalog ValueCount of each selected series; otherwise
+        ' the count stays unknown (-1) as the base sets it.
         MyBase.GetResultCount(QuickCount)
         If QuickCount Then
+            DataCount = 0
 
             ' retrieve value count from series catalog of datasets
             For Each objSeries As WRDB.WebData.HISCentral.SeriesRecord In SelectedSeries

@@ -50,7 +50,7 @@ Partial Public Class clsNwisDv
             ' SiteCode is "all" here and is overridden in clsNwisIV.
             Dim Url As String = _
                 String.Format( _
-                    "http://interim.waterservices.usgs.gov/SiteFile/getSites?bbox={0},{1},{2},{3}&SiteType=sw,gw,sp,at,ot&SiteCode={4}&Format=WaterML", _
+                    My.Settings.WRDBWebData_gov_usgs_waterservices_interim & "/SiteFile/getSites?bbox={0},{1},{2},{3}&SiteType=sw,gw,sp,at,ot&SiteCode={4}&Format=WaterML", _
                     .Left, _
                     .Top, _
                     .Right, _
@@ -129,7 +129,7 @@ Partial Public Class clsNwisDv
         ' Boolean.
         Static sParameterText As String = ""
         If String.IsNullOrEmpty(sParameterText) Then '   We need to get the current parameter list if we don't already have it.
-            If Not DownloadNwisData("http://nwis.waterdata.usgs.gov/nwis/pmcodes/pmcodes?radio_pm_search=param_group&pm_group=Physical&format=rdb&show=parameter_nm&show=parameter_units", sParameterText) _
+            If Not DownloadNwisData(My.Settings.WRDBWebData_gov_usgs_waterdata_nwis & "/nwis/pmcodes/pmcodes?radio_pm_search=param_group&pm_group=Physical&format=rdb&show=parameter_nm&show=parameter_units", sParameterText) _
                 Then Exit Function
         End If
         '#
@@ -231,7 +231,7 @@ Partial Public Class clsNwisDv
 
                         Dim sUrl As String = _
                                 String.Format( _
-                                    "http://waterservices.usgs.gov/NWISQuery/GetDV1?SiteNum={0}&StartDate={1}&EndDate={2}&ParameterCode={3}&StatisticCode={4}", _
+                                    My.Settings.WRDBWebData_gov_usgs_waterservices & "/NWISQuery/GetDV1?SiteNum={0}&StartDate={1}&EndDate={2}&ParameterCode={3}&StatisticCode={4}", _
                                     iStation.Replace("NWIS:", ""), _
                                     Me.StartDate.ToString("yyyy-MM-dd"), _
                                     Me.EndDate.ToString("yyyy-MM-dd"), _
@@ -447,7 +447,7 @@ Partial Public Class clsNwisIV
                     ' every parameter for the site.
                     Dim sUrl As String = _
                         String.Format( _
-                            "http://waterservices.usgs.gov/nwis/iv?sites={0}&startDT={1}&endDT={2}{3}", _
+                            My.Settings.WRDBWebData_gov_usgs_waterservices & "/nwis/iv?sites={0}&startDT={1}&endDT={2}{3}", _
                             iStation.Replace("NWIS:", ""), _
                             StartDate.ToString("yyyy-MM-dd"), _
                             EndDate.ToString("yyyy-MM-dd"), _

@@ -10,7 +10,7 @@ Public Class clsNwisQw
 
     Private WithEvents NwisQWRes As New QWResultService
     Private WithEvents NwisQWSta As New QWStationService
-    Private BaseURL As String = "http://qwwebservices.usgs.gov"
+    Private BaseURL As String = My.Settings.WRDBWebData_gov_usgs_qwwebservices
 
     Public Overrides ReadOnly Property Description() As String
         Get
@@ -164,7 +164,7 @@ Public Class clsNwisQw
             ' takes effect the first time.
             Static lstParam As DataSet = Nothing
             If lstParam Is Nothing Then
-                If Not DownloadNwisData("http://qwwebservices.usgs.gov/Codes/CharacteristicName", lstParam) Then Return False
+                If Not DownloadNwisData(BaseURL & "/Codes/CharacteristicName", lstParam) Then Return False
 
                 For Each ParamItem As DataRow In lstParam.Tables(0).Rows
                     Dim param As String = CStr(ParamItem(0))

@@ -133,6 +133,66 @@ Namespace My
                 Return CType(Me("WRDBWebData_gov_epa_iaspub_ProjectCatalogService"),String)
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://interim.waterservices.usgs.gov")>  _
+        Public ReadOnly Property WRDBWebData_gov_usgs_waterservices_interim() As String
+            Get
+                Return CType(Me("WRDBWebData_gov_usgs_waterservices_interim"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://nwis.waterdata.usgs.gov")>  _
+        Public ReadOnly Property WRDBWebData_gov_usgs_waterdata_nwis() As String
+            Get
+                Return CType(Me("WRDBWebData_gov_usgs_waterdata_nwis"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://waterservices.usgs.gov")>  _
+        Public ReadOnly Property WRDBWebData_gov_usgs_waterservices() As String
+            Get
+                Return CType(Me("WRDBWebData_gov_usgs_waterservices"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://qwwebservices.usgs.gov")>  _
+        Public ReadOnly Property WRDBWebData_gov_usgs_qwwebservices() As String
+            Get
+                Return CType(Me("WRDBWebData_gov_usgs_qwwebservices"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://www.ncdc.noaa.gov")>  _
+        Public ReadOnly Property WRDBWebData_gov_noaa_ncdc() As String
+            Get
+                Return CType(Me("WRDBWebData_gov_noaa_ncdc"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://www.gaepd.org")>  _
+        Public ReadOnly Property WRDBWebData_gov_ga_icis() As String
+            Get
+                Return CType(Me("WRDBWebData_gov_ga_icis"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
