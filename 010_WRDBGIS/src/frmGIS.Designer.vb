@@ -63,12 +63,15 @@ Partial Class frmGIS
         'SplitContainer1: layers and properties on the left, the map on the right
         '
         Me.SplitContainer1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SplitContainer1.Size = New System.Drawing.Size(900, 576)
+        Me.SplitContainer1.FixedPanel = System.Windows.Forms.FixedPanel.Panel1
         Me.SplitContainer1.SplitterDistance = 260
         Me.SplitContainer1.Panel1.Controls.Add(Me.SplitContainer2)
         Me.SplitContainer1.Panel2.Controls.Add(Me.Map)
         Me.SplitContainer2.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SplitContainer2.Orientation = System.Windows.Forms.Orientation.Horizontal
-        Me.SplitContainer2.SplitterDistance = 160
+        Me.SplitContainer2.Size = New System.Drawing.Size(260, 576)
+        Me.SplitContainer2.SplitterDistance = 200
         Me.SplitContainer2.Panel1.Controls.Add(Me.lstLayers)
         Me.SplitContainer2.Panel2.Controls.Add(Me.PropertyGrid1)
         Me.lstLayers.Dock = System.Windows.Forms.DockStyle.Fill

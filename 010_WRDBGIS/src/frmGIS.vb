@@ -45,10 +45,12 @@ Public Class frmGIS
     Friend Sub RefreshLayerList()
         Refreshing = True
         With lstLayers
+            .BeginUpdate()
             .Items.Clear()
             For n = Map.Layers.Count - 1 To 0 Step -1
                 .Items.Add(Map.Layers(n).LegendText, Map.Layers(n).IsVisible)
             Next
+            .EndUpdate()
             If SelectedLayer IsNot Nothing Then .SelectedIndex = LayerIndex(Map.Layers.IndexOf(SelectedLayer.Layer))
         End With
         Refreshing = False
