@@ -34,8 +34,8 @@ Partial Class frmGIS
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip
         Me.mnuFile = New System.Windows.Forms.ToolStripMenuItem("&File")
         Me.mnuFileAdd = New System.Windows.Forms.ToolStripMenuItem("&Add Layer...")
-        Me.mnuFileLoad = New System.Windows.Forms.ToolStripMenuItem("&Load Layer Settings...")
-        Me.mnuFileSave = New System.Windows.Forms.ToolStripMenuItem("&Save Layer Settings...")
+        Me.mnuFileLoad = New System.Windows.Forms.ToolStripMenuItem("&Load Layer Settings")
+        Me.mnuFileSave = New System.Windows.Forms.ToolStripMenuItem("&Save Layer Settings")
         Me.mnuFileClose = New System.Windows.Forms.ToolStripMenuItem("&Close")
         Me.mnuLayer = New System.Windows.Forms.ToolStripMenuItem("&Layer")
         Me.mnuLayerRemove = New System.Windows.Forms.ToolStripMenuItem("&Remove")

@@ -9,19 +9,16 @@ Imports DotSpatial.Topology
 ''' </summary>
 Public Class frmGIS
 
-    Private LayerFileName As String
     Private Refreshing As Boolean
 
-    ''' <param name="FileName">Layer settings file to load on start ("" for an empty map).</param>
-    ''' <param name="FromGraph">True when opened from the graph program.</param>
+    ''' <param name="FileName">Both callers pass ""; nothing reads it.</param>
+    ''' <param name="FromGraph">True when opened from the graph program (Tools > GIS); nothing reads it.</param>
     Public Sub New(ByVal FileName As String, ByVal FromGraph As Boolean)
         InitializeComponent()
-        LayerFileName = FileName
     End Sub
 
     Private Sub frmGIS_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         GISForm = Me
-        If LayerFileName <> "" Then LoadLayers(LayerFileName)
     End Sub
 
     Private Sub frmGIS_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
@@ -96,11 +93,14 @@ Public Class frmGIS
     End Function
 
     ''' <summary>
-    ''' Save every layer's file and symbology to a layer settings file (sections Layer_0 .. Layer_n, bottom first).
+    ''' Save every layer's file and symbology in the program's settings file (sections Layer_0 .. Layer_n, bottom
+    ''' first). Layers saved before and now gone lose their path key, so they are not loaded again.
     ''' </summary>
-    Friend Sub SaveLayers(ByVal IniFileName As String)
-        If File.Exists(IniFileName) Then File.Delete(IniFileName)
-        Dim ini As New WRDB.Project.clsWRDBIniFile(IniFileName)
+    Friend Sub SaveLayers()
+        Dim ini As New WRDB.Project.clsWRDBIniFile
+        For Each Section As String In ini.GetSectionNames.FindAll(Function(s) s.StartsWith("Layer_"))
+            ini.DeleteKey(Section, WRDB.Project.clsWRDBIniFile.enumKey.keyMapLayerPath.ToString)
+        Next
         For n = 0 To Map.Layers.Count - 1
             clsLayer.Reset(Map, n).Save(ini, n)
         Next
@@ -108,11 +108,11 @@ Public Class frmGIS
     End Sub
 
     ''' <summary>
-    ''' Replace the map's layers with those of a layer settings file; moved shapefiles are looked for by their
-    ''' relative path and in the settings file's folder.
+    ''' Replace the map's layers with those saved in the program's settings file; a moved shapefile is looked for
+    ''' by its path relative to the settings file, then in the settings file's folder.
     ''' </summary>
-    Friend Sub LoadLayers(ByVal IniFileName As String)
-        Dim ini As New WRDB.Project.clsWRDBIniFile(IniFileName)
+    Friend Sub LoadLayers()
+        Dim ini As New WRDB.Project.clsWRDBIniFile
         PropertyGrid1.SelectedObject = Nothing
         While Map.Layers.Count > 0
             clsLayer.Reset(Map, 0).Remove()
@@ -122,7 +122,7 @@ Public Class frmGIS
             Dim Section As String = "Layer_" & n
             Dim ShapeFile As String = ini.GetKey(Section, WRDB.Project.clsWRDBIniFile.enumKey.keyMapLayerPath, "")
             If ShapeFile = "" Then Exit Do
-            ShapeFile = FindFile(ShapeFile, Path.GetDirectoryName(Path.GetFullPath(IniFileName)), ini.GetKey(Section, WRDB.Project.clsWRDBIniFile.enumKey.keyMapLayerRelativePath, ""))
+            ShapeFile = FindFile(ShapeFile, Path.GetDirectoryName(ini.FileName), ini.GetKey(Section, WRDB.Project.clsWRDBIniFile.enumKey.keyMapLayerRelativePath, ""))
             If ShapeFile <> "" Then
                 Dim sf As New Shapefile
                 sf.Open(ShapeFile)
@@ -150,25 +150,19 @@ Public Class frmGIS
     End Sub
 
     Private Sub mnuFileLoad_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFileLoad.Click
-        Using dlg As New OpenFileDialog With {.Filter = "Layer settings (*.ini)|*.ini|All files|*.*", .Title = "Load Layer Settings"}
-            If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-            Try
-                LoadLayers(dlg.FileName)
-            Catch ex As Exception
-                ErrorMsg("Unable to load the layer settings.", ex)
-            End Try
-        End Using
+        Try
+            LoadLayers()
+        Catch ex As Exception
+            ErrorMsg("Unable to load the layer settings.", ex)
+        End Try
     End Sub
 
     Private Sub mnuFileSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFileSave.Click
-        Using dlg As New SaveFileDialog With {.Filter = "Layer settings (*.ini)|*.ini|All files|*.*", .Title = "Save Layer Settings", .DefaultExt = "ini"}
-            If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-            Try
-                SaveLayers(dlg.FileName)
-            Catch ex As Exception
-                ErrorMsg("Unable to save the layer settings.", ex)
-            End Try
-        End Using
+        Try
+            SaveLayers()
+        Catch ex As Exception
+            ErrorMsg("Unable to save the layer settings.", ex)
+        End Try
     End Sub
 
     Private Sub mnuFileClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFileClose.Click

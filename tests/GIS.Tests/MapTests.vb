@@ -20,6 +20,8 @@ Public Class MapTests
 
     Public Sub New()
         Directory.CreateDirectory(Path.Combine(Dir, "shp"))
+        'the program's settings file (which keeps the layer settings) goes to Dir/config/<app>/
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Dir, "config"))
         Dim gf As New GeometryFactory
         Write("stations", UTM17, gf.CreatePoint(New Coordinate(361000, 3735000)), gf.CreatePoint(New Coordinate(362000, 3736000)))
         Write("streams", UTM17, gf.CreateLineString({New Coordinate(360000, 3734000), New Coordinate(364000, 3737000)}))
@@ -114,12 +116,11 @@ Public Class MapTests
         pts.PointColor = Color.Red : pts.PointSize = 12 : pts.PointType = PointShape.Triangle : pts.Name = "Stations"
         lines.LineColor = Color.Blue : lines.LineWidth = 2 : lines.LinePattern = Drawing2D.DashStyle.Dash
         poly.FillColor = Color.Yellow : poly.FillOpacity = 0.25 : poly.Visible = False
-        Dim ini = Path.Combine(Dir, "layers.ini")
-        f.SaveLayers(ini)
+        f.SaveLayers()
         f.Close()
 
         Dim g = NewForm()
-        g.LoadLayers(ini)
+        g.LoadLayers()
         Assert.Equal({"streams", "Stations", "basins"}, ListItems(g))
         Dim pts2 = CType(clsLayer.Reset(g.Map, "Stations"), clsLayerPoint)
         Assert.Equal({Color.Red, 12.0F, PointShape.Triangle}, {CObj(pts2.PointColor), pts2.PointSize, pts2.PointType})
@@ -134,13 +135,14 @@ Public Class MapTests
     Public Sub MovedShapefileFoundByRelativePath()
         Dim f = NewForm()
         f.AddLayer(ShpPath("streams"))
-        f.SaveLayers(Path.Combine(Dir, "layers.ini"))
+        f.SaveLayers()
         f.Close()
         Dim moved = Dir & "_moved"
         Directory.Move(Dir, moved)
         Try
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(moved, "config"))
             Dim g = NewForm()
-            g.LoadLayers(Path.Combine(moved, "layers.ini"))
+            g.LoadLayers()
             Assert.Equal(Path.Combine(moved, "shp", "streams.shp"), clsLayer.Reset(g.Map, 0).FileName)
         Finally
             Directory.Move(moved, Dir)
