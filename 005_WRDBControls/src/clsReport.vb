@@ -78,6 +78,7 @@ Public Class clsReport
 		Private m_AllowWordWrap As Boolean = False
 		Private m_FontSizeMult As Single = 1
 		Private m_AutoReduceFont As Boolean = False
+		Private HeaderPage As Integer = -1
 
 		Public Sub New(ByRef _rpt As clsReport, ByRef _dgv As DataGridView)
 			MyBase.New(_rpt)
@@ -186,6 +187,7 @@ Public Class clsReport
 
 			' PrintRow increments before use, so -1 makes the first printed row index 0.
 			LastRowPrinted = -1
+			HeaderPage = -1
 		End Sub
 
 		Friend Overrides Sub MeasurePrintArea(ByVal g As Object)
@@ -373,6 +375,11 @@ Public Class clsReport
 			Dim gridPen As Pen
 			Dim rowRect As RectangleF
 			LastRowPrinted += 1
+			' The column headings start the grid on each page.
+			If rpt.CurrentPage <> HeaderPage Then
+				HeaderPage = rpt.CurrentPage
+				PrintColumnHeaders(g, pos)
+			End If
 
 			Dim r As DataGridViewRow = CType(RowsToPrint(LastRowPrinted), DataGridViewRow)
 
@@ -796,11 +803,11 @@ Public Class clsReport
 				End Try
 
 				If Preview Then
-					Process.Start(.FileName)
+					OpenFile(.FileName)
 				End If
 			End If
 
-			If .FileName <> "" Then Process.Start(.FileName)
+			If .FileName <> "" Then OpenFile(.FileName)
 			.Dispose()
 		End With
 	End Sub
@@ -1101,6 +1108,11 @@ Public Class clsReport
 		If sendToPDF Then Return New XRect(Rect.X, Rect.Y, Rect.Width, Rect.Height)
 		Return Rect
 	End Function
+
+	' Mono starts no program for a document: there the desktop's file opener (xdg-open) is asked.
+	Private Shared Sub OpenFile(ByVal FileName As String)
+		If Type.GetType("Mono.Runtime") Is Nothing Then Process.Start(FileName) Else Process.Start("xdg-open", """" & FileName & """")
+	End Sub
 
 	Private Shared Function ToSizeF(ByVal Size As XSize) As SizeF
 		Return New SizeF(Size.Width, Size.Height)

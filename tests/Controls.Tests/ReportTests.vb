@@ -1,0 +1,90 @@
+Imports System.Drawing.Printing
+Imports System.IO
+Imports System.Text.RegularExpressions
+Imports WRDB.Controls
+Imports Xunit
+
+Public Class ReportTests
+
+    ' Stands in for the desktop's file opener (xdg-open): notes which files the program asked to open.
+    Private Shared Function FakeOpener() As String
+        Dim dir As String = Path.Combine(Path.GetTempPath, "wrdbopen_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim script As String = Path.Combine(dir, "xdg-open")
+        File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & dir & "/opened.txt""" & vbLf)
+        Process.Start("chmod", "+x " & script).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", dir & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Return Path.Combine(dir, "opened.txt")
+    End Function
+
+    Private Shared Function Run(ByVal exe As String, ByVal args As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim out As String = p.StandardOutput.ReadToEnd
+        p.WaitForExit()
+        Assert.Equal(0, p.ExitCode)
+        Return out
+    End Function
+
+    ' A click on the grid's context-menu item as the mouse makes it (Mono's PerformClick raises no ItemClicked).
+    Private Shared Sub Menu(ByVal dgv As DataGridView, ByVal name As String)
+        Dim itm As ToolStripItem = dgv.ContextMenuStrip.Items(name)
+        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(itm.Owner, New Object() {New ToolStripItemClickedEventArgs(itm)})
+    End Sub
+
+    <Fact>
+    Public Sub PrintPreviewCreatesPdf()
+        Dim opened As String = FakeOpener()
+        Dim pdf As String = Path.Combine(Path.GetTempPath, "wrdbprev_" & Guid.NewGuid.ToString("N") & ".pdf")
+        Using frm As New Form, dgv As New DataGridView With {.Dock = DockStyle.Fill}, doc As New PrintDocument
+            frm.Controls.Add(dgv)
+            frm.Show()
+            Dim ed As New DGVEditor(dgv, Nothing, DGVEditor.enumReportScaling.None, doc)
+            ed.SetHeadings("Station~Result", True, 3)
+            dgv(0, 0).Value = "Preview station"
+            Dim pagesPreviewed As Integer = 0
+            AddHandler doc.PrintPage, Sub(s, e) pagesPreviewed += 1
+            Dim createPdf As Func(Of Form, Boolean) =
+                Function(f)
+                    If Not TypeOf f Is MyPrintPreviewDialog OrElse pagesPreviewed = 0 Then Return False
+                    f.ContextMenuStrip.Items(2).PerformClick()      ' "Create PDF"
+                    Return True
+                End Function
+            Using d As New DialogDriver(createPdf, DialogDriver.SaveAs(pdf))
+                Menu(dgv, "Print")
+                Assert.Empty(d.Messages)
+                Assert.True(d.Done)
+            End Using
+            Assert.Equal(1, pagesPreviewed)
+        End Using
+        Assert.Contains("Preview station", Run("pdftotext", pdf & " -"))
+        Assert.Equal(pdf, File.ReadAllLines(opened).First)
+    End Sub
+
+    <Fact>
+    Public Sub GridToPdf()
+        Dim opened As String = FakeOpener()
+        Dim pdf As String = Path.Combine(Path.GetTempPath, "wrdbgrid_" & Guid.NewGuid.ToString("N") & ".pdf")
+        Using frm As New Form, dgv As New DataGridView With {.Dock = DockStyle.Fill}, doc As New PrintDocument
+            frm.Controls.Add(dgv)
+            frm.Show()
+            Dim ed As New DGVEditor(dgv, Nothing, DGVEditor.enumReportScaling.Stretched, doc)
+            ed.SetHeadings("Station~Result", True, 80)
+            For r As Integer = 0 To 79
+                dgv(0, r).Value = "Station " & r
+                dgv(1, r).Value = r * 1.5
+            Next
+            Using d As New DialogDriver(DialogDriver.SaveAs(pdf))
+                Menu(dgv, "PDF")
+                Assert.Empty(d.Messages)
+                Assert.True(d.Done)
+            End Using
+        End Using
+        Assert.True(File.Exists(pdf))
+        Assert.Equal(pdf, File.ReadAllLines(opened).First)
+        Dim txt As String = Run("pdftotext", "-layout " & pdf & " -")
+        Assert.Contains("Station 79", txt)
+        Assert.Equal(2, Regex.Matches(txt, "Station +Result").Count)
+        Assert.Contains("Page 2", txt)
+        Run("pdftoppm", "-r 40 -png -f 1 -l 1 " & pdf & " " & pdf)
+    End Sub
+End Class
