@@ -57,6 +57,7 @@ Public Class ReportTests
             Assert.Equal(1, pagesPreviewed)
         End Using
         Assert.Contains("Preview station", Run("pdftotext", pdf & " -"))
+        Assert.True(WaitFor(Function() File.Exists(opened), 5))
         Assert.Equal(pdf, File.ReadAllLines(opened).First)
     End Sub
 
@@ -80,6 +81,7 @@ Public Class ReportTests
             End Using
         End Using
         Assert.True(File.Exists(pdf))
+        Assert.True(WaitFor(Function() File.Exists(opened), 5))
         Assert.Equal(pdf, File.ReadAllLines(opened).First)
         Dim txt As String = Run("pdftotext", "-layout " & pdf & " -")
         Assert.Contains("Station 79", txt)
