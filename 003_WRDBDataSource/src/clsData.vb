@@ -55,6 +55,18 @@ Public MustInherit Class clsData
 		EFDC = 10
 		CuashiSta = 11
 		YSI = 12
+		SASIV = DSS
+		Access = OleDB
+		CEDRWR = 13
+		EIMCSV = 14
+		DBFPar = 15
+		DBFSta = 16
+		DAT = 17
+		dBase = 18
+		DBF = 19
+		None = 20
+		Project = 21
+		SqlDB = 22
 	End Enum
 
 	Public MustOverride Function PercentComplete() As Double

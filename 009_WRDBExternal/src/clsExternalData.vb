@@ -381,9 +381,9 @@ SkipToNext:
                     'Now set up the new project to import into
                     If ActiveProject Is Nothing Then
                         NewProject = New clsProject("External", True, "")
-                        ' Without a project, the records go into a temporary Access 2003 file,
+                        ' Without a project, the records go into a temporary SQLite file (.sdb),
                         ' External.sdb, under clsProject.TempPath.
-                        If Not NewProject.CreateTempProject(clsDB.enumDBType.eAccess2003, clsProject.TempPath & "\External.sdb") Then
+                        If Not NewProject.CreateTempProject(clsDB.enumDBType.SQLite, clsProject.TempPath & "\External.sdb") Then
                             WarningMsg("Unable to create temporary WRDB project to hold external data.", "", Nothing, False, "WRDB Warning")
                             Return False
                         End If
