@@ -933,6 +933,8 @@ Public MustInherit Class clsDB
             cast = "TIMESTAMP"
           Case enumDBType.Oracle
             cast = "DATE"
+          Case enumDBType.SQLite, enumDBType.Text, enumDBType.CSV
+            cast = "TEXT" 'SQLite keeps dates as text; DATETIME would take numeric affinity (2020-05-01 gives 2020)
           Case Else
             cast = "DATETIME"
         End Select

@@ -1,0 +1,85 @@
+Imports System.IO
+Imports WRDB.DBProviders
+Imports WRDB.Project
+Imports WRDB.External
+Imports Xunit
+
+''' <summary>External databases: an outside SQLite table mapped onto the WRDB fields and brought into a project.</summary>
+<Collection("External")>
+Public Class ExternalTests
+
+    Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath, "wrdbext_" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly Ini As clsWRDBIniFile
+    Private ReadOnly OutsideFile As String
+
+    Public Sub New()
+        Directory.CreateDirectory(Dir)
+        ' The settings file lives under the user's configuration folder: point it at this test's own folder
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Dir)
+        Ini = New clsWRDBIniFile
+        Assert.StartsWith(Dir, Ini.FileName)
+        OutsideFile = Path.Combine(Dir, "outside.sdb")
+        Dim db As clsDB = clsDB.GetDataProvider(clsDB.enumDBType.SQLite, OutsideFile)
+        db.CreateDatabase(OutsideFile)
+        db.ExecuteNonQuery("CREATE TABLE Samples (Site TEXT, Param TEXT, SampleDate DATETIME, Value REAL, Qual TEXT, Agcy TEXT, Depth REAL)")
+        db.ExecuteNonQuery("INSERT INTO Samples VALUES ('S1', 'DO', '2020-05-01 10:30:00', 7.5, '<', 'EPD', 1.5)")
+        db.ExecuteNonQuery("INSERT INTO Samples VALUES ('S1', 'TEMP', '2020-05-01 10:30:00', 21.25, NULL, 'EPD', 1.5)")
+        db.ExecuteNonQuery("INSERT INTO Samples VALUES ('S2', 'DO', '2020-06-02 08:00:00', 6.1, NULL, 'USGS', NULL)")
+        db.ExecuteNonQuery("INSERT INTO Samples VALUES ('S3', 'DO', '2020-07-03 09:15:00', 5.0, NULL, 'USGS', 0.5)")
+        db.ExecuteNonQuery("CREATE TABLE Std (Station_ID TEXT, PCode TEXT, Date_Time DATETIME, Result REAL, RCode TEXT, CCode TEXT, Agency TEXT, LEW_Pct REAL, Depth_M REAL, LCode TEXT, SCode TEXT, QCode TEXT, Validated BIT, Create_Update DATETIME, Track_ID INTEGER)")
+        db.ExecuteNonQuery("INSERT INTO Std (Station_ID, PCode, Date_Time, Result, RCode, Agency, Depth_M) VALUES ('B1', 'TP', '2019-01-02 03:04:00', 0.12, 'J', 'Lab', 2.0)")
+        db.Dispose()
+        Ini.ConnectionInfo("Lab") = New clsConnection("Lab", clsDB.enumDBType.SQLite, OutsideFile, "", "", "")
+    End Sub
+
+    ''' <summary>Mapping of Samples: Site, Param, SampleDate, Value, Qual (RCode), Agcy, Depth; stations S1 and S2 only</summary>
+    Private Sub MapSamples(ByVal TableConnection As String)
+        Dim m As New clsTableMapping(TableConnection)
+        m.TableName = "Samples"
+        m.alFieldNames.AddRange(New String() {"Site", "Param", "SampleDate", "Value", "Qual", "(None)", "Agcy", "(None)", "Depth"})
+        m.alSelectedStations.AddRange(New String() {"S1", "S2"})
+        Ini.TableMappingInfo("Lab", TableConnection) = m
+    End Sub
+
+    Private Function NewProject() As clsProject
+        Dim prj As New clsProject("Test", True, "")
+        Assert.True(prj.CreateTempProject(clsDB.enumDBType.SQLite, Path.Combine(Dir, "project.sdb")))
+        Return prj
+    End Function
+
+    Private Shared Function Rows(ByVal DB As clsDB, ByVal Table As String) As DataTable
+        Dim dt As DataTable = Nothing
+        DB.AddTable(dt, String.Format("SELECT * FROM {0} ORDER BY Station_ID, PCode", Table))
+        Return dt
+    End Function
+
+    <Fact>
+    Public Sub ImportMappedTableIntoProject()
+        MapSamples("Results")
+        Dim prj As clsProject = NewProject()
+        Dim ext As New clsExternalData(Ini, prj, "Lab", "Results", False)
+        Assert.Equal(clsExternalData.enumSQLType.Import, ext.GetSQLType)
+        Dim newPrj As clsProject = Nothing, tbl As String = ""
+        Assert.True(ext.GetData(newPrj, tbl))
+        Assert.Same(prj, newPrj)
+        Assert.Equal(clsProject.DataPrefix & "Lab_Results", tbl)
+        Dim dt As DataTable = Rows(prj.DB, tbl)
+        Assert.Equal(3, dt.Rows.Count)
+        With dt.Rows(0)
+            Assert.Equal("S1", .Item("Station_ID"))
+            Assert.Equal("DO", .Item("PCode"))
+            Assert.Equal(New Date(2020, 5, 1, 10, 30, 0), CDate(.Item("Date_Time")))
+            Assert.Equal(7.5, CDbl(.Item("Result")))
+            Assert.Equal("<", .Item("RCode"))
+            Assert.True(IsDBNull(.Item("CCode")))
+            Assert.Equal("EPD", .Item("Agency"))
+            Assert.True(IsDBNull(.Item("LEW_Pct")))
+            Assert.Equal(1.5, CDbl(.Item("Depth_M")))
+        End With
+        Assert.Equal(21.25, CDbl(dt.Rows(1).Item("Result")))
+        Assert.Equal("TEMP", dt.Rows(1).Item("PCode"))
+        Assert.Equal("S2", dt.Rows(2).Item("Station_ID"))
+        Assert.True(IsDBNull(dt.Rows(2).Item("Depth_M")))
+    End Sub
+
+End Class
