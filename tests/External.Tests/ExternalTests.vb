@@ -82,4 +82,89 @@ Public Class ExternalTests
         Assert.True(IsDBNull(dt.Rows(2).Item("Depth_M")))
     End Sub
 
+    Private Sub MapStd(ByVal TableConnection As String)
+        Dim m As New clsTableMapping(TableConnection)
+        m.TableName = "Std"
+        m.BypassMapping = True
+        Ini.TableMappingInfo("Lab", TableConnection) = m
+    End Sub
+
+    Private Shared Sub AssertStdRow(ByVal r As DataRow)
+        Assert.Equal("B1", r("Station_ID"))
+        Assert.Equal("TP", r("PCode"))
+        Assert.Equal(New Date(2019, 1, 2, 3, 4, 0), CDate(r("Date_Time")))
+        Assert.Equal(0.12, CDbl(r("Result")))
+        Assert.Equal("J", r("RCode"))
+        Assert.True(IsDBNull(r("CCode")))
+        Assert.Equal("Lab", r("Agency"))
+        Assert.True(IsDBNull(r("LEW_Pct")))
+        Assert.Equal(2.0, CDbl(r("Depth_M")))
+    End Sub
+
+    <Fact>
+    Public Sub ImportBypassCopiesStandardTable()
+        MapStd("Std")
+        Dim prj As clsProject = NewProject()
+        Dim ext As New clsExternalData(Ini, prj, "Lab", "Std", True)
+        Assert.Equal(clsExternalData.enumSQLType.ImportBypass, ext.GetSQLType)
+        Dim newPrj As clsProject = Nothing, tbl As String = ""
+        Assert.True(ext.GetData(newPrj, tbl))
+        Assert.Equal("Lab_Std", tbl)
+        Dim dt As DataTable = Rows(prj.DB, tbl)
+        Assert.Equal(1, dt.Rows.Count)
+        AssertStdRow(dt.Rows(0))
+    End Sub
+
+    <Fact>
+    Public Sub DirectReadsOutsideTableInPlace()
+        MapStd("Std")
+        ' As 004's clsTable.CreateExternalTable calls it: no project
+        Dim ext As New clsExternalData(Ini, Nothing, "Lab", "Std", False)
+        Assert.Equal(clsExternalData.enumSQLType.Direct, ext.GetSQLType)
+        Dim newPrj As clsProject = Nothing, tbl As String = ""
+        Assert.True(ext.GetData(newPrj, tbl))
+        Assert.Equal("Std", tbl)
+        Assert.Equal(clsDB.enumDBType.SQLite, newPrj.DB.DatabaseType)
+        Dim dt As DataTable = Rows(newPrj.DB, tbl)
+        Assert.Equal(1, dt.Rows.Count)
+        AssertStdRow(dt.Rows(0))
+    End Sub
+
+    <Fact>
+    Public Sub ImportWithoutProjectMakesTemporaryProject()
+        MapSamples("Results")
+        Dim ext As New clsExternalData(Ini, Nothing, "Lab", "Results", False)
+        Assert.Equal(clsExternalData.enumSQLType.Import, ext.GetSQLType)
+        Dim newPrj As clsProject = Nothing, tbl As String = ""
+        Assert.True(ext.GetData(newPrj, tbl))
+        Assert.Equal(clsDB.enumDBType.SQLite, newPrj.DB.DatabaseType)
+        Dim dt As DataTable = Rows(newPrj.DB, tbl)
+        Assert.Equal(3, dt.Rows.Count)
+        Assert.Equal("S2", dt.Rows(2).Item("Station_ID"))
+        Assert.Equal(New Date(2020, 6, 2, 8, 0, 0), CDate(dt.Rows(2).Item("Date_Time")))
+        Assert.Equal(6.1, CDbl(dt.Rows(2).Item("Result")))
+        Assert.Equal("USGS", dt.Rows(2).Item("Agency"))
+    End Sub
+
+    <Fact>
+    Public Sub ViewOnlyBetweenSqlServerDatabases()
+        ' No SQL Server here: GetSQLType and BuildSQL need only the kinds, not a connection
+        Ini.ConnectionInfo("Srv") = New clsConnection("Srv", clsDB.enumDBType.SQLServer, "localhost", "Water", "", "")
+        Dim m As New clsTableMapping("Results")
+        m.TableName = "Samples"
+        m.alFieldNames.AddRange(New String() {"Site", "Param", "SampleDate", "Value"})
+        Ini.TableMappingInfo("Srv", "Results") = m
+        Dim prj As New clsProject("Test", True, "")
+        prj.CreateTempProject(clsDB.GetDataProvider(clsDB.enumDBType.SQL_Server, "localhost", "Proj"))
+        Dim ext As New clsExternalData(Ini, prj, "Srv", "Results", False)
+        Assert.Equal(clsExternalData.enumSQLType.ViewMapped, ext.GetSQLType)
+        Dim sql As String = ext.BuildSQL(ext.GetDB, "TMP_Srv_Results")
+        Assert.StartsWith("CREATE VIEW TMP_Srv_Results AS SELECT Station_ID, PCode, Date_Time, Result,", sql)
+        Assert.Contains("Site AS Station_ID", sql)
+        Assert.Contains("FROM [Water].dbo.[Samples]) AS Dta", sql)
+        ' A permanent table is always imported; an SQLite project takes no view of a SQL Server table
+        Assert.Equal(clsExternalData.enumSQLType.Import, New clsExternalData(Ini, prj, "Srv", "Results", True).GetSQLType)
+        Assert.Equal(clsExternalData.enumSQLType.Import, New clsExternalData(Ini, NewProject(), "Srv", "Results", False).GetSQLType)
+    End Sub
+
 End Class
