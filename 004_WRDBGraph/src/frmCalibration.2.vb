@@ -112,6 +112,14 @@ Partial Public Class frmCalibration
         End If
     End Sub
 
+    Private Sub dtMinDate_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtMinDate.Validated
+        Calibration.MinDate = dtMinDate.Value
+    End Sub
+
+    Private Sub dtMaxDate_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtMaxDate.Validated
+        Calibration.MaxDate = dtMaxDate.Value
+    End Sub
+
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.Close()
     End Sub

@@ -323,6 +323,17 @@ Partial Public Class frmCalibration
         End If
     End Sub
 
+    ''' <summary>
+    ''' The split buttons' main part does the first item of their menus; the arrow drops the menu.
+    ''' </summary>
+    Private Sub btnStationsAgg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnStationsAgg.Click
+        NewStation()
+    End Sub
+
+    Private Sub btnParmsAgg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnParmsAgg.Click
+        NewParm(False)
+    End Sub
+
     Private Sub NewStation()
         If cboBranch.SelectedIndex = -1 Then Exit Sub
 
@@ -531,6 +542,19 @@ Partial Public Class frmCalibration
         ' Val reads the leading number and gives 0 for text without one, e.g. "12.5 km" gives 12.5
         ' and "abc" gives 0.
         ActiveStation.Length = Val(txtLength.Text)
+    End Sub
+
+    ''' <summary>
+    ''' An empty box means no limit (Double.MinValue or Double.MaxValue), as lstParmsAgg shows it.
+    ''' </summary>
+    Private Sub txtMinDepth_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMinDepth.Validated
+        If ActiveParameter() Is Nothing Then Exit Sub
+        ActiveParameter.MinDepth = IIf(txtMinDepth.Text.Trim = "", Double.MinValue, Val(txtMinDepth.Text))
+    End Sub
+
+    Private Sub txtMaxDepth_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMaxDepth.Validated
+        If ActiveParameter() Is Nothing Then Exit Sub
+        ActiveParameter.MaxDepth = IIf(txtMaxDepth.Text.Trim = "", Double.MaxValue, Val(txtMaxDepth.Text))
     End Sub
 
 End Class

@@ -275,6 +275,86 @@ Partial Public Class frmCalibration
     End Sub
 
     ''' <summary>
+    ''' Step 1 gives every station of the current branch the active parameter's simulated names
+    ''' (lnkEfdcBuildParmSim). Step 2 builds a branch per index in txtEfdcIndices: a longitudinal
+    ''' branch "J=n" holds the cells of that J in order of I, a lateral branch "I=n" those of that I
+    ''' in order of J. Each cell is a station whose Length is the distance to its centre along the
+    ''' branch (DX or DY of the cells listed in the grid), with the parameters of txtEfdcParmList:
+    ''' simulated names at the checked depths (depth-averaged when none is checked) and the
+    ''' measured PCode of the same name.
+    ''' </summary>
+    Private Sub btnEfdcBuildBranches_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEfdcBuildBranches.Click
+        Try
+            If ActiveParameter() IsNot Nothing Then lnkEfdcBuildParmSim_LinkClicked(sender, Nothing)
+
+            Dim Lateral As Boolean = (cboEfdcBranchType.SelectedIndex = 1)
+            Dim Sizes As New Dictionary(Of String, Double)
+            For Each r As DataGridViewRow In dgEFDC.Rows
+                If Not r.IsNewRow AndAlso IsNumeric(r.Cells(0).Value) AndAlso IsNumeric(r.Cells(1).Value) Then
+                    Sizes(CInt(r.Cells(0).Value) & "," & CInt(r.Cells(1).Value)) = Val(TestNull(r.Cells(IIf(Lateral, 3, 2)).Value, 0))
+                End If
+            Next
+            Dim Depths As New List(Of String)
+            For Each Depth As String In chkEFDCDepth.CheckedItems
+                Depths.Add(Depth)
+            Next
+            If Depths.Count = 0 Then Depths.Add(DEPTH_AVERAGED)
+            Dim PCodesMeas As New List(Of String)
+            If Calibration.tblMeasured IsNot Nothing Then PCodesMeas = Calibration.tblMeasured.GetPCodeList("")
+            Dim Delims() As Char = {","c, " "c}
+            Dim BranchName As String = ""
+
+            For Each strIndex As String In txtEfdcIndices.Text.Split(Delims, StringSplitOptions.RemoveEmptyEntries)
+                If Not IsNumeric(strIndex) Then Continue For
+                Dim n As Integer = CInt(strIndex)
+                'cells of the branch, keyed by their place along it
+                Dim Cells As New SortedDictionary(Of Integer, Integer)
+                For s As Integer = 0 To chkStationsSim.Items.Count - 1
+                    Dim i, j As Integer
+                    If TryGetEfdcIJ(s, i, j) AndAlso IIf(Lateral, i, j) = n Then Cells(IIf(Lateral, j, i)) = 0
+                Next
+                If Cells.Count = 0 Then Continue For
+                BranchName = IIf(Lateral, "I=", "J=") & n
+                Dim Branch As New clsBranch(BranchName)
+                Dim Length As Double = 0
+                For Each Along As Integer In Cells.Keys
+                    Dim i As Integer = IIf(Lateral, n, Along), j As Integer = IIf(Lateral, Along, n)
+                    Dim StaName As String = ""
+                    TryGetEfdcStationName(i, j, StaName)
+                    StaName = StringSplit(StaName, " - ", False)(0)
+                    Dim Size As Double = 0
+                    Sizes.TryGetValue(i & "," & j, Size)
+                    Dim Sta As New clsStation(StaName)
+                    Sta.Length = Length + Size / 2
+                    Length += Size
+                    For Each ParmName As String In txtEfdcParmList.Text.ToUpper.Split(Delims, StringSplitOptions.RemoveEmptyEntries)
+                        Dim Parm As New clsParameter(ParmName)
+                        Parm.lstStationsSim.Add(StaName)
+                        For Each Depth As String In Depths
+                            Dim SimName As String = ""
+                            If TryGetEfdcParmName(Depth, ParmName, SimName) Then Parm.lstParametersSim.Add(SimName)
+                        Next
+                        For Each PCode As String In PCodesMeas
+                            If PCode.ToUpper = ParmName Then Parm.lstParametersMeas.Add(PCode)
+                        Next
+                        Sta.dictParameters(ParmName) = Parm
+                    Next
+                    Branch.dictStations(StaName) = Sta
+                Next
+                Calibration.dictBranches(BranchName) = Branch
+            Next
+
+            cboBranch.Items.Clear()
+            For Each strKey As String In Calibration.dictBranches.Keys
+                cboBranch.Items.Add(strKey)
+            Next
+            If BranchName <> "" Then cboBranch.Text = BranchName
+        Catch ex As Exception
+            ErrorMsg("", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Capitalizes the user-entered list of EFDC parameters
     ''' </summary>
     ''' <param name="sender"></param>
