@@ -229,6 +229,20 @@ Public Class clsCalibration
     ''' </summary>
     Public Function CreateReport(ByVal Station As String, ByVal Parameter As String, ByVal FontSize As clsHTMLBuilder.enumFontSize) As String
         Dim html As New clsHTMLBuilder(FontSize)
+        'the report form's "(All Stations--Long Report)": every aggregate station with the parameter
+        If Station.StartsWith("(All") Then
+            For Each Branch As clsBranch In dictBranches.Values
+                For Each Sta As clsStation In Branch.dictStations.Values
+                    If Sta.dictParameters.ContainsKey(Parameter) Then AppendReport(html, Sta.Name, Parameter)
+                Next
+            Next
+        Else
+            AppendReport(html, Station, Parameter)
+        End If
+        Return html.ToString
+    End Function
+
+    Private Sub AppendReport(ByVal html As clsHTMLBuilder, ByVal Station As String, ByVal Parameter As String)
         Dim dtMeas As DataTable = GetData(Station, Parameter, enumDataType.Measured)
         Dim dtSim As DataTable = GetData(Station, Parameter, enumDataType.Simulated)
         Dim Stats() As structStats = Nothing, nMissMeas As Integer, nMissSim As Double
@@ -267,8 +281,7 @@ Public Class clsCalibration
             If SumMeas <> 0 Then Rows.Add({"Relative Error (%)", (Errors.Sum(Function(e) Math.Abs(e)) / SumMeas * 100).ToString("N1")})
         End If
         html.AppendTable({"Paired Statistic", "Value"}, Rows)
-        Return html.ToString
-    End Function
+    End Sub
 
 #End Region
 

@@ -148,12 +148,17 @@ Public Class CalibrationTests
             f.DefaultCalibration = "Calib A"
             f.Show() : Application.DoEvents()
             Assert.Equal({"Main", "Site", "DO"}, {f.cboBranch.Text, f.cboStation.Text, f.cboParameter.Text})
-            Dim html As String = f.rptHTML.DocumentText
+            'Mono's WebBrowser has no engine here and keeps no text, so the report is made as the form makes it
+            Dim html As String = Cal.Calibration.CreateReport(f.cboStation.Text, f.cboParameter.Text, HTMLBuilder.clsHTMLBuilder.enumFontSize.Normal)
             For Each Row As String() In {({"Count", "3", "9"}), ({"Unpaired", "0", "6"}), ({"Mean", "6.333", "7.000"}),
                                         ({"10th Percentile", "0.000", "5.000"}), ({"90th Percentile", "0.000", "9.000"}),
                                         ({"Mean Error", "0.500"}), ({"RMS Error", "0.645"}), ({"Relative Error (%)", "7.9"})}
                 Assert.Contains("<td>" & String.Join("</td><td align=""right"">", Row) & "</td>", html)
             Next
+            'the long report of all stations holds the station's table
+            f.cboStation.SelectedIndex = 0
+            Assert.Equal("(All Stations--Long Report)", f.cboStation.Text)
+            Assert.Contains("<td>Unpaired</td><td align=""right"">0</td><td align=""right"">6</td>", Cal.Calibration.CreateReport(f.cboStation.Text, f.cboParameter.Text, HTMLBuilder.clsHTMLBuilder.enumFontSize.Normal))
         Finally
             OpenTables.Clear()
             f.Dispose()
