@@ -435,7 +435,7 @@ Partial Class frmCalibration
         Me.tblMeas.RowStyles.Add(New System.Windows.Forms.RowStyle)
         Me.tblMeas.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 20.0!))
         Me.tblMeas.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.tblMeas.RowStyles.Add(New System.Windows.Forms.RowStyle)
+        Me.tblMeas.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 76.0!))
         Me.tblMeas.RowStyles.Add(New System.Windows.Forms.RowStyle)
         Me.tblMeas.Size = New System.Drawing.Size(404, 437)
         Me.tblMeas.TabIndex = 0
