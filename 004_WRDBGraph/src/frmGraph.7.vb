@@ -99,7 +99,9 @@ Partial Public Class frmGraph
             Call HelpProvider1.SetShowHelp(NewGraphControl, True)
             With NewTab
                 ' Selecting the page fires SelectedIndexChanged before Tag is set below. That
-                ' handler exits early on a Nothing Tag.
+                ' handler exits early on a Nothing Tag. A page inserted at the selected index is
+                ' deselected first, or Mono keeps showing the page that was there.
+                If TabGraph.SelectedIndex = TabGraph.TabCount - 2 Then TabGraph.SelectedIndex = -1
                 TabGraph.SelectedIndex = TabGraph.TabCount - 2
                 .ImageIndex = 0
                 .Controls.Add(NewGraphControl)
