@@ -1,0 +1,127 @@
+Imports System.IO
+Imports Xunit
+Imports WRDB.Graph
+
+''' <summary>The graph program's jobs on a data file made here: tables, graph tabs, calibration statistics.</summary>
+Public Class GraphTests
+
+    ''' <summary>A folder with Data.csv: DO at station S1 (measured) and S2 (simulated), in WRDB import columns.</summary>
+    Private Shared Function MakeDataFolder() As String
+        Dim dir As String = Path.Combine(Path.GetTempPath, "wrdbgraph_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        File.WriteAllLines(Path.Combine(dir, "Data.csv"), {
+            "Station_ID,PCode,Date_Time,Result,RCode",
+            "S1,DO,2020-01-01 06:00,6,", "S1,DO,2020-01-01 18:00,8,", "S1,DO,2020-01-02 12:00,5,",
+            "S2,DO,2020-01-01 00:00,7.5,", "S2,DO,2020-01-02 00:00,6,", "S2,DO,2020-01-02 12:00,4,", "S2,DO,2020-01-03 00:00,9,"})
+        Return dir
+    End Function
+
+    Private Shared Function OpenTable(ByVal dir As String) As clsTable
+        Dim tbl As New clsTable("", True)
+        Assert.True(tbl.CreateDatabaseTable(dir & "\", "Data.csv"))
+        Return tbl
+    End Function
+
+    ''' <summary>A table opened from a file and drawn as a time series in the graph window's active tab.</summary>
+    <Fact>
+    Public Sub TimeSeriesFromTableIsDrawn()
+        Dim tbl As clsTable = OpenTable(MakeDataFolder())
+        Dim f As New frmGraph
+        Try
+            f.Show()
+            Application.DoEvents()
+            OpenTables.Add(tbl)
+            Dim tab As clsGraphTab = ActiveGraphTab()
+            Assert.Equal(enumGraphType.TimeSeries, tab.GraphType)
+            Assert.True(tab.AddSeries(tbl, "S1", "DO", Nothing, enumTimeWindow.All, "S1", "DO", "", clsSeries.enumYAxis.Left, clsSeries.enumYAxisIndex.Axis_1, True))
+            tab.Refresh()
+            Dim crv As ZedGraph.CurveItem = tab.Zed.GraphPane.CurveList(0)
+            Assert.Equal(3, crv.NPts)
+            Assert.Equal(#1/1/2020 6:00:00 PM#.ToOADate, crv.Points(1).X)
+            Assert.Equal(5.0, crv.Points(2).Y)
+            Assert.Equal(ZedGraph.AxisType.Date, tab.Zed.GraphPane.XAxis.Type)
+            Using bmp As Bitmap = tab.Zed.GraphPane.GetImage()
+                Assert.True(bmp.Width > 0)
+            End Using
+            'the time window menu position is the enumTimeWindow value, which indexes the series' window lengths
+            Assert.Equal("1 Day", f.mnuGraphTimeWindow.DropDownItems(enumTimeWindow._1_Day).Text)
+            Dim WindowMin() As Double = GetType(clsSeries).GetField("_TimeWindowMin", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(tab.Series(0))
+            Assert.Equal(1440.0, WindowMin(enumTimeWindow._1_Day))
+            Assert.Equal(60.0, WindowMin(enumTimeWindow._1_Hour))
+            Assert.Equal("All", f.mnuGraphTimeWindow.DropDownItems(enumTimeWindow.All).Text)
+        Finally
+            OpenTables.Clear()
+            f.Dispose()
+            GraphForm = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>A calibration averages measured and simulated results per day and compares them.</summary>
+    <Fact>
+    Public Sub CalibrationDailyMeansAndReport()
+        Dim tbl As clsTable = OpenTable(MakeDataFolder())
+        Dim c As New clsCalibration("Calib")
+        c.tblMeasured = tbl : c.tblSimulated = tbl
+        c.MinDate = #1/1/2020# : c.MaxDate = #1/31/2020#
+        c.TimeAggregation = clsCalibration.enumTimeAgg._1_Day
+        Dim p As New clsParameter("Oxygen")
+        p.lstStationsMeas.Add("S1") : p.lstParametersMeas.Add("DO")
+        p.lstStationsSim.Add("S2") : p.lstParametersSim.Add("DO")
+        Dim sta As New clsStation("Site") : sta.dictParameters.Add(p.Name, p)
+        Dim br As New clsBranch("Main") : br.dictStations.Add(sta.Name, sta)
+        c.dictBranches.Add(br.Name, br)
+
+        Dim meas As DataTable = c.GetData("Site", "Oxygen", clsCalibration.enumDataType.Measured)
+        Dim sim As DataTable = c.GetData("Site", "Oxygen", clsCalibration.enumDataType.Simulated)
+        'daily means: measured 1/1 (6+8)/2 = 7, 1/2 5; simulated 1/1 7.5, 1/2 (6+4)/2 = 5, 1/3 9
+        Assert.Equal({#1/1/2020#, #1/2/2020#}, meas.Rows.Cast(Of DataRow).Select(Function(r) CDate(r(0))).ToArray)
+        Assert.Equal({7.0, 5.0}, meas.Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(1))).ToArray)
+        Assert.Equal({7.5, 5.0, 9.0}, sim.Rows.Cast(Of DataRow).Select(Function(r) CDbl(r(1))).ToArray)
+
+        Dim Stats() As clsCalibration.structStats = Nothing, nMissMeas As Integer, nMissSim As Double
+        c.CalcStats(meas, sim, Stats, nMissMeas, nMissSim)
+        Assert.Equal(2, Stats(0).Count) : Assert.Equal(6.0, Stats(0).Mean)
+        Assert.Equal(3, Stats(1).Count) : Assert.Equal(7.1666666666666661, Stats(1).Mean, 10)
+        Assert.Equal(0, nMissMeas) : Assert.Equal(1.0, nMissSim)
+
+        'paired errors (sim - meas): 0.5 and 0 -> mean 0.25, RMS sqrt(0.125) = 0.354, relative 0.5/12 = 4.2%
+        Dim html As String = c.CreateReport("Site", "Oxygen", HTMLBuilder.clsHTMLBuilder.enumFontSize.Normal)
+        Assert.Contains("<td>Mean Error</td><td align=""right"">0.250</td>", html)
+        Assert.Contains("<td>RMS Error</td><td align=""right"">0.354</td>", html)
+        Assert.Contains("<td>Relative Error (%)</td><td align=""right"">4.2</td>", html)
+    End Sub
+
+    ''' <summary>Preferred percentiles pick the 5/95, 10/90 or 20/80 slots of the 5%-step percentiles (position p(n+1)/100).</summary>
+    <Fact>
+    Public Sub CalibrationPercentiles()
+        Dim dt As New DataTable
+        dt.Columns.Add("Date_Time", GetType(Date)) : dt.Columns.Add("Result", GetType(Double))
+        For i As Integer = 1 To 19
+            dt.Rows.Add(#1/1/2020#.AddDays(i), CDbl(i))
+        Next
+        Dim c As New clsCalibration("c")
+        Dim Stats() As clsCalibration.structStats = Nothing, nMissMeas As Integer, nMissSim As Double
+        c.CalcStats(dt, dt, Stats, nMissMeas, nMissSim)
+        Assert.Equal(10.0, Stats(0).Mean)
+        c.PreferredPercentiles = 0
+        Assert.Equal({"5th", "95th"}, {c.PercentileStringLo, c.PercentileStringHi})
+        Assert.Equal({1.0, 19.0}, {c.PercentileLo(Stats(0).Percentiles), c.PercentileHi(Stats(0).Percentiles)})
+        c.PreferredPercentiles = 1
+        Assert.Equal({2.0, 18.0}, {c.PercentileLo(Stats(0).Percentiles), c.PercentileHi(Stats(0).Percentiles)})
+        c.PreferredPercentiles = 2
+        Assert.Equal({"20th", "80th"}, {c.PercentileStringLo, c.PercentileStringHi})
+        Assert.Equal({4.0, 16.0}, {c.PercentileLo(Stats(0).Percentiles), c.PercentileHi(Stats(0).Percentiles)})
+    End Sub
+
+    <Fact>
+    Public Sub CalibrationStringRoundTrip()
+        Dim s As String = clsCalibration.GetCalibrationString("Calib 1", "Main", "Site A", "DO")
+        Dim cal As String = "", br As String = "", sta As String = "", parm As String = ""
+        Assert.True(clsCalibration.TryParseCalibrationString(s, cal, br, sta, parm))
+        Assert.Equal({"Calib 1", "Main", "Site A", "DO"}, {cal, br, sta, parm})
+        'a graph tab caption is not a calibration string, and leaves the values as they were
+        Assert.False(clsCalibration.TryParseCalibrationString("Graph 1", cal, br, sta, parm))
+        Assert.Equal("Calib 1", cal)
+    End Sub
+
+End Class
