@@ -27,6 +27,7 @@ Public Class GraphTests
     Public Sub TimeSeriesFromTableIsDrawn()
         Dim tbl As clsTable = OpenTable(MakeDataFolder())
         Dim f As New frmGraph
+        GraphForm = f 'as the program's start does
         Try
             f.Show()
             Application.DoEvents()
