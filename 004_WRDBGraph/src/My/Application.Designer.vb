@@ -2,7 +2,8 @@ Namespace My
 
     ''' <summary>
     ''' The program's start (the compiler's My.Application, MyType WindowsForms): frmGraph is the main
-    ''' window; a .graph file named on the command line is opened by it (frmGraph.LoadFile).
+    ''' window; a .graph file named on the command line is opened by it (frmGraph.LoadFile)
+    ''' and is the group file (title bar, File | Save).
     ''' </summary>
     Partial Friend Class MyApplication
 
@@ -17,7 +18,11 @@ Namespace My
 
         Protected Overrides Sub OnCreateMainForm()
             Dim Form As New Global.WRDB.Graph.frmGraph
-            If Me.CommandLineArgs.Count > 0 Then Form.LoadFile = Me.CommandLineArgs(0)
+            If Me.CommandLineArgs.Count > 0 AndAlso Global.System.IO.File.Exists(Me.CommandLineArgs(0)) Then
+                'the group file: its folder is where the tables' relative paths start
+                Form.LoadFile = Global.System.IO.Path.GetFullPath(Me.CommandLineArgs(0))
+                GroupFileName = Form.LoadFile
+            End If
             GraphForm = Form
             Me.MainForm = Form
         End Sub
