@@ -151,6 +151,9 @@ Imports ZedGraph
     <Description("Sets the scale type of the axis (e.g., date, logarithmic, etc.)"), Category("General"), DisplayName("5. Axis Type"), TypeConverterAttribute(GetType(ConvAxisType))> _
     Public Property AxisType() As enumScaleType
         Get
+            ' Types ZedGraph draws itself are read from the axis (clsGraphTab.Reset sets them there
+            ' only); the Tag holds the ones it draws another way.
+            If AxisExtra(_Axis.Tag).ScaleType < enumScaleType.Probability Then Return _Axis.Type
             Return AxisExtra(_Axis.Tag).ScaleType
         End Get
         Set(ByVal value As enumScaleType)
