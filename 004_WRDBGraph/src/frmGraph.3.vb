@@ -370,6 +370,8 @@ Partial Public Class frmGraph
                         frmImport = New frmSelectTable(FileName, ExpertMode)
                         frmImport.InitialDatabaseFile = FileName
                         If frmImport.ShowDialog(Me) = DialogResult.OK Then
+                            ' The selected tables replace the blank one made above for the other file types.
+                            newTables.Clear()
                             For Each tmpTable In frmImport.SelectedTables
                                 newTables.Add(tmpTable)
                             Next
