@@ -530,6 +530,7 @@ Partial Public Class frmCalibration
     Private Sub txtLength_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtLength.Validated
         ' Val reads the leading number and gives 0 for text without one, e.g. "12.5 km" gives 12.5
         ' and "abc" gives 0.
+        If ActiveStation() Is Nothing Then Exit Sub 'Mono validates every box when the form closes
         ActiveStation.Length = Val(txtLength.Text)
     End Sub
 

@@ -222,14 +222,17 @@ Public Class frmCalibrationMgr
     ''' Prefix and suffix edits are saved only when focus leaves the box and validation succeeds.
     ''' </summary>
     Private Sub txtPrefix_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtPrefix.Validated
+        If cboCalibrationName.SelectedIndex = -1 Then Exit Sub 'Mono validates every box when the form closes
         CalibrationTable(cboCalibrationName.Text).Calibration.SeriesPrefix = txtPrefix.Text
     End Sub
 
     Private Sub txtSuffixMeas_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSuffixMeas.Validated
+        If cboCalibrationName.SelectedIndex = -1 Then Exit Sub 'Mono validates every box when the form closes
         CalibrationTable(cboCalibrationName.Text).Calibration.LegendSuffixMeasured = txtSuffixMeas.Text
     End Sub
 
     Private Sub txtSuffixSim_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSuffixSim.Validated
+        If cboCalibrationName.SelectedIndex = -1 Then Exit Sub 'Mono validates every box when the form closes
         CalibrationTable(cboCalibrationName.Text).Calibration.LegendSuffixSimulated = txtSuffixSim.Text
     End Sub
 
