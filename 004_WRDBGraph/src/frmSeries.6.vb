@@ -193,6 +193,7 @@ Partial Public Class frmSeries
                 ' The x value is the non-exceedance probability. For the GreaterThan options it is
                 ' flipped to the exceedance probability.
                 If ProbOptions = modGraph.enumProbOption.GreaterThan_Decr Or ProbOptions = modGraph.enumProbOption.GreaterThan_Incr Then XVal = 1 - XVal
+                XVal = modProbability.NormalInv(XVal) 'the probability axis is linear in z (modGraph.SetProbabilityAxis)
                 Select Case FitType
                     Case modGraph.enumProbFit.Normal
                         newcrv.AddPoint(XVal, Stats.Mean + z * Stats.StdDev)
