@@ -125,4 +125,17 @@ Public Class GraphTests
         Assert.Equal("Calib 1", cal)
     End Sub
 
+    ''' <summary>A data file moved together with its graph file is found by its saved relative path.</summary>
+    <Fact>
+    Public Sub MovedDataFileFoundByRelativePath()
+        Dim dir As String = MakeDataFolder()
+        Dim GraphDir As String = Path.GetDirectoryName(dir)
+        Dim Moved As String = Path.Combine(dir, "Data.csv")
+        Assert.Equal(Moved, FindFile("/old/place/Data.csv", GraphDir, Path.GetFileName(dir)))
+        Dim Settings As String = Path.Combine(dir, "Group.graph")
+        File.WriteAllText(Settings, "")
+        Assert.Equal(Moved, FindFile("/old/place/Data.csv", "", Settings)) 'beside the settings file
+        Assert.Equal("", FindFile("/old/place/Other.csv", GraphDir, Path.GetFileName(dir)))
+    End Sub
+
 End Class
