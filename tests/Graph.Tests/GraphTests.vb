@@ -138,4 +138,50 @@ Public Class GraphTests
         Assert.Equal("", FindFile("/old/place/Other.csv", GraphDir, Path.GetFileName(dir)))
     End Sub
 
+    ''' <summary>
+    ''' A probability graph's X axis is normal-probability: stock ZedGraph has no such scale, so the
+    ''' axis is linear in z, points plot NormalInv(plotting position) and labels show Normal(z) in %.
+    ''' </summary>
+    <Fact>
+    Public Sub ProbabilityGraphHasNormalProbabilityAxis()
+        Dim tbl As clsTable = OpenTable(MakeDataFolder())
+        Dim f As New frmGraph
+        GraphForm = f
+        Try
+            f.Show()
+            Application.DoEvents()
+            OpenTables.Add(tbl)
+            Assert.True(f.ChangeGraphType(enumGraphType.Probability)) 'no series yet, so no question
+            Dim tab As clsGraphTab = ActiveGraphTab()
+            Assert.True(tab.AddSeries(tbl, "S1", "DO", Nothing, enumTimeWindow.All, "S1", "DO", "", clsSeries.enumYAxis.Left, clsSeries.enumYAxisIndex.Axis_1, True))
+            tab.Refresh()
+            Dim pane As ZedGraph.GraphPane = tab.Zed.GraphPane
+            'values 5, 6, 8 at Weibull positions 1/4, 2/4, 3/4: z = -0.674, 0, 0.674
+            Dim crv As ZedGraph.CurveItem = pane.CurveList(0)
+            Assert.InRange(crv.Points(0).X, -0.676, -0.673) : Assert.Equal(5.0, crv.Points(0).Y)
+            Assert.Equal(0.0, crv.Points(1).X, 6)
+            Assert.Equal(ZedGraph.AxisType.Linear, pane.XAxis.Type)
+            Assert.Equal("50", AxisLabel(pane, 0))
+            Assert.Equal("97.72", AxisLabel(pane, 2))
+            'every scale type of the property grid can be chosen, none throws
+            Dim ax As New clsAxis(tab.Zed, clsAxis.enumAxis.XAxis, 0, 1)
+            Assert.Equal(clsAxis.enumScaleType.Probability, ax.AxisType)
+            For Each t As clsAxis.enumScaleType In [Enum].GetValues(GetType(clsAxis.enumScaleType))
+                ax.AxisType = t
+                Assert.Equal(t, ax.AxisType)
+            Next
+            Assert.Null(AxisLabel(pane, 0)) 'back to plain numbers after leaving Probability
+        Finally
+            OpenTables.Clear()
+            f.Dispose()
+            GraphForm = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>The label the X axis' label handler gives a scale value (Nothing without a handler)</summary>
+    Private Shared Function AxisLabel(ByVal pane As ZedGraph.GraphPane, ByVal Value As Double) As String
+        Dim Handler As [Delegate] = GetType(ZedGraph.Axis).GetField("ScaleFormatEvent", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(pane.XAxis)
+        Return If(Handler Is Nothing, Nothing, CStr(Handler.DynamicInvoke(pane, pane.XAxis, Value, 0)))
+    End Function
+
 End Class
