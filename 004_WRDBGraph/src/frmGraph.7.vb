@@ -99,7 +99,9 @@ Partial Public Class frmGraph
             Call HelpProvider1.SetShowHelp(NewGraphControl, True)
             With NewTab
                 ' Selecting the page fires SelectedIndexChanged before Tag is set below. That
-                ' handler exits early on a Nothing Tag.
+                ' handler exits early on a Nothing Tag. A page inserted at the selected index is
+                ' deselected first, or Mono keeps showing the page that was there.
+                If TabGraph.SelectedIndex = TabGraph.TabCount - 2 Then TabGraph.SelectedIndex = -1
                 TabGraph.SelectedIndex = TabGraph.TabCount - 2
                 .ImageIndex = 0
                 .Controls.Add(NewGraphControl)
@@ -378,7 +380,7 @@ Partial Public Class frmGraph
         End Try
     End Function
 
-    Private Sub tbAnim_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs)
+    Private Sub tbAnim_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles tbAnim.ItemClicked
         Try
             If Not CheckAnimationBMDSeries() Then Exit Sub
             With trkAnim
@@ -432,13 +434,13 @@ Partial Public Class frmGraph
     ''' <summary>
     ''' Keeps the track bar drawn above the toolbar it sits on.
     ''' </summary>
-    Private Sub tbAnim_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub tbAnim_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles tbAnim.Paint
         With trkAnim
             Call .BringToFront()
         End With
     End Sub
 
-    Private Sub tbAnim_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tbAnim_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbAnim.VisibleChanged
         If ActiveGraphTab() IsNot Nothing Then
             ' Toolbar visibility is stored per graph, so each tab restores its own state.
             ActiveGraphTab.AnimationInfo.ToolbarVisible = tbAnim.Visible
