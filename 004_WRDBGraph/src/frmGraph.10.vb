@@ -364,6 +364,7 @@ BuildCleanup:
                     A = clsAxis.enumAxis.Y2Axis
                     clsGraphTab.CurrentAxisType = enumAxisType.YAxis
             End Select
+            _GraphType = ActiveGraphTab.GraphType 'ConvAxisType offers the scale types of this graph type, as frmOptions sets it
             ' cboAxisIndex.SelectedIndex is zero-based, so item "1" is passed as index 0.
             _Axis = New clsAxis(ActiveGraphTab.Zed, A, cboAxisIndex.SelectedIndex, ActiveGraphTab.GraphOptions.FontScaleFactor)
             pgAxes.SelectedObject = _Axis
