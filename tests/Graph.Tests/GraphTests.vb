@@ -92,6 +92,45 @@ Public Class GraphTests
         Assert.Contains("<td>Relative Error (%)</td><td align=""right"">4.2</td>", html)
     End Sub
 
+    ''' <summary>A calibration saved in a graph file comes back whole, its tables found among the open tables by name.</summary>
+    <Fact>
+    Public Sub CalibrationSettingsRoundTrip()
+        Dim tbl As clsTable = OpenTable(MakeDataFolder())
+        Dim c As New clsCalibration("Calib")
+        c.tblMeasured = tbl : c.tblSimulated = tbl
+        c.MinDate = #3/1/2020 6:30:00 AM# : c.MaxDate = #4/1/2020#
+        c.TimeAggregation = clsCalibration.enumTimeAgg._1_Week : c.PreferredPercentiles = 2 : c.LegendSuffixMeasured = "Obs"
+        Dim p As New clsParameter("Oxygen") With {.MinDepth = 0.5}
+        p.lstStationsMeas.AddRange({"S1", "S3"}) : p.lstParametersSim.Add("DO")
+        Dim sta As New clsStation("Site") With {.Length = 2.25}
+        sta.dictParameters.Add(p.Name, p)
+        Dim br As New clsBranch("Main") : br.dictStations.Add(sta.Name, sta)
+        c.dictBranches.Add(br.Name, br)
+        Dim FileName As String = Path.Combine(MakeDataFolder(), "Group.graph")
+        Dim ini As New WRDB.IniFile.clsIniFile(FileName, True)
+        c.SaveSettings(ini, "Table0")
+        ini.Save()
+
+        OpenTables = New List(Of clsTable) From {tbl}
+        Try
+            Dim c2 As New clsCalibration("")
+            c2.LoadSettings(New WRDB.IniFile.clsIniFile(FileName, False), "Table0")
+            Assert.Equal("Calib", c2.Name)
+            Assert.Same(tbl, c2.tblMeasured)
+            Assert.Equal(#3/1/2020 6:30:00 AM#, c2.MinDate)
+            Assert.Equal(clsCalibration.enumTimeAgg._1_Week, c2.TimeAggregation)
+            Assert.Equal({"20th", "Obs"}, {c2.PercentileStringLo, c2.LegendSuffixMeasured})
+            Dim p2 As clsParameter = c2.GetParameter("Site", "Oxygen")
+            Assert.Equal({"S1", "S3"}, p2.lstStationsMeas.ToArray)
+            Assert.Equal({"DO"}, p2.lstParametersSim.ToArray)
+            Assert.Empty(p2.lstStationsSim)
+            Assert.Equal({0.5, Double.MaxValue}, {p2.MinDepth, p2.MaxDepth})
+            Assert.Equal(2.25, c2.dictBranches("Main").dictStations("Site").Length)
+        Finally
+            OpenTables = Nothing
+        End Try
+    End Sub
+
     ''' <summary>Preferred percentiles pick the 5/95, 10/90 or 20/80 slots of the 5%-step percentiles (position p(n+1)/100).</summary>
     <Fact>
     Public Sub CalibrationPercentiles()
