@@ -50,6 +50,11 @@ Public Class GraphTests
             Assert.Equal(1440.0, WindowMin(enumTimeWindow._1_Day))
             Assert.Equal(60.0, WindowMin(enumTimeWindow._1_Hour))
             Assert.Equal("All", f.mnuGraphTimeWindow.DropDownItems(enumTimeWindow.All).Text)
+            'every menu position is a named window (the series grid shows the name)
+            Assert.Equal(f.mnuGraphTimeWindow.DropDownItems.Count, WindowMin.Length)
+            For i As Integer = 0 To WindowMin.Length - 1
+                Assert.NotNull([Enum].GetName(GetType(enumTimeWindow), i))
+            Next
         Finally
             OpenTables.Clear()
             f.Dispose()
