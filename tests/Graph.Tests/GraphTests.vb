@@ -169,6 +169,20 @@ Public Class GraphTests
         Assert.Equal("Calib 1", cal)
     End Sub
 
+    ''' <summary>Axis limits typed as text: a date on date axes, a day of the year on Julian axes, a number, or automatic.</summary>
+    <Fact>
+    Public Sub AxisLimitsFromText()
+        Dim IsAuto As Boolean = True, Value As Double
+        SetAxisLimit("3/15/2020", ZedGraph.AxisType.Date, IsAuto, Value)
+        Assert.False(IsAuto) : Assert.Equal(#3/15/2020#.ToOADate, Value)
+        SetAxisLimit("32", ZedGraph.AxisType.DateAsOrdinal, IsAuto, Value)
+        Assert.Equal(#2/1/1900#.ToOADate, Value) 'Julian series are drawn in 1900
+        SetAxisLimit("2.5", ZedGraph.AxisType.Log, IsAuto, Value)
+        Assert.Equal(2.5, Value)
+        SetAxisLimit("Not Set", ZedGraph.AxisType.Linear, IsAuto, Value)
+        Assert.True(IsAuto) : Assert.Equal(2.5, Value)
+    End Sub
+
     ''' <summary>A data file moved together with its graph file is found by its saved relative path.</summary>
     <Fact>
     Public Sub MovedDataFileFoundByRelativePath()
