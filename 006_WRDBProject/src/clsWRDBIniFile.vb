@@ -33,7 +33,7 @@ Public Class clsWRDBIniFile
         LayerPattern
     End Enum
 
-    Private Const DateFormat As String = "yyyy-MM-dd HH:mm:ss"
+    Private Const DateFormat As String = "yyyy-MM-dd HH:mm:ss.fffffff" 'to the tick, so an open range (Date.MaxValue) reads back as open
 
     Public Sub New()
         MyBase.New(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), REGAPP, REGAPP & ".ini"), True)

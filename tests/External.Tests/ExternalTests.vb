@@ -167,4 +167,96 @@ Public Class ExternalTests
         Assert.Equal(clsExternalData.enumSQLType.Import, New clsExternalData(Ini, NewProject(), "Srv", "Results", False).GetSQLType)
     End Sub
 
+    ''' <summary>A control of a form by its name (the designer's controls are Friend to 009)</summary>
+    Private Shared Function Ctl(Of T As Control)(ByVal frm As Form, ByVal Name As String) As T
+        Return CType(frm.Controls.Find(Name, True)(0), T)
+    End Function
+
+    <Fact>
+    Public Sub ManageConnectionInConnectForm()
+        MapSamples("Results")
+        Dim frm As New frmConnect(Ini, New clsExternalData(Ini, Nothing))
+        frm.Show()
+        Dim cboConnection As ComboBox = Ctl(Of ComboBox)(frm, "cboConnectionName")
+        Assert.Contains("Lab", cboConnection.Items.Cast(Of String))
+        Assert.Contains("SQLite", Ctl(Of ComboBox)(frm, "cboDatabaseType").Items.Cast(Of String))
+        cboConnection.Text = "Lab"
+        ' The saved connection is read back into the fields
+        Assert.Equal("SQLite", Ctl(Of ComboBox)(frm, "cboDatabaseType").Text)
+        Assert.Equal(OutsideFile, Ctl(Of TextBox)(frm, "txtDataSource").Text)
+        Assert.Equal("Results", Ctl(Of ComboBox)(frm, "cboTables").Text)
+        ' Edit: another database file; OK tests the connection and saves it
+        Dim other As String = Path.Combine(Dir, "other.sdb")
+        File.Copy(OutsideFile, other)
+        Ctl(Of TextBox)(frm, "txtDataSource").Text = other
+        Ctl(Of Button)(frm, "btnOK").PerformClick()
+        Assert.Equal(DialogResult.OK, frm.DialogResult)
+        frm.Dispose()
+        Ini.Save()
+        Dim c As clsConnection = New clsWRDBIniFile().ConnectionInfo("Lab")
+        Assert.Equal(clsDB.enumDBType.SQLite, c.DatabaseType)
+        Assert.Equal(other, c.ServerAddress)
+        ' Delete the table configuration
+        frm = New frmConnect(Ini, New clsExternalData(Ini, Nothing))
+        frm.Show()
+        Ctl(Of ComboBox)(frm, "cboConnectionName").Text = "Lab"
+        Ctl(Of Button)(frm, "btnDeleteTable").PerformClick()
+        Assert.Empty(Ini.GetMappingTables("Lab"))
+        Assert.Equal(0, Ctl(Of ComboBox)(frm, "cboTables").Items.Count)
+        frm.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub MapTableInMappingForm()
+        ' A table configuration that names the outside table and maps no field yet
+        Dim m As New clsTableMapping("Results")
+        m.TableName = "Samples"
+        Ini.TableMappingInfo("Lab", "Results") = m
+        Dim frm As New frmTableMapping(Ini, "Lab", "Results")
+        frm.Show()
+        Assert.Equal("Samples", Ctl(Of ComboBox)(frm, "cboTableName").Text)
+        Dim dg As DataGridView = Ctl(Of DataGridView)(frm, "dgFields")
+        Assert.Equal("Station_ID", dg(0, 0).Value)
+        ' The column choices are the provider's column list (upper case)
+        Dim cols() As String = {"SITE", "PARAM", "SAMPLEDATE", "VALUE", "QUAL", "(None)", "AGCY", "(None)", "DEPTH"}
+        ' As the user picks each column: edit the cell, then leave the grid (Validated fills the station and parameter lists)
+        For i As Integer = 0 To cols.Length - 1
+            dg.CurrentCell = dg(1, i)
+            dg.BeginEdit(False)
+            CType(dg.EditingControl, ComboBox).SelectedItem = cols(i)
+            dg.NotifyCurrentCellDirty(True)
+            dg.EndEdit()
+        Next
+        GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dg, New Object() {EventArgs.Empty})
+        Dim lst As CheckedListBox = Ctl(Of CheckedListBox)(frm, "lstStations")
+        Assert.Equal(New String() {"S1", "S2", "S3"}, lst.Items.Cast(Of String).ToArray)
+        lst.SetItemChecked(2, False)
+        Assert.Equal(New String() {"DO", "TEMP"}, Ctl(Of CheckedListBox)(frm, "lstPCodes").Items.Cast(Of String).ToArray)
+        Ctl(Of Button)(frm, "btnOK").PerformClick()
+        Assert.Equal(DialogResult.OK, frm.DialogResult)
+        frm.Dispose()
+        ' Saved: reopening shows the mapping
+        Dim ini2 As New clsWRDBIniFile
+        m = ini2.TableMappingInfo("Lab", "Results")
+        Assert.Equal(cols, m.alFieldNames.Cast(Of String).ToArray)
+        Assert.Equal(New String() {"S1", "S2"}, m.alSelectedStations.Cast(Of String).ToArray)
+        frm = New frmTableMapping(ini2, "Lab", "Results")
+        frm.Show()
+        dg = Ctl(Of DataGridView)(frm, "dgFields")
+        For i As Integer = 0 To cols.Length - 1
+            Assert.Equal(cols(i), dg(1, i).Value)
+        Next
+        lst = Ctl(Of CheckedListBox)(frm, "lstStations")
+        Assert.Equal(New String() {"S1", "S2"}, lst.CheckedItems.Cast(Of String).ToArray)
+        frm.Dispose()
+        ' The mapping made in the form imports the selected stations
+        Dim prj As clsProject = NewProject()
+        Dim newPrj As clsProject = Nothing, tbl As String = ""
+        Assert.True(New clsExternalData(ini2, prj, "Lab", "Results", False).GetData(newPrj, tbl))
+        Dim dt As DataTable = Rows(prj.DB, tbl)
+        Assert.Equal(3, dt.Rows.Count)
+        Assert.Equal("<", dt.Rows(0).Item("RCode"))
+        Assert.Equal(New Date(2020, 6, 2, 8, 0, 0), CDate(dt.Rows(2).Item("Date_Time")))
+    End Sub
+
 End Class
