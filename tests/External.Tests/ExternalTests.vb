@@ -47,9 +47,9 @@ Public Class ExternalTests
         Return prj
     End Function
 
-    Private Shared Function Rows(ByVal DB As clsDB, ByVal Table As String) As DataTable
+    Private Shared Function Rows(ByVal DB As clsDB, ByVal Table As String, Optional ByVal Order As String = "Station_ID, PCode") As DataTable
         Dim dt As DataTable = Nothing
-        DB.AddTable(dt, String.Format("SELECT * FROM {0} ORDER BY Station_ID, PCode", Table))
+        DB.AddTable(dt, String.Format("SELECT * FROM {0} ORDER BY {1}", Table, Order))
         Return dt
     End Function
 
@@ -257,6 +257,27 @@ Public Class ExternalTests
         Assert.Equal(3, dt.Rows.Count)
         Assert.Equal("<", dt.Rows(0).Item("RCode"))
         Assert.Equal(New Date(2020, 6, 2, 8, 0, 0), CDate(dt.Rows(2).Item("Date_Time")))
+    End Sub
+
+    <Fact>
+    Public Sub UnmappedStationTakesTypedStationAndDatesFilter()
+        ' Station_ID unmapped: the station typed in the mapping form becomes a constant and filters nothing
+        Dim m As New clsTableMapping("Lake")
+        m.TableName = "Samples"
+        m.alFieldNames.AddRange(New String() {"(None)", "Param", "SampleDate", "Value"})
+        m.alSelectedStations.Add("LAKE")
+        m.alSelectedParameters.Add("DO")
+        m.MinDate = New Date(2020, 5, 15)
+        m.MaxDate = New Date(2020, 12, 31)
+        Ini.TableMappingInfo("Lab", "Lake") = m
+        Dim prj As clsProject = NewProject()
+        Dim newPrj As clsProject = Nothing, tbl As String = ""
+        Assert.True(New clsExternalData(Ini, prj, "Lab", "Lake", False).GetData(newPrj, tbl))
+        Dim dt As DataTable = Rows(prj.DB, tbl, "Date_Time")
+        Assert.Equal(2, dt.Rows.Count)
+        Assert.Equal(New Object() {"LAKE", "DO", New Date(2020, 6, 2, 8, 0, 0), 6.1}, New Object() {dt.Rows(0)("Station_ID"), dt.Rows(0)("PCode"), CDate(dt.Rows(0)("Date_Time")), CDbl(dt.Rows(0)("Result"))})
+        Assert.Equal(New Object() {"LAKE", "DO", New Date(2020, 7, 3, 9, 15, 0), 5.0}, New Object() {dt.Rows(1)("Station_ID"), dt.Rows(1)("PCode"), CDate(dt.Rows(1)("Date_Time")), CDbl(dt.Rows(1)("Result"))})
+        Assert.True(IsDBNull(dt.Rows(0)("Agency")))
     End Sub
 
 End Class
