@@ -151,6 +151,9 @@ Imports ZedGraph
     <Description("Sets the scale type of the axis (e.g., date, logarithmic, etc.)"), Category("General"), DisplayName("5. Axis Type"), TypeConverterAttribute(GetType(ConvAxisType))> _
     Public Property AxisType() As enumScaleType
         Get
+            ' Types ZedGraph draws itself are read from the axis (clsGraphTab.Reset sets them there
+            ' only); the Tag holds the ones it draws another way.
+            If AxisExtra(_Axis.Tag).ScaleType < enumScaleType.Probability Then Return _Axis.Type
             Return AxisExtra(_Axis.Tag).ScaleType
         End Get
         Set(ByVal value As enumScaleType)
@@ -162,16 +165,18 @@ Imports ZedGraph
                     .Scale.MinAuto = ldstAxis.AutoMinLog
                     .Scale.MaxAuto = ldstAxis.AutoMaxLog
                 End If
+                SetProbabilityAxis(_Axis, value = enumScaleType.Probability)
                 Select Case value
                     Case enumScaleType.Date, enumScaleType.Date_Julian
                         .Scale.Format = MyDateFormat()
-                        .Type = value
+                        .Type = AxisType.Date
                     Case enumScaleType.Date_Adaptive
                         ' Date_Adaptive is drawn as a date-as-ordinal axis with a month-day
                         ' format. The Tag still records Date_Adaptive, so the getter returns the
                         ' requested type, not the drawing type.
                         .Type = AxisType.DateAsOrdinal
                         .Scale.Format = MyMonthDayFormat()
+                    Case enumScaleType.Probability
                     Case Else
                         .Scale.Format = ""
                         .Scale.FormatAuto = True

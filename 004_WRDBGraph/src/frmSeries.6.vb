@@ -168,7 +168,7 @@ Partial Public Class frmSeries
         End Try
     End Function
 
-    Public Shared Sub ComputeProbFit(ByVal FitType As modGraph.enumProbFit, _
+    Friend Shared Sub ComputeProbFit(ByVal FitType As modGraph.enumProbFit, _
                                      ByVal ProbOptions As modGraph.enumProbOption, _
                                      ByRef basecrv As LineItem, _
                                      ByRef newcrv As LineItem, _
@@ -193,6 +193,7 @@ Partial Public Class frmSeries
                 ' The x value is the non-exceedance probability. For the GreaterThan options it is
                 ' flipped to the exceedance probability.
                 If ProbOptions = modGraph.enumProbOption.GreaterThan_Decr Or ProbOptions = modGraph.enumProbOption.GreaterThan_Incr Then XVal = 1 - XVal
+                XVal = modProbability.NormalInv(XVal) 'the probability axis is linear in z (modGraph.SetProbabilityAxis)
                 Select Case FitType
                     Case modGraph.enumProbFit.Normal
                         newcrv.AddPoint(XVal, Stats.Mean + z * Stats.StdDev)
@@ -266,7 +267,7 @@ Partial Public Class frmSeries
         End Try
     End Sub
 
-    Public Shared Sub ComputeProbStats(ByVal SourceCurve As LineItem, _
+    Friend Shared Sub ComputeProbStats(ByVal SourceCurve As LineItem, _
                                        ByVal FitType As modGraph.enumProbFit, _
                                        ByRef Stats As modGraph.structProbStats)
 
