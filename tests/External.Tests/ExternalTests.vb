@@ -7,6 +7,7 @@ Imports Xunit
 ''' <summary>External databases: an outside SQLite table mapped onto the WRDB fields and brought into a project.</summary>
 <Collection("External")>
 Public Class ExternalTests
+    Implements IDisposable
 
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath, "wrdbext_" & Guid.NewGuid.ToString("N"))
     Private ReadOnly Ini As clsWRDBIniFile
@@ -30,6 +31,10 @@ Public Class ExternalTests
         db.ExecuteNonQuery("INSERT INTO Std (Station_ID, PCode, Date_Time, Result, RCode, Agency, Depth_M) VALUES ('B1', 'TP', '2019-01-02 03:04:00', 0.12, 'J', 'Lab', 2.0)")
         db.Dispose()
         Ini.ConnectionInfo("Lab") = New clsConnection("Lab", clsDB.enumDBType.SQLite, OutsideFile, "", "", "")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Dir, True)
     End Sub
 
     ''' <summary>Mapping of Samples: Site, Param, SampleDate, Value, Qual (RCode), Agcy, Depth; stations S1 and S2 only</summary>
