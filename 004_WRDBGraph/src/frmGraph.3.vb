@@ -594,7 +594,8 @@ Partial Public Class frmGraph
             PrintedImage = .Zed.GraphPane.GetImage(.Zed.Width, .Zed.Height, printingScale)
 
             'Draw to the print page
-            g.DrawImage(PrintedImage, New Point(CInt(PageSetup.Margins.Left - PageSetup.PrintableArea.X + (XOffset * 100)), CInt(PageSetup.Margins.Top - PageSetup.PrintableArea.Y + (YOffset * 100))))
+            ' The size is given in hundredths of an inch too: Mono draws an image's pixels as page units, not by its DPI.
+            g.DrawImage(PrintedImage, New Rectangle(CInt(PageSetup.Margins.Left - PageSetup.PrintableArea.X + (XOffset * 100)), CInt(PageSetup.Margins.Top - PageSetup.PrintableArea.Y + (YOffset * 100)), CInt(PrintWidth * 100), CInt(PrintHeight * 100)))
 
             'Return to the previous state
             .GraphOptions.FontScaleFactor = CurFontFactor

@@ -134,12 +134,12 @@ Partial Public Class frmGraph
                     .ToPage = GraphForm.TabGraph.TabCount - 1
                     ' ApplyToAllTabs decides whether auto-assigned layouts default to every page
                     ' or only the current one.
-                    .PrintRange = CType(IIf(ApplyToAllTabs, PrintRange.AllPages, PrintRange.CurrentPage), PrintRange)
+                    SetPrintRange(dlgPrint.Document.PrinterSettings, CType(IIf(ApplyToAllTabs, PrintRange.AllPages, PrintRange.CurrentPage), PrintRange))
                 Else
                     .ToPage = Layout.PageContents.Count
                     ' A fixed layout with a single page defaults to printing just the current
                     ' page.
-                    .PrintRange = CType(IIf(.ToPage > 1, PrintRange.AllPages, PrintRange.CurrentPage), PrintRange)
+                    SetPrintRange(dlgPrint.Document.PrinterSettings, CType(IIf(.ToPage > 1, PrintRange.AllPages, PrintRange.CurrentPage), PrintRange))
                 End If
             End With
 
@@ -179,6 +179,17 @@ Partial Public Class frmGraph
             ErrorMsg("", ex)
         End Try
 
+    End Sub
+
+    ''' <summary>Mono's PrinterSettings refuses PrintRange.CurrentPage: the current page is then asked for as that one page.</summary>
+    Private Sub SetPrintRange(ByVal Settings As PrinterSettings, ByVal Range As PrintRange)
+        Try
+            Settings.PrintRange = Range
+        Catch ex As System.ComponentModel.InvalidEnumArgumentException
+            Settings.PrintRange = PrintRange.SomePages
+            Settings.FromPage = TabGraph.SelectedIndex + 1
+            Settings.ToPage = Settings.FromPage
+        End Try
     End Sub
 
     Private Sub mnuFilePrintSetup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilePrintSetup.Click
