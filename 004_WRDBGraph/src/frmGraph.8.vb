@@ -331,7 +331,7 @@ Partial Public Class frmGraph
                 ' mail program.
                 Case 3 : System.Diagnostics.Process.Start("http://www.product.example")
                 Case 4 : System.Diagnostics.Process.Start("mailto:support@vendor.example")
-                Case 6 : UpdatesInstalled(True)
+                Case 6 : If UpdatesInstalled(True) Then Me.Close() 'True: a setup was fetched; the program shuts down so that it runs
                 ' A form shown with ShowDialog is not disposed when it closes, so it is disposed
                 ' here.
                 Case 7 : Dim Frm As New frmAbout : Frm.ShowDialog(Me) : Frm.Dispose() : Frm = Nothing
