@@ -1879,7 +1879,7 @@ Public Class clsTable
                 CreateDatabaseTable(Me.DataSource, Me.TableFile, iniFile.FileName)
 
             Case enumTableType.External
-                CreateExternalTable(iniFile.GetKeyText(SectionName, "ConnectionName"), iniFile.GetKeyText(SectionName, "TableConnection"))
+                CreateExternalTable(iniFile.GetKeyText(SectionName, "DataSource"), iniFile.GetKeyText(SectionName, "TableFile"))
 
             Case Else
                 ' An unknown type number stops loading with an exception.

@@ -222,7 +222,7 @@ Partial Class frmSeries
 				Case clsTable.enumTableType.WRDB5, clsTable.enumTableType.ODBC, clsTable.enumTableType.ADO
 					' For a converted database, the original database's folder is shown instead of
 					' the converted data source.
-					ToolTip1.SetToolTip(lstFiles, "Currently selected table path:" & vbCr & IIf(oSeries.IsConvertedDB, Path.GetDirectoryName(oSeries.OriginalDBName), oSeries.DataSource))
+					ToolTip1.SetToolTip(lstFiles, "Currently selected table path:" & vbCr & If(oSeries.IsConvertedDB, Path.GetDirectoryName(oSeries.OriginalDBName), oSeries.DataSource))
 				Case Else
 			End Select
 
