@@ -2,9 +2,6 @@ Imports System.IO
 Imports Xunit
 Imports WRDB.Graph
 
-'The graph window and its tables are program-wide (GraphForm, OpenTables): the tests run one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>The program's start with a .graph file, and opening tables of a database file.</summary>
 Public Class StartTests
 
