@@ -165,10 +165,15 @@ Partial Public Class frmGraph
                 ElseIf e.ClickedItem Is mnuViewZoomAll Then
                     .ZoomExtents()
                 ElseIf e.ClickedItem Is mnuViewAnimate Then
-                    'show the animation toolbar and play or pause as its Play button does
+                    'show the animation toolbar and play or pause as its Play button does (set here, since
+                    'Mono's PerformClick of a toolbar button does not raise the toolbar's ItemClicked)
                     If Not mnuViewAnimate.Checked Then tbAnim.Visible = True
-                    If tbAnimPlay.Checked = mnuViewAnimate.Checked Then tbAnimPlay.PerformClick()
+                    AnimTimer.Enabled = Not mnuViewAnimate.Checked
+                    tbAnimPlay.Checked = AnimTimer.Enabled
+                    ToolTip.Active = Not AnimTimer.Enabled
                 ElseIf e.ClickedItem Is mnuViewGridlines Then
+                    'the check follows the graph (gridlines may have been set in its properties)
+                    mnuViewGridlines.Checked = .Zed.GraphPane.YAxis.MajorGrid.IsVisible
                     For Each Axis As ZedGraph.Axis In New ZedGraph.Axis() {.Zed.GraphPane.XAxis, .Zed.GraphPane.YAxis, .Zed.GraphPane.Y2Axis}
                         Axis.MajorGrid.IsVisible = Not mnuViewGridlines.Checked
                         Axis.MinorGrid.IsVisible = Not mnuViewGridlines.Checked
@@ -176,6 +181,7 @@ Partial Public Class frmGraph
                     .Zed.Refresh()
                     _IsModified = True
                 ElseIf e.ClickedItem Is mnuViewLegend Then
+                    mnuViewLegend.Checked = .GraphOptions.LegendVisible
                     .GraphOptions.LegendVisible = Not mnuViewLegend.Checked
                     pgGraphOptions.Refresh()
                     .Zed.Refresh()
@@ -239,6 +245,15 @@ Partial Public Class frmGraph
             If Avi IsNot Nothing Then Avi.Close()
             WriteProgress(Me)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The program pauses the animation with tbAnimPause.PerformClick(); under Mono that raises only the
+    ''' button's Click, not tbAnim's ItemClicked, so the Pause code is reached from here too (pausing twice
+    ''' after a mouse click changes nothing).
+    ''' </summary>
+    Private Sub tbAnimPause_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbAnimPause.Click
+        tbAnim_ItemClicked(tbAnim, New ToolStripItemClickedEventArgs(tbAnimPause))
     End Sub
 
 End Class

@@ -78,6 +78,8 @@ Partial Public Class frmGraph
             mnuViewAnimateSpeed.Enabled = Graph
             mnuViewGridlines.Enabled = Graph
             mnuViewLegend.Enabled = Graph
+            mnuViewGridlines.Checked = ActiveGraphTab.Zed.GraphPane.YAxis.MajorGrid.IsVisible
+            mnuViewLegend.Checked = ActiveGraphTab.GraphOptions.LegendVisible
             mnuViewData.Enabled = Graph
             mnuViewStats.Enabled = Graph
             tbClose.Enabled = mnuFileClose.Enabled

@@ -38,6 +38,12 @@ Public Class GraphViewJobsTests
         Return String.Join(";", ActiveGraphTab.Zed.GraphPane.CurveList.Select(Function(c) String.Format("{0}:{1}:{2}", c.Label.Text, c.NPts, If(c.NPts > 0, c.Points(c.NPts - 1).Y, 0))))
     End Function
 
+    ''' <summary>What a mouse click on a toolbar button raises (Mono's PerformClick raises only the button's Click).</summary>
+    Friend Shared Sub ClickButton(ByVal Strip As ToolStrip, ByVal Item As ToolStripItem)
+        GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Strip, {New ToolStripItemClickedEventArgs(Item)})
+        Item.PerformClick()
+    End Sub
+
     Friend Shared Sub CloseGraph(ByVal f As frmGraph)
         OpenTables.Clear()
         f.Dispose()
@@ -70,6 +76,215 @@ Public Class GraphViewJobsTests
             Assert.Equal("My DO", ActiveGraphTab.GraphOptions.GraphTitle)
             Assert.Equal(Saved, Curves())
             Assert.Contains("DO at S2:4:9", Saved)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>View > Data Table lists each series' dates and values; View > Summary Statistics has their counts and means.</summary>
+    <Fact>
+    Public Sub DataTableAndStatistics()
+        Dim f As frmGraph = ShowGraph(MakeDataFolder())
+        Try
+            f.mnuViewData.PerformClick()
+            Application.DoEvents()
+            Dim dg As DataGridView = TableForm.dgTable
+            Assert.Equal(4, dg.ColumnCount)
+            Assert.Equal({6.0, 8.0, 5.0}, Enumerable.Range(0, 3).Select(Function(r) CDbl(dg.Rows(r).Cells(1).Value)).ToArray)
+            Assert.Equal(9.0, CDbl(dg.Rows(3).Cells(3).Value))
+            f.mnuViewStats.PerformClick()
+            Application.DoEvents()
+            Dim Lines As New List(Of String)
+            For Each n As TreeNode In StatsForm.tvStats.Nodes
+                Lines.Add(n.Text)
+                For Each c As TreeNode In n.Nodes
+                    Lines.Add(n.Text & "|" & c.Text)
+                Next
+            Next
+            Assert.Contains("Summary for All Series|Count: 7", Lines)
+            Assert.Contains("Summary for All Series|Mean Value: 6.500", Lines) '45.5 / 7
+            Assert.Contains("Summary for All Series|Min Value: 4.000", Lines)
+        Finally
+            If TableForm IsNot Nothing Then TableForm.Close()
+            If StatsForm IsNot Nothing Then StatsForm.Close()
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>View > Gridlines and Legend turn them over; the zoom items go back to the whole data.</summary>
+    <Fact>
+    Public Sub GridlinesLegendAndZoom()
+        Dim f As frmGraph = ShowGraph(MakeDataFolder())
+        Try
+            Dim Pane As ZedGraph.GraphPane = ActiveGraphTab.Zed.GraphPane
+            Dim Grid As Boolean = Pane.YAxis.MajorGrid.IsVisible
+            f.mnuViewGridlines.PerformClick()
+            Assert.Equal(Not Grid, Pane.YAxis.MajorGrid.IsVisible)
+            Dim Legend As Boolean = Pane.Legend.IsVisible
+            f.mnuViewLegend.PerformClick()
+            Assert.Equal(Not Legend, Pane.Legend.IsVisible)
+            Dim Max As Double = Pane.YAxis.Scale.Max
+            Pane.ZoomStack.Push(Pane, ZedGraph.ZoomState.StateType.Zoom)
+            Pane.YAxis.Scale.Max = 6 : Pane.YAxis.Scale.MaxAuto = False
+            f.mnuViewZoomPrev.PerformClick()
+            Assert.Equal(Max, Pane.YAxis.Scale.Max)
+            Pane.YAxis.Scale.Max = 6 : Pane.YAxis.Scale.MaxAuto = False
+            f.mnuViewZoomAll.PerformClick()
+            Assert.True(Pane.YAxis.Scale.Max >= 9)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>Tabs: copy (same curves), move to first, rename, remove all but this, remove all.</summary>
+    <Fact>
+    Public Sub TabJobs()
+        Dim f As frmGraph = ShowGraph(MakeDataFolder())
+        ExpertMode = True 'no "are you sure" prompts
+        Try
+            Dim Saved As String = Curves()
+            f.mnuTabCopy.PerformClick()
+            Assert.Equal(3, f.TabGraph.TabCount)
+            Assert.Equal(1, f.TabGraph.SelectedIndex)
+            Assert.Equal("Copy of Graph 1", f.TabGraph.SelectedTab.Text)
+            Assert.Equal(Saved, Curves())
+            f.mnuTabMove.DropDownItems(0).PerformClick()
+            Assert.Equal("Copy of Graph 1", f.TabGraph.TabPages(0).Text)
+            Assert.Same(ActiveGraphTab, f.TabGraph.TabPages(0).Tag)
+            Using New DialogDriver(DialogDriver.Input("Renamed"))
+                f.mnuTabRename.PerformClick()
+            End Using
+            Assert.Equal("Renamed", f.TabGraph.TabPages(0).Text)
+            Assert.Equal("Renamed", ActiveGraphTab.Name)
+            f.mnuTabRemoveAllButThis.PerformClick()
+            Assert.Equal(2, f.TabGraph.TabCount)
+            Assert.Equal("Renamed", f.TabGraph.TabPages(0).Text)
+            f.mnuTabRemoveAll.PerformClick()
+            Assert.Equal(2, f.TabGraph.TabCount)
+            Assert.Equal(0, ActiveGraphTab.Series.Count)
+        Finally
+            ExpertMode = False
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>Draw > Delete/Hide/Show All act on the drawn objects; Delete keeps the ones the program places (Tag set).</summary>
+    <Fact>
+    Public Sub DrawHideShowDelete()
+        Dim f As frmGraph = ShowGraph(MakeDataFolder())
+        Try
+            Dim Objs As ZedGraph.GraphObjList = ActiveGraphTab.Zed.GraphPane.GraphObjList
+            Objs.Clear()
+            Objs.Add(New ZedGraph.BoxObj(0, 0, 1, 1))
+            Objs.Add(New ZedGraph.TextObj("note", 0, 0) With {.Tag = "Note"})
+            f.mnuDrawHideAll.PerformClick()
+            Assert.All(Objs, Sub(o) Assert.False(o.IsVisible))
+            f.mnuDrawShowAll.PerformClick()
+            Assert.All(Objs, Sub(o) Assert.True(o.IsVisible))
+            f.mnuDrawDeleteAll.PerformClick()
+            Assert.Equal(1, Objs.Count)
+            Assert.Equal("Note", Objs(0).Tag)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>File > Movie writes an AVI with one frame per slider step, each the size of the graph.</summary>
+    <Fact>
+    Public Sub MovieToAvi()
+        Dim dir As String = MakeDataFolder()
+        Dim f As frmGraph = ShowGraph(dir)
+        Try
+            f.tbAnim.Visible = True
+            Application.DoEvents()
+            f.trkAnim.SmallChange = 250000 'five steps
+            Dim AviName As String = Path.Combine(dir, "Movie.avi")
+            Using New DialogDriver(DialogDriver.SaveAs(AviName))
+                f.mnuFileMovie.PerformClick()
+            End Using
+            Dim b() As Byte = File.ReadAllBytes(AviName)
+            Assert.Equal("RIFF", Text.Encoding.ASCII.GetString(b, 0, 4))
+            Assert.Equal("AVI ", Text.Encoding.ASCII.GetString(b, 8, 4))
+            'main header: "avih", size, then microseconds per frame ... total frames at +16, width +32, height +36
+            Dim h As Integer = Text.Encoding.ASCII.GetString(b).IndexOf("avih") + 8
+            Dim Frames As Integer = 5
+            Assert.Equal(Frames, BitConverter.ToInt32(b, h + 16))
+            Assert.Equal(ActiveGraphTab.Zed.Width, BitConverter.ToInt32(b, h + 32))
+            Assert.Equal(ActiveGraphTab.Zed.Height, BitConverter.ToInt32(b, h + 36))
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>View > Animate plays (the timer runs and the slider moves); Pause stops it; Next steps once; Speed sets the timer.</summary>
+    <Fact>
+    Public Sub AnimatePlayPauseStep()
+        Dim f As frmGraph = ShowGraph(MakeDataFolder())
+        Try
+            f.mnuViewAnimate.PerformClick()
+            Assert.True(f.tbAnim.Visible)
+            Assert.True(f.tbAnimPlay.Checked)
+            Assert.True(f.mnuViewAnimate.Checked)
+            Dim v As Integer = f.trkAnim.Value
+            Assert.True(WaitFor(Function() f.trkAnim.Value <> v, 5))
+            f.tbAnimPause.PerformClick()
+            Assert.False(f.tbAnimPlay.Checked)
+            Assert.False(f.mnuViewAnimate.Checked)
+            v = f.trkAnim.Value
+            Assert.False(WaitFor(Function() f.trkAnim.Value <> v, 1))
+            f.trkAnim.Value = f.trkAnim.Minimum
+            ClickButton(f.tbAnim, f.tbAnimNext)
+            Assert.Equal(f.trkAnim.Minimum + f.trkAnim.SmallChange, f.trkAnim.Value)
+            ClickButton(f.tbAnim, f.tbAnimNext) 'past the end it wraps to the start
+            Assert.Equal(f.trkAnim.Minimum, f.trkAnim.Value)
+            f.mnuViewAnimateSpeed.DropDownItems(4).PerformClick()
+            Assert.Equal(5, ActiveGraphTab.AnimationInfo.Speed)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    Private Shared Function Answer(ByVal r As DialogResult, ByVal MessageBox As Boolean) As Func(Of Form, Boolean)
+        Return Function(m As Form)
+                   If m.GetType.Name.Contains("MessageBox") <> MessageBox Then Return False
+                   m.DialogResult = r
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>File > New asks to save a changed graph; No clears tables and tabs (the template dialog cancelled).</summary>
+    <Fact>
+    Public Sub NewAsksToSaveThenClears()
+        Dim f As frmGraph = ShowGraph(MakeDataFolder())
+        Try
+            f.mnuViewLegend.PerformClick() 'a change
+            Dim d As New DialogDriver(Answer(DialogResult.No, True), Answer(DialogResult.Cancel, False))
+            Using d
+                f.mnuFileNew.PerformClick()
+            End Using
+            Assert.True(d.Done)
+            Assert.Equal(1, d.Messages.Count)
+            Assert.Equal(0, OpenTables.Count)
+            Assert.Equal(2, f.TabGraph.TabCount)
+            Assert.Equal(0, ActiveGraphTab.Series.Count)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>File > Exit of a changed graph asks to save; Cancel keeps the window open.</summary>
+    <Fact>
+    Public Sub ExitAsksToSave()
+        Dim f As frmGraph = ShowGraph(MakeDataFolder())
+        Try
+            f.mnuViewLegend.PerformClick()
+            Dim d As New DialogDriver(Answer(DialogResult.Cancel, True))
+            Using d
+                f.mnuFileExit.PerformClick()
+            End Using
+            Assert.True(d.Done)
+            Assert.False(f.IsDisposed)
+            Assert.True(f.Visible)
         Finally
             CloseGraph(f)
         End Try
