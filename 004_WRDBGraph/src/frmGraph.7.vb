@@ -446,6 +446,8 @@ Partial Public Class frmGraph
             ActiveGraphTab.AnimationInfo.ToolbarVisible = tbAnim.Visible
         End If
         trkAnim.Visible = tbAnim.Visible
+        'the slider lies on the toolbar up to its buttons (Mono leaves a hidden anchored control where it was)
+        If tbAnim.Visible Then trkAnim.SetBounds(0, tbAnim.Top, tbAnimBeg.Bounds.Left, tbAnim.Height)
         mnuToolbarAnim.Checked = tbAnim.Visible
         mnuTbAnim.Checked = tbAnim.Visible
     End Sub

@@ -368,6 +368,8 @@ Public Class CollapsibleSplitter
     End Sub
     'invalidate on resize
     Private Sub CollapsibleSplitter_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        'a collapsed splitter stays at the edge (Mono's resize puts back the fixed panel's last width)
+        If currentState = SplitterState.Collapsed AndAlso Not IsCollapsed Then Me.SplitterDistance = CollapsedDistance()
         Me.Invalidate()
     End Sub
     'check collapse state

@@ -290,4 +290,25 @@ Public Class GraphViewJobsTests
         End Try
     End Sub
 
+    ''' <summary>View > Series &amp; Graph Properties (F4) opens and closes the properties panel; showing a toolbar leaves it as it is.</summary>
+    <Fact>
+    Public Sub PropertiesPanel()
+        Dim f As frmGraph = ShowGraph(MakeDataFolder())
+        Try
+            Dim Start As Boolean = f.splitMain.IsCollapsed
+            f.mnuViewProperties.PerformClick()
+            Application.DoEvents()
+            Assert.Equal(Not Start, f.splitMain.IsCollapsed)
+            f.mnuViewProperties.PerformClick()
+            Application.DoEvents()
+            Assert.Equal(Start, f.splitMain.IsCollapsed)
+            If Not Start Then f.mnuViewProperties.PerformClick()
+            f.tbAnim.Visible = True 'the panel's height changes
+            Application.DoEvents()
+            Assert.True(f.splitMain.IsCollapsed)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
 End Class
