@@ -82,6 +82,9 @@ Public Class ClipboardMetafileHelper
 
     Public Shared Sub CopyToClip(ByVal ZedGraphPane As ZedGraph.GraphPane)
 
+        'Mono has no Windows clipboard API (user32/gdi32): the graph goes on the clipboard as a bitmap
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then Clipboard.SetImage(ZedGraphPane.GetImage) : Exit Sub
+
         Dim g As Graphics = GraphForm.CreateGraphics
 
         Dim newDC As IntPtr = g.GetHdc
@@ -107,6 +110,8 @@ Public Class ClipboardMetafileHelper
     End Sub
 
     Public Shared Sub CopyToClip(ByVal PageImage As System.Drawing.Bitmap)
+
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then Clipboard.SetImage(PageImage) : Exit Sub
 
         Dim g As Graphics = GraphForm.CreateGraphics
 

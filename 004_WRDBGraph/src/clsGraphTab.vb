@@ -1339,7 +1339,7 @@ Partial Friend Class clsGraphTab
         Dim ExtraData As clsAxis.structAxisExtra
 
         Try
-            NewZed = New ZedGraphControl
+            NewZed = New ZedGraphControlMono
             ' The pane is cloned for its settings and then emptied. Curves come back through
             ' AddSeries below, so each has its own clsSeries.
             NewZed.GraphPane = SourceGraphTab.Zed.GraphPane.Clone

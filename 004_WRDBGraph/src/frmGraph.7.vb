@@ -91,7 +91,7 @@ Partial Public Class frmGraph
     Private Sub AddGraphTab(ByVal NewTab As TabPage)
         Try
             Dim DefaultFile As String = My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & "\Default.graph"
-            Dim NewGraphControl As New ZedGraph.ZedGraphControl
+            Dim NewGraphControl As New ZedGraphControlMono
             With NewGraphControl
                 .Dock = DockStyle.Fill
             End With

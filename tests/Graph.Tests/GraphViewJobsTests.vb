@@ -311,4 +311,22 @@ Public Class GraphViewJobsTests
         End Try
     End Sub
 
+    ''' <summary>View > Copy puts the graph's image on the clipboard.</summary>
+    <Fact>
+    Public Sub CopyGraphToClipboard()
+        Dim f As frmGraph = ShowGraph(MakeDataFolder())
+        Try
+            Clipboard.Clear()
+            Dim d As New DialogDriver()
+            Using d
+                f.mnuViewCopy.PerformClick()
+                Application.DoEvents()
+            End Using
+            Assert.Empty(d.Messages)
+            Assert.True(Clipboard.ContainsImage) '(Mono's X11 clipboard does not give it back to the same program)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
 End Class
