@@ -91,7 +91,7 @@ Partial Public Class frmGraph
     Private Sub AddGraphTab(ByVal NewTab As TabPage)
         Try
             Dim DefaultFile As String = My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & "\Default.graph"
-            Dim NewGraphControl As New ZedGraph.ZedGraphControl
+            Dim NewGraphControl As New ZedGraphControlMono
             With NewGraphControl
                 .Dock = DockStyle.Fill
             End With
@@ -446,6 +446,8 @@ Partial Public Class frmGraph
             ActiveGraphTab.AnimationInfo.ToolbarVisible = tbAnim.Visible
         End If
         trkAnim.Visible = tbAnim.Visible
+        'the slider lies on the toolbar up to its buttons (Mono leaves a hidden anchored control where it was)
+        If tbAnim.Visible Then trkAnim.SetBounds(0, tbAnim.Top, tbAnimBeg.Bounds.Left, tbAnim.Height)
         mnuToolbarAnim.Checked = tbAnim.Visible
         mnuTbAnim.Checked = tbAnim.Visible
     End Sub
