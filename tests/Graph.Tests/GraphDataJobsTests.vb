@@ -1,0 +1,111 @@
+Imports System.IO
+Imports Xunit
+Imports WRDB.Graph
+
+''' <summary>Data jobs of the graph window (open, close, series, graph types, ranges) on data made here.</summary>
+<Collection("GraphWindow")>
+Public Class GraphDataJobsTests
+
+    ''' <summary>Data.csv: DO and TEMP at S1 (three times, depths 0 and 2 m at the first), DO at S2, widths in LEW_Pct.</summary>
+    Private Shared Function MakeCsv() As String
+        Dim dir As String = Path.Combine(Path.GetTempPath, "wrdbdata_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        File.WriteAllLines(Path.Combine(dir, "Data.csv"), {
+            "Station_ID,PCode,Date_Time,Result,RCode,Depth_M,LEW_Pct",
+            "S1,DO,2020-01-01 06:00,6,,0,10", "S1,DO,2020-01-01 06:00,4,,2,50", "S1,DO,2020-01-01 18:00,8,,0,10", "S1,DO,2020-01-02 12:00,5,,0,10",
+            "S1,TEMP,2020-01-01 06:00,10,,0,", "S1,TEMP,2020-01-01 18:00,12,,0,", "S1,TEMP,2020-01-02 12:00,11,,0,",
+            "S2,DO,2020-01-01 00:00,7.5,,0,", "S2,DO,2020-01-02 00:00,6,,0,", "S2,DO,2020-01-02 12:00,4,,0,", "S2,DO,2020-01-03 00:00,9,,0,"})
+        Return Path.Combine(dir, "Data.csv")
+    End Function
+
+    Private Shared Function CsvTable(ByVal FileName As String) As clsTable
+        Dim tbl As New clsTable("", True)
+        Assert.True(tbl.CreateDatabaseTable(Path.GetDirectoryName(FileName), Path.GetFileName(FileName)))
+        Return tbl
+    End Function
+
+    ''' <summary>The graph window as the program starts it, in expert mode (no confirmations), with these tables open.</summary>
+    Private Shared Function ShowGraph(ByVal ParamArray Tables() As clsTable) As frmGraph
+        ExpertMode = True
+        Dim f As New frmGraph
+        GraphForm = f
+        f.Show()
+        Application.DoEvents()
+        OpenTables.AddRange(Tables)
+        Return f
+    End Function
+
+    Private Shared Sub CloseGraph(ByVal f As frmGraph)
+        OpenTables.Clear()
+        f.Dispose()
+        GraphForm = Nothing
+        ExpertMode = False
+    End Sub
+
+    Private Shared Function AddSeries(ByVal tbl As clsTable, ByVal sta As String, ByVal pcode As String, Optional ByVal dt As Date = Nothing, Optional ByVal win As enumTimeWindow = enumTimeWindow.All) As clsSeries
+        Assert.True(ActiveGraphTab.AddSeries(tbl, sta, pcode, dt, win, sta, pcode, "", clsSeries.enumYAxis.Left, clsSeries.enumYAxisIndex.Axis_1, True))
+        ActiveGraphTab.Refresh()
+        Return ActiveGraphTab.Series(ActiveGraphTab.Series.Count - 1)
+    End Function
+
+    Private Shared Function Pts(ByVal crv As ZedGraph.CurveItem) As String
+        Return String.Join(" ", Enumerable.Range(0, crv.NPts).Select(Function(i) String.Format("({0:0.###},{1:0.###})", crv.Points(i).X, crv.Points(i).Y)))
+    End Function
+
+    ''' <summary>Answers the modal dialogs opened by the code under test, in order, from a timer inside their modal loops.</summary>
+    Private Class Answer
+        Implements IDisposable
+        Private WithEvents tmr As New Timer With {.Interval = 150}
+        Private ReadOnly Steps As New Queue(Of Func(Of Form, Boolean))
+        Friend Sub New(ByVal ParamArray _Steps As Func(Of Form, Boolean)())
+            For Each s In _Steps : Steps.Enqueue(s) : Next
+            tmr.Start()
+        End Sub
+        Friend ReadOnly Property Done As Boolean
+            Get
+                Return Steps.Count = 0
+            End Get
+        End Property
+        Private Sub tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmr.Tick
+            Dim top As Form = Nothing
+            For Each f As Form In Application.OpenForms
+                If f.Visible AndAlso f.Modal Then top = f
+            Next
+            If top IsNot Nothing AndAlso Steps.Count > 0 AndAlso Steps.Peek()(top) Then Steps.Dequeue()
+        End Sub
+        Friend Shared Function Dialog(Of T As Form)(ByVal act As Action(Of T)) As Func(Of Form, Boolean)
+            Return Function(f As Form)
+                       If Not TypeOf f Is T Then Return False
+                       act(DirectCast(f, T))
+                       Return True
+                   End Function
+        End Function
+        Public Sub Dispose() Implements IDisposable.Dispose
+            tmr.Dispose()
+        End Sub
+    End Class
+
+    ''' <summary>Tools > Manage Series: a station and PCode picked in frmSeries are added to the graph and listed.</summary>
+    <Fact>
+    Public Sub ManageSeriesAddsPickedSeries()
+        Dim f As frmGraph = ShowGraph(CsvTable(MakeCsv()))
+        Try
+            Using New Answer(Answer.Dialog(Of frmSeries)(Sub(s)
+                                                             s.lstFiles.SelectedIndex = 0
+                                                             Application.DoEvents()
+                                                             s.lstStations.ClearSelected() : s.lstStations.SelectedItem = "S2"
+                                                             s.lstPCodes.ClearSelected() : s.lstPCodes.SelectedItem = "DO"
+                                                             s.btnAddLeft.PerformClick()
+                                                             s.btnClose.PerformClick()
+                                                         End Sub))
+                f.mnuToolsManage.PerformClick()
+            End Using
+            Assert.Equal(1, ActiveGraphTab.Series.Count)
+            Assert.Equal("(43831,7.5) (43832,6) (43832.5,4) (43833,9)", Pts(ActiveGraphTab.Series(0).ZedCurve))
+            Assert.Equal(1, f.lstSeries.Items.Count)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+End Class
