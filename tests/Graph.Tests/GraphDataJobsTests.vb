@@ -108,4 +108,74 @@ Public Class GraphDataJobsTests
         End Try
     End Sub
 
+    ''' <summary>File > Open of an SQLite database: frmSelectTable lists its tables and opens the picked one, drawn as a time series.</summary>
+    <Fact>
+    Public Sub OpenSQLiteDatabaseTable()
+        Dim db As String = Path.ChangeExtension(MakeCsv(), ".sdb")
+        Using cn As New System.Data.SQLite.SQLiteConnection("Data Source=" & db)
+            cn.Open()
+            Using cmd As New System.Data.SQLite.SQLiteCommand("CREATE TABLE Results (Station_ID TEXT, PCode TEXT, Date_Time DATETIME, Result DOUBLE, RCode TEXT);" &
+                "INSERT INTO Results VALUES ('S1','DO','2020-01-01 06:00:00',6,NULL),('S1','DO','2020-01-02 12:00:00',5,NULL),('S2','DO','2020-01-01 00:00:00',7.5,NULL)", cn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Dim sel As New frmSelectTable(db, True)
+        sel.Show()
+        Application.DoEvents()
+        Assert.Equal({"Results"}, sel.lstTables.Items.Cast(Of String).ToArray)
+        sel.btnOK.PerformClick()
+        Assert.Equal(DialogResult.OK, sel.DialogResult)
+        Dim f As frmGraph = ShowGraph(sel.SelectedTables(0))
+        Try
+            Assert.Equal({"S1", "S2"}, OpenTables(0).GetStationList("").ToArray)
+            Dim ser As clsSeries = AddSeries(OpenTables(0), "S1", "DO")
+            Assert.Equal("(43831.25,6) (43832.5,5)", Pts(ser.ZedCurve))
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+
+    ''' <summary>model.bmd: DO and River Mile at Seg1 (RM 10) and Seg2 (RM 5), two hourly times; DO = 6 + t + s.</summary>
+    Private Shared Function MakeBMD() As String
+        Dim fn As String = Path.ChangeExtension(MakeCsv(), ".bmd")
+        Dim b As New WRDB.DataSource.clsBMD(fn, True, 2020, True, 2, 2, 2)
+        b.VarName(0) = "DO" : b.VarUnits(0) = "mg/L"
+        b.VarName(1) = "River Mile" : b.VarUnits(1) = "mi"
+        b.SegmentName(0) = "Seg1" : b.SegmentName(1) = "Seg2"
+        For t As Integer = 0 To 1
+            b.Time(t) = #1/1/2020#.AddHours(t)
+            For s As Integer = 0 To 1
+                b.Conc(0, s, t) = CSng(6 + t + s)
+                b.Conc(1, s, t) = CSng(10 - 5 * s)
+            Next
+        Next
+        b.Close()
+        Return fn
+    End Function
+
+    ''' <summary>A BMD model file drawn as a longitudinal profile by river mile, then versus segment number, then a river-mile range.</summary>
+    <Fact>
+    Public Sub BMDLongitudinalProfilePlotVersusAndRiverMileRange()
+        Dim tbl As New clsTable("", True)
+        Assert.True(tbl.CreateBMDTable(MakeBMD()))
+        Assert.Equal({"DO"}, tbl.GetPCodeList("").ToArray)
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Assert.True(f.ChangeGraphType(enumGraphType.LongProfile))
+            Dim ser As clsSeries = AddSeries(tbl, "All Branches", "DO", #1/1/2020 1:00:00 AM#)
+            Assert.Equal("(10,7) (5,8)", Pts(ser.ZedCurve))
+            f.mnuGraphPlotVersus.DropDownItems(1).PerformClick() 'Segment Number
+            Assert.Equal("(1,7) (2,8)", Pts(ser.ZedCurve))
+            Assert.Equal("Segment Number", ActiveGraphTab.Zed.GraphPane.XAxis.Title.Text)
+            f.mnuGraphPlotVersus.DropDownItems(0).PerformClick() 'River Mile
+            Assert.Equal("(10,7) (5,8)", Pts(ser.ZedCurve))
+            Dim Max As Double = ActiveGraphTab.Zed.GraphPane.XAxis.Scale.Max
+            f.mnuGraphRMileRange.DropDownItems(4).PerformClick() '5 miles
+            Assert.Equal(Max - 5, ActiveGraphTab.Zed.GraphPane.XAxis.Scale.Min)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
 End Class
