@@ -178,4 +178,58 @@ Public Class GraphDataJobsTests
         End Try
     End Sub
 
+
+    ''' <summary>Draws one series on a graph of the given type from Data.csv and returns its curve's points.</summary>
+    Private Shared Function Draw(ByVal Type As enumGraphType, ByVal sta As String, ByVal pcode As String, Optional ByVal dt As Date = Nothing, Optional ByVal win As enumTimeWindow = enumTimeWindow.All, Optional ByVal Setup As Action(Of clsSeries) = Nothing) As String
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Assert.True(f.ChangeGraphType(Type))
+            Assert.Equal(Type, ActiveGraphTab.GraphType)
+            Dim ser As clsSeries = AddSeries(tbl, sta, pcode, dt, win)
+            If Setup IsNot Nothing Then Setup(ser) : ser.GetData()
+            Return Pts(ser.ZedCurve)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Function
+
+    ''' <summary>Depth profile: S1 DO at 6:00 at 0 m and 2 m, value on X and depth on Y.</summary>
+    <Fact>
+    Public Sub DepthProfileDrawn()
+        Assert.Equal("(6,0) (4,2)", Draw(enumGraphType.Depth, "S1", "DO", #1/1/2020 6:00:00 AM#, enumTimeWindow._1_Hour))
+    End Sub
+
+    ''' <summary>Width profile: S1 DO at 6:00 across the channel (LEW %) on X.</summary>
+    <Fact>
+    Public Sub WidthProfileDrawn()
+        Assert.Equal("(10,6) (50,4)", Draw(enumGraphType.Width, "S1", "DO", #1/1/2020 6:00:00 AM#, enumTimeWindow._1_Hour))
+    End Sub
+
+    ''' <summary>Scatter: S1 DO (Y) paired in time with S1 TEMP (X).</summary>
+    <Fact>
+    Public Sub ScatterPairsInTime()
+        Assert.Equal("(10,6) (12,8) (11,5)", Draw(enumGraphType.Scatter, "S1", "DO", Nothing, enumTimeWindow._1_Hour,
+                                                Sub(s) DirectCast(s, clsSeriesScatter).PCodeX = "TEMP"))
+    End Sub
+
+    ''' <summary>Histogram: S2 DO (4, 6, 7.5, 9) in the default number of bins, as fractions of the count.</summary>
+    <Fact>
+    Public Sub HistogramDrawn()
+        Dim p As String = Draw(enumGraphType.Histogram, "S2", "DO")
+        Assert.StartsWith("(4,0) (4,0.25) ", p)
+    End Sub
+
+    ''' <summary>Probability: S2 DO sorted, at z of the plotting positions 1/5 .. 4/5.</summary>
+    <Fact>
+    Public Sub ProbabilityDrawn()
+        Assert.Equal("(-0.842,4) (-0.253,6) (0.253,7.5) (0.842,9)", Draw(enumGraphType.Probability, "S2", "DO"))
+    End Sub
+
+    ''' <summary>Load/flow duration: S2 DO against percent of values at or above.</summary>
+    <Fact>
+    Public Sub LoadDurationDrawn()
+        Assert.Equal("(100,4) (66.667,6) (33.333,7.5) (0,9)", Draw(enumGraphType.FlowDuration, "S2", "DO"))
+    End Sub
+
 End Class
