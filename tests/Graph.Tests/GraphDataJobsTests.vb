@@ -32,6 +32,7 @@ Public Class GraphDataJobsTests
         f.Show()
         Application.DoEvents()
         OpenTables.AddRange(Tables)
+        f.EnableMenus() 'as Manage Series does
         Return f
     End Function
 
@@ -230,6 +231,91 @@ Public Class GraphDataJobsTests
     <Fact>
     Public Sub LoadDurationDrawn()
         Assert.Equal("(100,4) (66.667,6) (33.333,7.5) (0,9)", Draw(enumGraphType.FlowDuration, "S2", "DO"))
+    End Sub
+
+
+    ''' <summary>Graph > Time Window: a scatter of S2 DO against S1 TEMP pairs one point within an hour, three within a day.</summary>
+    <Fact>
+    Public Sub TimeWindowWidensScatterPairing()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Assert.True(f.ChangeGraphType(enumGraphType.Scatter))
+            Dim ser As clsSeriesScatter = AddSeries(tbl, "S2", "DO", Nothing, enumTimeWindow._1_Hour)
+            ser.StationIDX = "S1" : ser.PCodeX = "TEMP" : ser.GetData()
+            Assert.Equal("(11,4)", Pts(ser.ZedCurve))
+            f.mnuGraphTimeWindow.DropDownItems(enumTimeWindow._1_Day).PerformClick()
+            Assert.Equal(enumTimeWindow._1_Day, ActiveGraphTab.AnimationInfo.TimeWindow)
+            Assert.Equal("(10,7.5) (12,6) (11,4)", Pts(ser.ZedCurve))
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>Graph > Time Range: the date axis keeps its start and spans the chosen range (1 day).</summary>
+    <Fact>
+    Public Sub TimeRangeSetsDateAxisSpan()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            AddSeries(tbl, "S2", "DO")
+            Dim Min As Double = ActiveGraphTab.Zed.GraphPane.XAxis.Scale.Min
+            f.mnuGraphTimeRange.DropDownItems(2).PerformClick()
+            Assert.Equal(Min, ActiveGraphTab.Zed.GraphPane.XAxis.Scale.Min)
+            Assert.Equal(Min + 1, ActiveGraphTab.Zed.GraphPane.XAxis.Scale.Max)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>Graph > Date/Time (frmSelectDate): picking another sample time redraws the depth profile at it.</summary>
+    <Fact>
+    Public Sub DateTimePickedRedrawsDepthProfile()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Assert.True(f.ChangeGraphType(enumGraphType.Depth))
+            Dim ser As clsSeries = AddSeries(tbl, "S1", "DO", #1/1/2020 6:00:00 PM#, enumTimeWindow._1_Hour)
+            Assert.Equal("(8,0)", Pts(ser.ZedCurve))
+            Dim Dates() As String = Nothing
+            Using a As New Answer(Answer.Dialog(Of frmSelectDate)(Sub(d)
+                                                                      Dates = d.lstDate.Items.Cast(Of String).ToArray
+                                                                      d.lstDate.SelectedIndex = 0
+                                                                      d.btnClose.PerformClick()
+                                                                  End Sub))
+                f.mnuGraphDateTime.PerformClick()
+                Assert.True(a.Done)
+            End Using
+            Assert.Equal(3, Dates.Length)
+            Assert.Equal(#1/1/2020 6:00:00 AM#, ActiveGraphTab.AnimationInfo.DateTime)
+            Assert.Equal("(6,0) (4,2)", Pts(ser.ZedCurve))
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>File > Close: the table picked in frmClose is closed and its series leave every tab.</summary>
+    <Fact>
+    Public Sub CloseTableRemovesItsSeries()
+        Dim t1 As clsTable = CsvTable(MakeCsv()), t2 As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(t1, t2)
+        Try
+            AddSeries(t1, "S1", "DO")
+            AddSeries(t2, "S2", "DO")
+            Using a As New Answer(Answer.Dialog(Of frmClose)(Sub(c)
+                                                                 c.lstTables.SetSelected(0, True)
+                                                                 c.DialogResult = DialogResult.OK
+                                                             End Sub))
+                f.mnuFileClose.PerformClick()
+                Assert.True(a.Done)
+            End Using
+            Assert.Equal({t2}, OpenTables.ToArray)
+            Assert.Equal(1, ActiveGraphTab.Series.Count)
+            Assert.Same(t2, ActiveGraphTab.Series(0).Table)
+            Assert.Equal(1, ActiveGraphTab.Zed.GraphPane.CurveList.Count)
+        Finally
+            CloseGraph(f)
+        End Try
     End Sub
 
 End Class
