@@ -109,21 +109,30 @@ Public Class GraphDataJobsTests
         End Try
     End Sub
 
-    ''' <summary>File > Open of an SQLite database: frmSelectTable lists its tables and opens the picked one, drawn as a time series.</summary>
-    <Fact>
-    Public Sub OpenSQLiteDatabaseTable()
+    ''' <summary>Data.sdb, an SQLite database: table Results (S1 DO twice, S2 DO once) and PCodes (DO criteria 5 to 8).</summary>
+    Private Shared Function MakeSdb() As String
         Dim db As String = Path.ChangeExtension(MakeCsv(), ".sdb")
         Using cn As New System.Data.SQLite.SQLiteConnection("Data Source=" & db)
             cn.Open()
             Using cmd As New System.Data.SQLite.SQLiteCommand("CREATE TABLE Results (Station_ID TEXT, PCode TEXT, Date_Time DATETIME, Result DOUBLE, RCode TEXT);" &
-                "INSERT INTO Results VALUES ('S1','DO','2020-01-01 06:00:00',6,NULL),('S1','DO','2020-01-02 12:00:00',5,NULL),('S2','DO','2020-01-01 00:00:00',7.5,NULL)", cn)
+                "INSERT INTO Results VALUES ('S1','DO','2020-01-01 06:00:00',6,NULL),('S1','DO','2020-01-02 12:00:00',5,NULL),('S2','DO','2020-01-01 00:00:00',7.5,NULL);" &
+                "CREATE TABLE PCodes (PCode TEXT, Anal_Name TEXT, Units TEXT, Det_Limit DOUBLE, Min_Criteria DOUBLE, Max_Criteria DOUBLE);" &
+                "INSERT INTO PCodes VALUES ('DO','Dissolved Oxygen','mg/L',0.1,5,8)", cn)
                 cmd.ExecuteNonQuery()
             End Using
         End Using
+        Return db
+    End Function
+
+    ''' <summary>File > Open of an SQLite database: frmSelectTable lists its tables and opens the picked one, drawn as a time series.</summary>
+    <Fact>
+    Public Sub OpenSQLiteDatabaseTable()
+        Dim db As String = MakeSdb()
         Dim sel As New frmSelectTable(db, True)
         sel.Show()
         Application.DoEvents()
-        Assert.Equal({"Results"}, sel.lstTables.Items.Cast(Of String).ToArray)
+        Assert.Equal({"Pcodes", "Results"}, sel.lstTables.Items.Cast(Of String).ToArray)
+        sel.lstTables.SelectedItem = "Results"
         sel.btnOK.PerformClick()
         Assert.Equal(DialogResult.OK, sel.DialogResult)
         Dim f As frmGraph = ShowGraph(sel.SelectedTables(0))
@@ -314,6 +323,44 @@ Public Class GraphDataJobsTests
             Assert.Same(t2, ActiveGraphTab.Series(0).Table)
             Assert.Equal(1, ActiveGraphTab.Zed.GraphPane.CurveList.Count)
         Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+
+    ''' <summary>Tools > Annotate > Limits: the PCode's criteria (the database's PCodes table, through 006 clsCriteria) become a limits series at 5 and 8.</summary>
+    <Fact>
+    Public Sub AnnotateLimitsFromPCodeCriteria()
+        Dim tbl As New clsTable("", True)
+        Assert.True(tbl.CreateDatabaseTable(MakeSdb(), "Results"))
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            AddSeries(tbl, "S1", "DO")
+            Using New Answer(Answer.Dialog(Of frmInfoMsg)(Sub(m) m.DialogResult = DialogResult.OK))
+                f.mnuToolsAnnotateLimits.PerformClick()
+            End Using
+            Assert.Equal(2, ActiveGraphTab.Series.Count)
+            Dim lim As ZedGraph.CurveItem = ActiveGraphTab.Series(1).ZedCurve
+            Dim Ys = Enumerable.Range(0, lim.NPts).Select(Function(i) lim.Points(i).Y).Where(Function(y) y < Double.MaxValue).Distinct.ToArray
+            Assert.Equal({5.0, 8.0}, Ys)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>Tools > Annotate > Statistics: the statistics of the series are placed on the graph as a note.</summary>
+    <Fact>
+    Public Sub AnnotateStatisticsAddsNote()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            AddSeries(tbl, "S2", "DO")
+            f.mnuToolsAnnotateStats.PerformClick()
+            Dim Notes As String = String.Join("|", ActiveGraphTab.Zed.GraphPane.GraphObjList.OfType(Of ZedGraph.TextObj).Select(Function(t) t.Text))
+            Assert.Contains("Count: 4", Notes)
+            Assert.Contains("Mean Value: 6.625", Notes)
+        Finally
+            StatsForm = Nothing
             CloseGraph(f)
         End Try
     End Sub
