@@ -2,8 +2,10 @@ Imports System.IO
 Imports Xunit
 Imports WRDB.Graph
 
+' The graph window tests share the program's globals (GraphForm, OpenTables) and Mono's printer list: one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>Data jobs of the graph window (open, close, series, graph types, ranges) on data made here.</summary>
-<Collection("GraphWindow")>
 Public Class GraphDataJobsTests
 
     ''' <summary>Data.csv: DO and TEMP at S1 (three times, depths 0 and 2 m at the first), DO at S2, widths in LEW_Pct.</summary>
