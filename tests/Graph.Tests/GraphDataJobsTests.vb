@@ -28,11 +28,11 @@ Public Class GraphDataJobsTests
 
     ''' <summary>The graph window as the program starts it, in expert mode (no confirmations), with these tables open.</summary>
     Private Shared Function ShowGraph(ByVal ParamArray Tables() As clsTable) As frmGraph
-        ExpertMode = True
         Dim f As New frmGraph
         GraphForm = f
         f.Show()
         Application.DoEvents()
+        ExpertMode = True 'after Load, which reads it from the settings
         OpenTables.AddRange(Tables)
         f.EnableMenus() 'as Manage Series does
         Return f
@@ -363,6 +363,84 @@ Public Class GraphDataJobsTests
             Assert.Contains("Mean Value: 6.625", Notes)
         Finally
             StatsForm = Nothing
+            CloseGraph(f)
+        End Try
+    End Sub
+
+
+    ''' <summary>The series list beside the graph: unchecking hides the selected series, Remove takes it off the graph.</summary>
+    <Fact>
+    Public Sub SeriesListHidesAndRemoves()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            AddSeries(tbl, "S1", "DO")
+            AddSeries(tbl, "S2", "DO")
+            f.FillSeriesList()
+            Assert.Equal({"DO at S1", "DO at S2"}, f.lstSeries.Items.Cast(Of String).ToArray)
+            f.tabProperties.SelectedTab = f.TabPage4 'Series
+            f.lstSeries.SelectedIndex = 1
+            f.lstSeries.SetItemChecked(1, False)
+            Assert.False(ActiveGraphTab.Series(1).ZedCurve.IsVisible)
+            f.btnRemove.PerformClick()
+            Assert.Equal({"DO at S1"}, f.lstSeries.Items.Cast(Of String).ToArray)
+            Assert.Equal(1, ActiveGraphTab.Zed.GraphPane.CurveList.Count)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>Graph > Intervals: the histogram is rebinned into the number typed (S2 DO 4, 6, 7.5, 9 in 5 bins of width 1 from 4).</summary>
+    <Fact>
+    Public Sub HistogramIntervals()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Assert.True(f.ChangeGraphType(enumGraphType.Histogram))
+            Dim ser As clsSeries = AddSeries(tbl, "S2", "DO")
+            Using a As New Answer(Function(d As Form)
+                                      Dim tb As TextBox = d.Controls.OfType(Of TextBox).FirstOrDefault
+                                      If tb Is Nothing Then Return False
+                                      tb.Text = "5" : d.DialogResult = DialogResult.OK
+                                      Return True
+                                  End Function)
+                f.mnuGraphIntervals.PerformClick()
+                Assert.True(a.Done)
+            End Using
+            Assert.Equal(5, ActiveGraphTab.AnimationInfo.NumIntervals)
+            Dim Heights = Enumerable.Range(0, 5).Select(Function(i) ser.ZedCurve.Points(4 * i + 1).Y).ToArray
+            Assert.Equal({0.25, 0.25, 0.0, 0.25, 0.25}, Heights)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>File > Replace: the one open table is replaced by a database table picked in frmSelectTable; the series keep station and PCode.</summary>
+    <Fact>
+    Public Sub ReplaceTableKeepsSeries()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim db As String = MakeSdb()
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Dim ser As clsSeries = AddSeries(tbl, "S1", "DO")
+            Using a As New Answer(Function(d As Form)
+                                      If TypeOf d Is frmSelectTable Then Return False
+                                      d.DialogResult = DialogResult.Cancel 'the file browser frmSelectTable opens: the file is given below
+                                      Return True
+                                  End Function,
+                                  Answer.Dialog(Of frmSelectTable)(Sub(s)
+                                                                       GetType(frmSelectTable).GetMethod("FillTables", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(s, {db})
+                                                                       s.lstTables.SelectedItem = "Results"
+                                                                       s.btnOK.PerformClick()
+                                                                   End Sub))
+                f.mnuFileReplace.PerformClick()
+                Assert.True(a.Done)
+            End Using
+            Assert.Equal(1, OpenTables.Count)
+            Assert.Equal("Results", OpenTables(0).TableName)
+            Assert.Same(OpenTables(0), ser.Table)
+            Assert.Equal("(43831.25,6) (43832.5,5)", Pts(ser.ZedCurve))
+        Finally
             CloseGraph(f)
         End Try
     End Sub
