@@ -1,0 +1,448 @@
+Imports System.IO
+Imports Xunit
+Imports WRDB.Graph
+
+' The graph window tests share the program's globals (GraphForm, OpenTables) and Mono's printer list: one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>Data jobs of the graph window (open, close, series, graph types, ranges) on data made here.</summary>
+Public Class GraphDataJobsTests
+
+    ''' <summary>Data.csv: DO and TEMP at S1 (three times, depths 0 and 2 m at the first), DO at S2, widths in LEW_Pct.</summary>
+    Private Shared Function MakeCsv() As String
+        Dim dir As String = Path.Combine(Path.GetTempPath, "wrdbdata_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        File.WriteAllLines(Path.Combine(dir, "Data.csv"), {
+            "Station_ID,PCode,Date_Time,Result,RCode,Depth_M,LEW_Pct",
+            "S1,DO,2020-01-01 06:00,6,,0,10", "S1,DO,2020-01-01 06:00,4,,2,50", "S1,DO,2020-01-01 18:00,8,,0,10", "S1,DO,2020-01-02 12:00,5,,0,10",
+            "S1,TEMP,2020-01-01 06:00,10,,0,", "S1,TEMP,2020-01-01 18:00,12,,0,", "S1,TEMP,2020-01-02 12:00,11,,0,",
+            "S2,DO,2020-01-01 00:00,7.5,,0,", "S2,DO,2020-01-02 00:00,6,,0,", "S2,DO,2020-01-02 12:00,4,,0,", "S2,DO,2020-01-03 00:00,9,,0,"})
+        Return Path.Combine(dir, "Data.csv")
+    End Function
+
+    Private Shared Function CsvTable(ByVal FileName As String) As clsTable
+        Dim tbl As New clsTable("", True)
+        Assert.True(tbl.CreateDatabaseTable(Path.GetDirectoryName(FileName), Path.GetFileName(FileName)))
+        Return tbl
+    End Function
+
+    ''' <summary>The graph window as the program starts it, in expert mode (no confirmations), with these tables open.</summary>
+    Private Shared Function ShowGraph(ByVal ParamArray Tables() As clsTable) As frmGraph
+        Dim f As New frmGraph
+        GraphForm = f
+        f.Show()
+        Application.DoEvents()
+        ExpertMode = True 'after Load, which reads it from the settings
+        OpenTables.AddRange(Tables)
+        f.EnableMenus() 'as Manage Series does
+        Return f
+    End Function
+
+    Private Shared Sub CloseGraph(ByVal f As frmGraph)
+        OpenTables.Clear()
+        f.Dispose()
+        GraphForm = Nothing
+        ExpertMode = False
+    End Sub
+
+    Private Shared Function AddSeries(ByVal tbl As clsTable, ByVal sta As String, ByVal pcode As String, Optional ByVal dt As Date = Nothing, Optional ByVal win As enumTimeWindow = enumTimeWindow.All) As clsSeries
+        Assert.True(ActiveGraphTab.AddSeries(tbl, sta, pcode, dt, win, sta, pcode, "", clsSeries.enumYAxis.Left, clsSeries.enumYAxisIndex.Axis_1, True))
+        ActiveGraphTab.Refresh()
+        Return ActiveGraphTab.Series(ActiveGraphTab.Series.Count - 1)
+    End Function
+
+    Private Shared Function Pts(ByVal crv As ZedGraph.CurveItem) As String
+        Return String.Join(" ", Enumerable.Range(0, crv.NPts).Select(Function(i) String.Format("({0:0.###},{1:0.###})", crv.Points(i).X, crv.Points(i).Y)))
+    End Function
+
+    ''' <summary>Answers the modal dialogs opened by the code under test, in order, from a timer inside their modal loops.</summary>
+    Private Class Answer
+        Implements IDisposable
+        Private WithEvents tmr As New Timer With {.Interval = 150}
+        Private ReadOnly Steps As New Queue(Of Func(Of Form, Boolean))
+        Friend Sub New(ByVal ParamArray _Steps As Func(Of Form, Boolean)())
+            For Each s In _Steps : Steps.Enqueue(s) : Next
+            tmr.Start()
+        End Sub
+        Friend ReadOnly Property Done As Boolean
+            Get
+                Return Steps.Count = 0
+            End Get
+        End Property
+        Private Sub tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmr.Tick
+            Dim top As Form = Nothing
+            For Each f As Form In Application.OpenForms
+                If f.Visible AndAlso f.Modal Then top = f
+            Next
+            If top IsNot Nothing AndAlso Steps.Count > 0 AndAlso Steps.Peek()(top) Then Steps.Dequeue()
+        End Sub
+        Friend Shared Function Dialog(Of T As Form)(ByVal act As Action(Of T)) As Func(Of Form, Boolean)
+            Return Function(f As Form)
+                       If Not TypeOf f Is T Then Return False
+                       act(DirectCast(f, T))
+                       Return True
+                   End Function
+        End Function
+        Public Sub Dispose() Implements IDisposable.Dispose
+            tmr.Dispose()
+        End Sub
+    End Class
+
+    ''' <summary>Tools > Manage Series: a station and PCode picked in frmSeries are added to the graph and listed.</summary>
+    <Fact>
+    Public Sub ManageSeriesAddsPickedSeries()
+        Dim f As frmGraph = ShowGraph(CsvTable(MakeCsv()))
+        Try
+            Using New Answer(Answer.Dialog(Of frmSeries)(Sub(s)
+                                                             s.lstFiles.SelectedIndex = 0
+                                                             Application.DoEvents()
+                                                             s.lstStations.ClearSelected() : s.lstStations.SelectedItem = "S2"
+                                                             s.lstPCodes.ClearSelected() : s.lstPCodes.SelectedItem = "DO"
+                                                             s.btnAddLeft.PerformClick()
+                                                             s.btnClose.PerformClick()
+                                                         End Sub))
+                f.mnuToolsManage.PerformClick()
+            End Using
+            Assert.Equal(1, ActiveGraphTab.Series.Count)
+            Assert.Equal("(43831,7.5) (43832,6) (43832.5,4) (43833,9)", Pts(ActiveGraphTab.Series(0).ZedCurve))
+            Assert.Equal(1, f.lstSeries.Items.Count)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>Data.sdb, an SQLite database: table Results (S1 DO twice, S2 DO once) and PCodes (DO criteria 5 to 8).</summary>
+    Private Shared Function MakeSdb() As String
+        Dim db As String = Path.ChangeExtension(MakeCsv(), ".sdb")
+        Using cn As New System.Data.SQLite.SQLiteConnection("Data Source=" & db)
+            cn.Open()
+            Using cmd As New System.Data.SQLite.SQLiteCommand("CREATE TABLE Results (Station_ID TEXT, PCode TEXT, Date_Time DATETIME, Result DOUBLE, RCode TEXT);" &
+                "INSERT INTO Results VALUES ('S1','DO','2020-01-01 06:00:00',6,NULL),('S1','DO','2020-01-02 12:00:00',5,NULL),('S2','DO','2020-01-01 00:00:00',7.5,NULL);" &
+                "CREATE TABLE PCodes (PCode TEXT, Anal_Name TEXT, Units TEXT, Det_Limit DOUBLE, Min_Criteria DOUBLE, Max_Criteria DOUBLE);" &
+                "INSERT INTO PCodes VALUES ('DO','Dissolved Oxygen','mg/L',0.1,5,8)", cn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        Return db
+    End Function
+
+    ''' <summary>File > Open of an SQLite database: frmSelectTable lists its tables and opens the picked one, drawn as a time series.</summary>
+    <Fact>
+    Public Sub OpenSQLiteDatabaseTable()
+        Dim db As String = MakeSdb()
+        Dim sel As New frmSelectTable(db, True)
+        sel.Show()
+        Application.DoEvents()
+        Assert.Equal({"Pcodes", "Results"}, sel.lstTables.Items.Cast(Of String).ToArray)
+        sel.lstTables.SelectedItem = "Results"
+        sel.btnOK.PerformClick()
+        Assert.Equal(DialogResult.OK, sel.DialogResult)
+        Dim f As frmGraph = ShowGraph(sel.SelectedTables(0))
+        Try
+            Assert.Equal({"S1", "S2"}, OpenTables(0).GetStationList("").ToArray)
+            Dim ser As clsSeries = AddSeries(OpenTables(0), "S1", "DO")
+            Assert.Equal("(43831.25,6) (43832.5,5)", Pts(ser.ZedCurve))
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+
+    ''' <summary>model.bmd: DO and River Mile at Seg1 (RM 10) and Seg2 (RM 5), two hourly times; DO = 6 + t + s.</summary>
+    Private Shared Function MakeBMD() As String
+        Dim fn As String = Path.ChangeExtension(MakeCsv(), ".bmd")
+        Dim b As New WRDB.DataSource.clsBMD(fn, True, 2020, True, 2, 2, 2)
+        b.VarName(0) = "DO" : b.VarUnits(0) = "mg/L"
+        b.VarName(1) = "River Mile" : b.VarUnits(1) = "mi"
+        b.SegmentName(0) = "Seg1" : b.SegmentName(1) = "Seg2"
+        For t As Integer = 0 To 1
+            b.Time(t) = #1/1/2020#.AddHours(t)
+            For s As Integer = 0 To 1
+                b.Conc(0, s, t) = CSng(6 + t + s)
+                b.Conc(1, s, t) = CSng(10 - 5 * s)
+            Next
+        Next
+        b.Close()
+        Return fn
+    End Function
+
+    ''' <summary>A BMD model file drawn as a longitudinal profile by river mile, then versus segment number, then a river-mile range.</summary>
+    <Fact>
+    Public Sub BMDLongitudinalProfilePlotVersusAndRiverMileRange()
+        Dim tbl As New clsTable("", True)
+        Assert.True(tbl.CreateBMDTable(MakeBMD()))
+        Assert.Equal({"DO"}, tbl.GetPCodeList("").ToArray)
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Assert.True(f.ChangeGraphType(enumGraphType.LongProfile))
+            Dim ser As clsSeries = AddSeries(tbl, "All Branches", "DO", #1/1/2020 1:00:00 AM#)
+            Assert.Equal("(10,7) (5,8)", Pts(ser.ZedCurve))
+            f.mnuGraphPlotVersus.DropDownItems(1).PerformClick() 'Segment Number
+            Assert.Equal("(1,7) (2,8)", Pts(ser.ZedCurve))
+            Assert.Equal("Segment Number", ActiveGraphTab.Zed.GraphPane.XAxis.Title.Text)
+            f.mnuGraphPlotVersus.DropDownItems(0).PerformClick() 'River Mile
+            Assert.Equal("(10,7) (5,8)", Pts(ser.ZedCurve))
+            Dim Max As Double = ActiveGraphTab.Zed.GraphPane.XAxis.Scale.Max
+            f.mnuGraphRMileRange.DropDownItems(4).PerformClick() '5 miles
+            Assert.Equal(Max - 5, ActiveGraphTab.Zed.GraphPane.XAxis.Scale.Min)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+
+    ''' <summary>Draws one series on a graph of the given type from Data.csv and returns its curve's points.</summary>
+    Private Shared Function Draw(ByVal Type As enumGraphType, ByVal sta As String, ByVal pcode As String, Optional ByVal dt As Date = Nothing, Optional ByVal win As enumTimeWindow = enumTimeWindow.All, Optional ByVal Setup As Action(Of clsSeries) = Nothing) As String
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Assert.True(f.ChangeGraphType(Type))
+            Assert.Equal(Type, ActiveGraphTab.GraphType)
+            Dim ser As clsSeries = AddSeries(tbl, sta, pcode, dt, win)
+            If Setup IsNot Nothing Then Setup(ser) : ser.GetData()
+            Return Pts(ser.ZedCurve)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Function
+
+    ''' <summary>Depth profile: S1 DO at 6:00 at 0 m and 2 m, value on X and depth on Y.</summary>
+    <Fact>
+    Public Sub DepthProfileDrawn()
+        Assert.Equal("(6,0) (4,2)", Draw(enumGraphType.Depth, "S1", "DO", #1/1/2020 6:00:00 AM#, enumTimeWindow._1_Hour))
+    End Sub
+
+    ''' <summary>Width profile: S1 DO at 6:00 across the channel (LEW %) on X.</summary>
+    <Fact>
+    Public Sub WidthProfileDrawn()
+        Assert.Equal("(10,6) (50,4)", Draw(enumGraphType.Width, "S1", "DO", #1/1/2020 6:00:00 AM#, enumTimeWindow._1_Hour))
+    End Sub
+
+    ''' <summary>Scatter: S1 DO (Y) paired in time with S1 TEMP (X).</summary>
+    <Fact>
+    Public Sub ScatterPairsInTime()
+        Assert.Equal("(10,6) (12,8) (11,5)", Draw(enumGraphType.Scatter, "S1", "DO", Nothing, enumTimeWindow._1_Hour,
+                                                Sub(s) DirectCast(s, clsSeriesScatter).PCodeX = "TEMP"))
+    End Sub
+
+    ''' <summary>Histogram: S2 DO (4, 6, 7.5, 9) in the default number of bins, as fractions of the count.</summary>
+    <Fact>
+    Public Sub HistogramDrawn()
+        Dim p As String = Draw(enumGraphType.Histogram, "S2", "DO")
+        Assert.StartsWith("(4,0) (4,0.25) ", p)
+    End Sub
+
+    ''' <summary>Probability: S2 DO sorted, at z of the plotting positions 1/5 .. 4/5.</summary>
+    <Fact>
+    Public Sub ProbabilityDrawn()
+        Assert.Equal("(-0.842,4) (-0.253,6) (0.253,7.5) (0.842,9)", Draw(enumGraphType.Probability, "S2", "DO"))
+    End Sub
+
+    ''' <summary>Load/flow duration: S2 DO against percent of values at or above.</summary>
+    <Fact>
+    Public Sub LoadDurationDrawn()
+        Assert.Equal("(100,4) (66.667,6) (33.333,7.5) (0,9)", Draw(enumGraphType.FlowDuration, "S2", "DO"))
+    End Sub
+
+
+    ''' <summary>Graph > Time Window: a scatter of S2 DO against S1 TEMP pairs one point within an hour, three within a day.</summary>
+    <Fact>
+    Public Sub TimeWindowWidensScatterPairing()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Assert.True(f.ChangeGraphType(enumGraphType.Scatter))
+            Dim ser As clsSeriesScatter = AddSeries(tbl, "S2", "DO", Nothing, enumTimeWindow._1_Hour)
+            ser.StationIDX = "S1" : ser.PCodeX = "TEMP" : ser.GetData()
+            Assert.Equal("(11,4)", Pts(ser.ZedCurve))
+            f.mnuGraphTimeWindow.DropDownItems(enumTimeWindow._1_Day).PerformClick()
+            Assert.Equal(enumTimeWindow._1_Day, ActiveGraphTab.AnimationInfo.TimeWindow)
+            Assert.Equal("(10,7.5) (12,6) (11,4)", Pts(ser.ZedCurve))
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>Graph > Time Range: the date axis keeps its start and spans the chosen range (1 day).</summary>
+    <Fact>
+    Public Sub TimeRangeSetsDateAxisSpan()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            AddSeries(tbl, "S2", "DO")
+            Dim Min As Double = ActiveGraphTab.Zed.GraphPane.XAxis.Scale.Min
+            f.mnuGraphTimeRange.DropDownItems(2).PerformClick()
+            Assert.Equal(Min, ActiveGraphTab.Zed.GraphPane.XAxis.Scale.Min)
+            Assert.Equal(Min + 1, ActiveGraphTab.Zed.GraphPane.XAxis.Scale.Max)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>Graph > Date/Time (frmSelectDate): picking another sample time redraws the depth profile at it.</summary>
+    <Fact>
+    Public Sub DateTimePickedRedrawsDepthProfile()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Assert.True(f.ChangeGraphType(enumGraphType.Depth))
+            Dim ser As clsSeries = AddSeries(tbl, "S1", "DO", #1/1/2020 6:00:00 PM#, enumTimeWindow._1_Hour)
+            Assert.Equal("(8,0)", Pts(ser.ZedCurve))
+            Dim Dates() As String = Nothing
+            Using a As New Answer(Answer.Dialog(Of frmSelectDate)(Sub(d)
+                                                                      Dates = d.lstDate.Items.Cast(Of String).ToArray
+                                                                      d.lstDate.SelectedIndex = 0
+                                                                      d.btnClose.PerformClick()
+                                                                  End Sub))
+                f.mnuGraphDateTime.PerformClick()
+                Assert.True(a.Done)
+            End Using
+            Assert.Equal(3, Dates.Length)
+            Assert.Equal(#1/1/2020 6:00:00 AM#, ActiveGraphTab.AnimationInfo.DateTime)
+            Assert.Equal("(6,0) (4,2)", Pts(ser.ZedCurve))
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>File > Close: the table picked in frmClose is closed and its series leave every tab.</summary>
+    <Fact>
+    Public Sub CloseTableRemovesItsSeries()
+        Dim t1 As clsTable = CsvTable(MakeCsv()), t2 As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(t1, t2)
+        Try
+            AddSeries(t1, "S1", "DO")
+            AddSeries(t2, "S2", "DO")
+            Using a As New Answer(Answer.Dialog(Of frmClose)(Sub(c)
+                                                                 c.lstTables.SetSelected(0, True)
+                                                                 c.DialogResult = DialogResult.OK
+                                                             End Sub))
+                f.mnuFileClose.PerformClick()
+                Assert.True(a.Done)
+            End Using
+            Assert.Equal({t2}, OpenTables.ToArray)
+            Assert.Equal(1, ActiveGraphTab.Series.Count)
+            Assert.Same(t2, ActiveGraphTab.Series(0).Table)
+            Assert.Equal(1, ActiveGraphTab.Zed.GraphPane.CurveList.Count)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+
+    ''' <summary>Tools > Annotate > Limits: the PCode's criteria (the database's PCodes table, through 006 clsCriteria) become a limits series at 5 and 8.</summary>
+    <Fact>
+    Public Sub AnnotateLimitsFromPCodeCriteria()
+        Dim tbl As New clsTable("", True)
+        Assert.True(tbl.CreateDatabaseTable(MakeSdb(), "Results"))
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            AddSeries(tbl, "S1", "DO")
+            Using New Answer(Answer.Dialog(Of frmInfoMsg)(Sub(m) m.DialogResult = DialogResult.OK))
+                f.mnuToolsAnnotateLimits.PerformClick()
+            End Using
+            Assert.Equal(2, ActiveGraphTab.Series.Count)
+            Dim lim As ZedGraph.CurveItem = ActiveGraphTab.Series(1).ZedCurve
+            Dim Ys = Enumerable.Range(0, lim.NPts).Select(Function(i) lim.Points(i).Y).Where(Function(y) y < Double.MaxValue).Distinct.ToArray
+            Assert.Equal({5.0, 8.0}, Ys)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>Tools > Annotate > Statistics: the statistics of the series are placed on the graph as a note.</summary>
+    <Fact>
+    Public Sub AnnotateStatisticsAddsNote()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            AddSeries(tbl, "S2", "DO")
+            f.mnuToolsAnnotateStats.PerformClick()
+            Dim Notes As String = String.Join("|", ActiveGraphTab.Zed.GraphPane.GraphObjList.OfType(Of ZedGraph.TextObj).Select(Function(t) t.Text))
+            Assert.Contains("Count: 4", Notes)
+            Assert.Contains("Mean Value: 6.625", Notes)
+        Finally
+            StatsForm = Nothing
+            CloseGraph(f)
+        End Try
+    End Sub
+
+
+    ''' <summary>The series list beside the graph: unchecking hides the selected series, Remove takes it off the graph.</summary>
+    <Fact>
+    Public Sub SeriesListHidesAndRemoves()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            AddSeries(tbl, "S1", "DO")
+            AddSeries(tbl, "S2", "DO")
+            f.FillSeriesList()
+            Assert.Equal({"DO at S1", "DO at S2"}, f.lstSeries.Items.Cast(Of String).ToArray)
+            f.tabProperties.SelectedTab = f.TabPage4 'Series
+            f.lstSeries.SelectedIndex = 1
+            f.lstSeries.SetItemChecked(1, False)
+            Assert.False(ActiveGraphTab.Series(1).ZedCurve.IsVisible)
+            f.btnRemove.PerformClick()
+            Assert.Equal({"DO at S1"}, f.lstSeries.Items.Cast(Of String).ToArray)
+            Assert.Equal(1, ActiveGraphTab.Zed.GraphPane.CurveList.Count)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>Graph > Intervals: the histogram is rebinned into the number typed (S2 DO 4, 6, 7.5, 9 in 5 bins of width 1 from 4).</summary>
+    <Fact>
+    Public Sub HistogramIntervals()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Assert.True(f.ChangeGraphType(enumGraphType.Histogram))
+            Dim ser As clsSeries = AddSeries(tbl, "S2", "DO")
+            Using a As New Answer(Function(d As Form)
+                                      Dim tb As TextBox = d.Controls.OfType(Of TextBox).FirstOrDefault
+                                      If tb Is Nothing Then Return False
+                                      tb.Text = "5" : d.DialogResult = DialogResult.OK
+                                      Return True
+                                  End Function)
+                f.mnuGraphIntervals.PerformClick()
+                Assert.True(a.Done)
+            End Using
+            Assert.Equal(5, ActiveGraphTab.AnimationInfo.NumIntervals)
+            Dim Heights = Enumerable.Range(0, 5).Select(Function(i) ser.ZedCurve.Points(4 * i + 1).Y).ToArray
+            Assert.Equal({0.25, 0.25, 0.0, 0.25, 0.25}, Heights)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>File > Replace: the one open table is replaced by a database table picked in frmSelectTable; the series keep station and PCode.</summary>
+    <Fact>
+    Public Sub ReplaceTableKeepsSeries()
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim db As String = MakeSdb()
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Dim ser As clsSeries = AddSeries(tbl, "S1", "DO")
+            Using a As New Answer(Function(d As Form)
+                                      If TypeOf d Is frmSelectTable Then Return False
+                                      d.DialogResult = DialogResult.Cancel 'the file browser frmSelectTable opens: the file is given below
+                                      Return True
+                                  End Function,
+                                  Answer.Dialog(Of frmSelectTable)(Sub(s)
+                                                                       GetType(frmSelectTable).GetMethod("FillTables", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(s, {db})
+                                                                       s.lstTables.SelectedItem = "Results"
+                                                                       s.btnOK.PerformClick()
+                                                                   End Sub))
+                f.mnuFileReplace.PerformClick()
+                Assert.True(a.Done)
+            End Using
+            Assert.Equal(1, OpenTables.Count)
+            Assert.Equal("Results", OpenTables(0).TableName)
+            Assert.Same(OpenTables(0), ser.Table)
+            Assert.Equal("(43831.25,6) (43832.5,5)", Pts(ser.ZedCurve))
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+End Class
