@@ -2,8 +2,6 @@ Imports System.IO
 Imports Xunit
 Imports WRDB.Graph
 
-' The graph window tests share the program's globals (GraphForm, OpenTables) and Mono's printer list: one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>Data jobs of the graph window (open, close, series, graph types, ranges) on data made here.</summary>
 Public Class GraphDataJobsTests
