@@ -91,7 +91,7 @@ Partial Public Class frmGraph
     Private Sub AddGraphTab(ByVal NewTab As TabPage)
         Try
             Dim DefaultFile As String = My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & "\Default.graph"
-            Dim NewGraphControl As New ZedGraph.ZedGraphControl
+            Dim NewGraphControl As New ZedGraphControlMono
             With NewGraphControl
                 .Dock = DockStyle.Fill
             End With
@@ -99,7 +99,9 @@ Partial Public Class frmGraph
             Call HelpProvider1.SetShowHelp(NewGraphControl, True)
             With NewTab
                 ' Selecting the page fires SelectedIndexChanged before Tag is set below. That
-                ' handler exits early on a Nothing Tag.
+                ' handler exits early on a Nothing Tag. A page inserted at the selected index is
+                ' deselected first, or Mono keeps showing the page that was there.
+                If TabGraph.SelectedIndex = TabGraph.TabCount - 2 Then TabGraph.SelectedIndex = -1
                 TabGraph.SelectedIndex = TabGraph.TabCount - 2
                 .ImageIndex = 0
                 .Controls.Add(NewGraphControl)
@@ -444,6 +446,8 @@ Partial Public Class frmGraph
             ActiveGraphTab.AnimationInfo.ToolbarVisible = tbAnim.Visible
         End If
         trkAnim.Visible = tbAnim.Visible
+        'the slider lies on the toolbar up to its buttons (Mono leaves a hidden anchored control where it was)
+        If tbAnim.Visible Then trkAnim.SetBounds(0, tbAnim.Top, tbAnimBeg.Bounds.Left, tbAnim.Height)
         mnuToolbarAnim.Checked = tbAnim.Visible
         mnuTbAnim.Checked = tbAnim.Visible
     End Sub
