@@ -238,6 +238,11 @@ Public Class CalibrationTests
             Assert.Equal({"DO"}, p.lstParametersMeas.ToArray)
             Assert.Equal("J=6", f.cboBranch.Text)
             Assert.Equal(1, f.lstStationsAgg.Items.Count)
+            'the cell range picked for the active station's parameters (GetCheckedStations): I 2 to 3 at J 5
+            f.cboEFDCMinI.SelectedIndex = 0 : f.cboEFDCMaxI.SelectedIndex = 1
+            f.cboEFDCMinJ.SelectedIndex = 0 : f.cboEFDCMaxJ.SelectedIndex = 0
+            Raise(f, "cboEFDC_SelectedIndexCommitted")
+            Assert.Equal({"I=  2 J=  5", "I=  3 J=  5"}, c.dictBranches("J=6").dictStations("I=  3 J=  6").dictParameters("DO").lstStationsSim.ToArray)
         Finally
             OpenTables.Clear()
             f.Dispose()
