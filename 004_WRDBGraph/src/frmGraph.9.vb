@@ -571,7 +571,7 @@ Partial Public Class frmGraph
                 ' the same extension as DataSource.
                 Select Case Table.TableType
                     Case clsTable.enumTableType.DBF
-                        sDataSource = Table.DataSource
+                        sDataSource = Table.DataSource & Table.TableFile 'a folder table's file (DBF, CSV and TXT are one kind)
                     Case clsTable.enumTableType.CSV
                         sDataSource = IO.Path.GetDirectoryName(Table.DataSource)
                     Case clsTable.enumTableType.WRDBData

@@ -45,7 +45,7 @@ Public Class GraphViewJobsTests
     End Sub
 
     Friend Shared Sub CloseGraph(ByVal f As frmGraph)
-        OpenTables.Clear()
+        If OpenTables IsNot Nothing Then OpenTables.Clear()
         f.Dispose()
         GraphForm = Nothing
     End Sub
@@ -324,6 +324,115 @@ Public Class GraphViewJobsTests
             End Using
             Assert.Empty(d.Messages)
             Assert.True(Clipboard.ContainsImage) '(Mono's X11 clipboard does not give it back to the same program)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>An open-file dialog: type the full path and press Open.</summary>
+    Private Shared Function OpenFile(ByVal FileName As String) As Func(Of Form, Boolean)
+        Return Function(m As Form)
+                   Dim open As Button = DialogDriver.AllControls(m).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Open")
+                   If open Is Nothing Then Return False
+                   DialogDriver.AllControls(m).OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = FileName
+                   open.PerformClick()
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>File > Save As names the file; after File > New, Open Last and the Recent Files list bring the graph back.</summary>
+    <Fact>
+    Public Sub SaveAsOpenLastAndRecent()
+        Dim dir As String = MakeDataFolder()
+        Dim FileName As String = Path.Combine(dir, "Saved.graph")
+        Dim f As frmGraph = ShowGraph(dir)
+        Try
+            Dim Saved As String = Curves()
+            Using New DialogDriver(DialogDriver.SaveAs(FileName))
+                f.mnuFileSaveGroupAs.PerformClick()
+            End Using
+            Assert.True(File.Exists(FileName))
+            Assert.Equal(FileName, GroupFileName)
+            Assert.StartsWith("Saved.graph - ", f.Text)
+            For Each Reopen As Action In {Sub() f.mnuFileOpenLast.PerformClick(), Sub() f.mnuFileRecent.DropDownItems(0).PerformClick()}
+                'No to a save prompt if one comes (Open Last marks the graph changed), then no template
+                Using New DialogDriver(Function(m As Form)
+                                           m.DialogResult = If(m.GetType.Name.Contains("MessageBox"), DialogResult.No, DialogResult.Cancel)
+                                           Return m.DialogResult = DialogResult.Cancel
+                                       End Function)
+                    f.mnuFileNew.PerformClick()
+                End Using
+                Assert.Equal(0, ActiveGraphTab.Series.Count)
+                Assert.Equal("", GroupFileName)
+                Reopen()
+                Assert.Equal(FileName, GroupFileName)
+                Assert.Equal(1, OpenTables.Count)
+                Assert.Equal(Saved, Curves())
+            Next
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>File > Open of a .graph file loads it.</summary>
+    <Fact>
+    Public Sub OpenGraphFile()
+        Dim dir As String = MakeDataFolder()
+        Dim FileName As String = Path.Combine(dir, "Opened.graph")
+        Dim f As frmGraph = ShowGraph(dir), Saved As String = Curves()
+        f.SaveSettings(FileName)
+        CloseGraph(f)
+        f = New frmGraph
+        GraphForm = f
+        Try
+            f.Show()
+            Application.DoEvents()
+            Using New DialogDriver(OpenFile(FileName))
+                f.mnuFileOpenGroup.PerformClick()
+            End Using
+            Assert.Equal(FileName, GroupFileName)
+            Assert.Equal(Saved, Curves())
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>File > Send to Archive zips the graph file with the data file it uses.</summary>
+    <Fact>
+    Public Sub ArchiveGraphAndData()
+        Dim dir As String = MakeDataFolder()
+        Dim ZipName As String = Path.Combine(dir, "Archive.zip")
+        Dim f As frmGraph = ShowGraph(dir)
+        Try
+            GroupFileName = Path.Combine(dir, "Test.graph")
+            f.mnuFileSaveGroup.PerformClick()
+            Dim d As New DialogDriver(DialogDriver.SaveAs(ZipName), Answer(DialogResult.OK, False))
+            Using d
+                f.mnuFileArchive.PerformClick()
+            End Using
+            Assert.True(d.Done)
+            Using z As New ICSharpCode.SharpZipLib.Zip.ZipFile(ZipName)
+                Dim Names As List(Of String) = z.Cast(Of ICSharpCode.SharpZipLib.Zip.ZipEntry).Select(Function(en) Path.GetFileName(en.Name)).ToList
+                Assert.Equal({"Data.csv", "Test.graph"}, Names.OrderBy(Function(n) n).ToArray)
+            End Using
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+    ''' <summary>File > Exit of a changed graph: Yes saves it before the window closes.</summary>
+    <Fact>
+    Public Sub ExitSavesOnYes()
+        Dim dir As String = MakeDataFolder()
+        Dim f As frmGraph = ShowGraph(dir)
+        Try
+            GroupFileName = Path.Combine(dir, "Exit.graph")
+            f.mnuViewLegend.PerformClick()
+            Using New DialogDriver(Answer(DialogResult.Yes, True))
+                f.mnuFileExit.PerformClick()
+            End Using
+            Assert.True(File.Exists(GroupFileName))
+            Assert.False(f.Visible)
         Finally
             CloseGraph(f)
         End Try
