@@ -60,6 +60,7 @@ Public Class GraphDataJobsTests
         Implements IDisposable
         Private WithEvents tmr As New Timer With {.Interval = 150}
         Private ReadOnly Steps As New Queue(Of Func(Of Form, Boolean))
+        Private Busy As Boolean
         Friend Sub New(ByVal ParamArray _Steps As Func(Of Form, Boolean)())
             For Each s In _Steps : Steps.Enqueue(s) : Next
             tmr.Start()
@@ -70,16 +71,31 @@ Public Class GraphDataJobsTests
             End Get
         End Property
         Private Sub tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmr.Tick
+            If Busy Then Exit Sub 'a step's own dialogs tick here too; another Answer answers them
             Dim top As Form = Nothing
             For Each f As Form In Application.OpenForms
                 If f.Visible AndAlso f.Modal Then top = f
             Next
-            If top IsNot Nothing AndAlso Steps.Count > 0 AndAlso Steps.Peek()(top) Then Steps.Dequeue()
+            Busy = True
+            Try
+                If top IsNot Nothing AndAlso Steps.Count > 0 AndAlso Steps.Peek()(top) Then Steps.Dequeue()
+            Finally
+                Busy = False
+            End Try
         End Sub
         Friend Shared Function Dialog(Of T As Form)(ByVal act As Action(Of T)) As Func(Of Form, Boolean)
             Return Function(f As Form)
                        If Not TypeOf f Is T Then Return False
                        act(DirectCast(f, T))
+                       Return True
+                   End Function
+        End Function
+        ''' <summary>An InputBox: type the answer and press OK.</summary>
+        Friend Shared Function Input(ByVal Text As String) As Func(Of Form, Boolean)
+            Return Function(d As Form)
+                       Dim tb As TextBox = d.Controls.OfType(Of TextBox).FirstOrDefault
+                       If tb Is Nothing Then Return False
+                       tb.Text = Text : d.DialogResult = DialogResult.OK
                        Return True
                    End Function
         End Function
@@ -398,12 +414,7 @@ Public Class GraphDataJobsTests
         Try
             Assert.True(f.ChangeGraphType(enumGraphType.Histogram))
             Dim ser As clsSeries = AddSeries(tbl, "S2", "DO")
-            Using a As New Answer(Function(d As Form)
-                                      Dim tb As TextBox = d.Controls.OfType(Of TextBox).FirstOrDefault
-                                      If tb Is Nothing Then Return False
-                                      tb.Text = "5" : d.DialogResult = DialogResult.OK
-                                      Return True
-                                  End Function)
+            Using a As New Answer(Answer.Input("5"))
                 f.mnuGraphIntervals.PerformClick()
                 Assert.True(a.Done)
             End Using
@@ -443,6 +454,65 @@ Public Class GraphDataJobsTests
         Finally
             CloseGraph(f)
         End Try
+    End Sub
+
+
+    ''' <summary>Opens Tools > Manage Series on a graph of the given type, adds the station and PCode, runs Calc, closes; returns the calculated series.</summary>
+    Private Shared Function Calculate(ByVal Type As enumGraphType, ByVal sta As String, ByVal pcode As String, ByVal Calc As Action(Of frmSeries)) As clsSeries
+        Dim tbl As clsTable = CsvTable(MakeCsv())
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Assert.True(f.ChangeGraphType(Type))
+            AlreadyPromptedAddScatter = True
+            Using a As New Answer(Answer.Dialog(Of frmSeries)(Sub(s)
+                                                                  s.lstFiles.SelectedIndex = 0
+                                                                  s.lstStations.ClearSelected() : s.lstStations.SelectedItem = sta
+                                                                  s.lstPCodes.ClearSelected() : s.lstPCodes.SelectedItem = pcode
+                                                                  s.btnAddLeft.PerformClick()
+                                                                  Calc(s)
+                                                                  s.btnClose.PerformClick()
+                                                              End Sub))
+                f.mnuToolsManage.PerformClick()
+                Assert.True(a.Done)
+            End Using
+            Assert.Equal(2, ActiveGraphTab.Series.Count)
+            Assert.True(ActiveGraphTab.Series(1).IsCalc)
+            Return ActiveGraphTab.Series(1)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Function
+
+    ''' <summary>Manage Series > Calculate > Constant: a line at the value typed across the series' time span.</summary>
+    <Fact>
+    Public Sub CalculatedConstantSeries()
+        Dim c As clsSeries = Calculate(enumGraphType.TimeSeries, "S2", "DO", Sub(s)
+                                                                              Using New Answer(Answer.Input("5"))
+                                                                                  s.mnuCalcConst.PerformClick()
+                                                                              End Using
+                                                                          End Sub)
+        Assert.Equal("(43831,5) (43833,5)", Pts(c.ZedCurve))
+    End Sub
+
+    ''' <summary>Manage Series > Calculate > Linear fit of a scatter of S1 DO on S1 TEMP: slope 1, intercept 6.333 - 11.</summary>
+    <Fact>
+    Public Sub ScatterLinearCurveFit()
+        Dim c As clsSeries = Calculate(enumGraphType.Scatter, "S1", "DO", Sub(s)
+                                                                             Dim ser As clsSeriesScatter = ActiveGraphTab.Series(0)
+                                                                             ser.PCodeX = "TEMP" : ser.GetData()
+                                                                             s.mnuCalcScatterLinear.PerformClick()
+                                                                         End Sub)
+        Assert.Contains("Slope = 1.000", c.StatsText)
+        Assert.Contains("Intercept = -4.667", c.StatsText)
+        Assert.Equal(10 - 4.6666667, c.ZedCurve.Points(0).Y, 5) 'the line at X = 10
+    End Sub
+
+    ''' <summary>Manage Series > Calculate > Normal probability fit of S2 DO (4, 6, 7.5, 9): mean 6.625, standard deviation 2.136.</summary>
+    <Fact>
+    Public Sub NormalProbabilityFit()
+        Dim c As clsSeries = Calculate(enumGraphType.Probability, "S2", "DO", Sub(s) s.mnuCalcProbNormal.PerformClick())
+        Assert.Contains("Mean = 6.625", c.StatsText)
+        Assert.Contains("Std Dev = 2.136", c.StatsText)
     End Sub
 
 End Class
