@@ -515,4 +515,40 @@ Public Class GraphDataJobsTests
         Assert.Contains("Std Dev = 2.136", c.StatsText)
     End Sub
 
+
+    ''' <summary>File > Manage External Databases opens the connection manager (009); a table of a connection made there
+    ''' (an outside SQLite table in WRDB fields) opens as a graph table and is drawn.</summary>
+    <Fact>
+    Public Sub ExternalConnectionTableDrawn()
+        Dim db As String = MakeSdb()
+        Dim Cfg As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.GetDirectoryName(db)) 'the WRDB settings file of this test
+        Dim f As frmGraph = ShowGraph()
+        Try
+            Dim Ini As New WRDB.Project.clsWRDBIniFile
+            Ini.ConnectionInfo("Lab") = New WRDB.Project.clsConnection("Lab", WRDB.DBProviders.clsDB.enumDBType.SQLite, db, "", "", "")
+            Ini.TableMappingInfo("Lab", "Res") = New WRDB.Project.clsTableMapping("Res") With {.TableName = "Results", .BypassMapping = True}
+            Ini.Save()
+            Dim Title As String = ""
+            Using a As New Answer(Function(d As Form)
+                                      If TypeOf d Is frmInfoMsg Then d.DialogResult = DialogResult.OK : Return False
+                                      If Not d.GetType.FullName.StartsWith("WRDB.External") Then Return False
+                                      Title = d.Text : d.Close()
+                                      Return True
+                                  End Function)
+                f.mnuFileOpenExternal.PerformClick()
+                Assert.True(a.Done)
+            End Using
+            Assert.Equal("Manage External Connections", Title)
+
+            Dim tbl As New clsTable("", True)
+            Assert.True(tbl.CreateExternalTable("Lab", "Res"))
+            OpenTables.Add(tbl)
+            Assert.Equal("(43831.25,6) (43832.5,5)", Pts(AddSeries(tbl, "S1", "DO").ZedCurve))
+        Finally
+            CloseGraph(f)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Cfg)
+        End Try
+    End Sub
+
 End Class
