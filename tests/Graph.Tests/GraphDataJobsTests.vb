@@ -551,4 +551,22 @@ Public Class GraphDataJobsTests
         End Try
     End Sub
 
+
+    ''' <summary>File > Open of a data file read by 003's readers (an LSPC weather .air file) drawn as a time series.</summary>
+    <Fact>
+    Public Sub OpenAirDataFile()
+        Dim fn As String = Path.Combine(Path.GetDirectoryName(MakeCsv()), "gage1.air")
+        File.WriteAllLines(fn, {"c LSPC weather", "c Label       Description", "c AIRTEMP                 deg F", "c PREC                    in", "",
+                                "c DATE/TIME             VALUES", "c yr mo dy hr mi", "a 2002 01 01 01 00 10.5 0.1", "a 2002 01 01 24 00 12.5 0.0"})
+        Dim tbl As New clsTable("", True)
+        Assert.True(tbl.CreateWRDBDataTable(fn))
+        Assert.Equal({"gage1"}, tbl.GetStationList("").ToArray)
+        Dim f As frmGraph = ShowGraph(tbl)
+        Try
+            Assert.Equal(String.Format("({0:0.###},10.5) ({1},12.5)", #1/1/2002 1:00:00 AM#.ToOADate, #1/2/2002#.ToOADate), Pts(AddSeries(tbl, "gage1", "AIRTEMP").ZedCurve))
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
 End Class
