@@ -106,4 +106,24 @@ Public Class GraphProjectJobsTests
         End Try
     End Sub
 
+    ''' <summary>Tools > Annotate Titles: the tab's title becomes the template with the Branch ID of the series' station from the project's Stations table.</summary>
+    <Fact>
+    Public Sub AnnotateTitlesFromStationsBranch()
+        Dim f As frmGraph = ShowGraph(ProjectTable())
+        Try
+            Assert.True(ActiveGraphTab.AddSeries(OpenTables(0), "S1", "DO", Nothing, enumTimeWindow.All, "S1", "DO", "", clsSeries.enumYAxis.Left, clsSeries.enumYAxisIndex.Axis_1, True))
+            Using Answering(Function(d As Form)
+                                Dim tb As TextBox = d.Controls.OfType(Of TextBox).FirstOrDefault
+                                If tb Is Nothing Then Return False
+                                tb.Text = "Branch ~ DO" : d.DialogResult = DialogResult.OK
+                                Return True
+                            End Function)
+                f.mnuToolsAnnotateTitles.PerformClick()
+            End Using
+            Assert.Equal("Branch Main DO", ActiveGraphTab.GraphOptions.GraphTitle)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
 End Class
