@@ -33,66 +33,17 @@ Namespace Oracle.DataAccess.Client
     End Class
 
     Public Class OracleConnection
-        Inherits DbConnection
-        Private _cs As String
+        Inherits DbClientsStandIn.UnavailableConnection
         Public Sub New(ByVal ConnectionString As String)
-            _cs = ConnectionString
+            MyBase.New(ConnectionString)
         End Sub
-        Public Overrides Property ConnectionString As String
-            Get
-                Return _cs
-            End Get
-            Set(ByVal value As String)
-                _cs = value
-            End Set
-        End Property
-        Public Overrides ReadOnly Property Database As String
-            Get
-                Return ""
-            End Get
-        End Property
-        Public Overrides ReadOnly Property DataSource As String
-            Get
-                Return ""
-            End Get
-        End Property
-        Public Overrides ReadOnly Property ServerVersion As String
-            Get
-                Return ""
-            End Get
-        End Property
-        Public Overrides ReadOnly Property State As ConnectionState
-            Get
-                Return ConnectionState.Closed
-            End Get
-        End Property
-        Public Overrides Sub ChangeDatabase(ByVal databaseName As String)
-        End Sub
-        Public Overrides Sub Close()
-        End Sub
-        Public Overrides Sub Open()
-            Throw New NotSupportedException("The Oracle client (ODP.NET) is not available on this machine.")
-        End Sub
-        Protected Overrides Function BeginDbTransaction(ByVal isolationLevel As IsolationLevel) As DbTransaction
-            Throw New NotSupportedException("The Oracle client (ODP.NET) is not available on this machine.")
-        End Function
-        Protected Overrides Function CreateDbCommand() As DbCommand
-            Throw New NotSupportedException("The Oracle client (ODP.NET) is not available on this machine.")
+        Protected Overrides Function Unavailable() As Exception
+            Return New NotSupportedException("The Oracle client (ODP.NET) is not available on this machine.")
         End Function
     End Class
 
     Public Class OracleParameter
-        Inherits DbParameter
-        Public Overrides Property DbType As DbType
-        Public Overrides Property Direction As ParameterDirection
-        Public Overrides Property IsNullable As Boolean
-        Public Overrides Property ParameterName As String
-        Public Overrides Property Size As Integer
-        Public Overrides Property SourceColumn As String
-        Public Overrides Property SourceColumnNullMapping As Boolean
-        Public Overrides Property Value As Object
-        Public Overrides Sub ResetDbType()
-        End Sub
+        Inherits DbClientsStandIn.UnavailableParameter
     End Class
 
     Public Class OracleDataAdapter
@@ -103,22 +54,10 @@ Namespace Oracle.DataAccess.Client
     End Class
 
     Public Class OracleCommandBuilder
-        Inherits DbCommandBuilder
+        Inherits DbClientsStandIn.UnavailableCommandBuilder
         Public Sub New(ByVal da As DbDataAdapter)
+            MyBase.New(":")
             Throw New NotSupportedException("The Oracle client (ODP.NET) is not available on this machine.")
-        End Sub
-        Protected Overrides Sub ApplyParameterInfo(ByVal parameter As DbParameter, ByVal datarow As DataRow, ByVal statementType As StatementType, ByVal whereClause As Boolean)
-        End Sub
-        Protected Overrides Function GetParameterName(ByVal parameterOrdinal As Integer) As String
-            Return ":p" & parameterOrdinal
-        End Function
-        Protected Overrides Function GetParameterName(ByVal parameterName As String) As String
-            Return ":" & parameterName
-        End Function
-        Protected Overrides Function GetParameterPlaceholder(ByVal parameterOrdinal As Integer) As String
-            Return ":p" & parameterOrdinal
-        End Function
-        Protected Overrides Sub SetRowUpdatingHandler(ByVal adapter As DbDataAdapter)
         End Sub
     End Class
 

@@ -59,66 +59,17 @@ Namespace System.Data.SqlServerCe
     End Class
 
     Public Class SqlCeParameter
-        Inherits DbParameter
+        Inherits DbClientsStandIn.UnavailableParameter
         Public Property SqlDbType As SqlDbType
-        Public Overrides Property DbType As DbType
-        Public Overrides Property Direction As ParameterDirection
-        Public Overrides Property IsNullable As Boolean
-        Public Overrides Property ParameterName As String
-        Public Overrides Property Size As Integer
-        Public Overrides Property SourceColumn As String
-        Public Overrides Property SourceColumnNullMapping As Boolean
-        Public Overrides Property Value As Object
-        Public Overrides Sub ResetDbType()
-        End Sub
     End Class
 
     Public Class SqlCeConnection
-        Inherits DbConnection
-        Private _cs As String
+        Inherits DbClientsStandIn.UnavailableConnection
         Public Sub New(ByVal ConnectionString As String)
-            _cs = ConnectionString
+            MyBase.New(ConnectionString)
         End Sub
-        Public Overrides Property ConnectionString As String
-            Get
-                Return _cs
-            End Get
-            Set(ByVal value As String)
-                _cs = value
-            End Set
-        End Property
-        Public Overrides ReadOnly Property Database As String
-            Get
-                Return ""
-            End Get
-        End Property
-        Public Overrides ReadOnly Property DataSource As String
-            Get
-                Return ""
-            End Get
-        End Property
-        Public Overrides ReadOnly Property ServerVersion As String
-            Get
-                Return ""
-            End Get
-        End Property
-        Public Overrides ReadOnly Property State As ConnectionState
-            Get
-                Return ConnectionState.Closed
-            End Get
-        End Property
-        Public Overrides Sub ChangeDatabase(ByVal databaseName As String)
-        End Sub
-        Public Overrides Sub Close()
-        End Sub
-        Public Overrides Sub Open()
-            Throw Fail()
-        End Sub
-        Protected Overrides Function BeginDbTransaction(ByVal isolationLevel As IsolationLevel) As DbTransaction
-            Throw Fail()
-        End Function
-        Protected Overrides Function CreateDbCommand() As DbCommand
-            Throw Fail()
+        Protected Overrides Function Unavailable() As Exception
+            Return Fail()
         End Function
     End Class
 
@@ -130,22 +81,10 @@ Namespace System.Data.SqlServerCe
     End Class
 
     Public Class SqlCeCommandBuilder
-        Inherits DbCommandBuilder
+        Inherits DbClientsStandIn.UnavailableCommandBuilder
         Public Sub New(ByVal da As DbDataAdapter)
+            MyBase.New("@")
             Throw Fail()
-        End Sub
-        Protected Overrides Sub ApplyParameterInfo(ByVal parameter As DbParameter, ByVal datarow As DataRow, ByVal statementType As StatementType, ByVal whereClause As Boolean)
-        End Sub
-        Protected Overrides Function GetParameterName(ByVal parameterOrdinal As Integer) As String
-            Return "@p" & parameterOrdinal
-        End Function
-        Protected Overrides Function GetParameterName(ByVal parameterName As String) As String
-            Return "@" & parameterName
-        End Function
-        Protected Overrides Function GetParameterPlaceholder(ByVal parameterOrdinal As Integer) As String
-            Return "@p" & parameterOrdinal
-        End Function
-        Protected Overrides Sub SetRowUpdatingHandler(ByVal adapter As DbDataAdapter)
         End Sub
     End Class
 
