@@ -314,7 +314,7 @@ Public Class clsDataText
         End If
 
         Dim PCodeFld As Integer = -1
-        Dim PCodeStationFld As Integer = -1
+        Dim PCodeStationFld As Integer = FieldIndex("STATION_ID")
         Dim PCodeNameFld As Integer = -1
 
         ' A column named after PCode takes priority over the RESULT/PCODE layout.
@@ -323,7 +323,6 @@ Public Class clsDataText
         ElseIf ContainsFieldName("RESULT") And ContainsFieldName("PCODE") Then 'no pcode columns, all data in RESULT column
             PCodeFld = FieldIndex("RESULT")
             PCodeNameFld = FieldIndex("PCODE")
-            PCodeStationFld = FieldIndex("STATION_ID")
         Else
             Throw New ApplicationException("Text file does not contain the column: " & PCode)
         End If
@@ -340,11 +339,7 @@ Public Class clsDataText
 
         'add result into dt that matches pcodefld, datetimefld, and stationid (if specified)
         While Read()
-            ' In the one-column-per-parameter layout, every row is added and StationID is not
-            ' compared.
-            If PCodeNameFld = -1 Then
-                dt.Rows.Add(New Object() {mItems(DateTimeFld), mItems(PCodeFld)})
-            ElseIf mItems(PCodeNameFld) = PCode And mItems(PCodeStationFld) = StationID Then
+            If (PCodeNameFld = -1 OrElse mItems(PCodeNameFld) = PCode) And mItems(PCodeStationFld) = StationID Then
                 dt.Rows.Add(New Object() {mItems(DateTimeFld), mItems(PCodeFld)})
             End If
         End While

@@ -55,6 +55,13 @@ Public Class TextReaderTests
     End Sub
 
     <Fact>
+    Public Sub OneColumnPerParameterKeepsToTheStation()
+        Dim f As String = NewFile("two.csv", "Station_ID,Date_Time,DO,TEMP", "LK1,01/01/2020 00:00,7.5,20", "LK2,01/01/2020 00:00,5.5,22")
+        Dim dt As DataTable = clsData.Instantiate(f).GetDataTable("LK1", "DO")
+        Assert.Equal({7.5F}, dt.Rows.Cast(Of DataRow).Select(Function(r) CSng(r("Result"))).ToArray)
+    End Sub
+
+    <Fact>
     Public Sub SeveralDelimiterCharacters()
         Dim f As String = NewFile("data.dat",
             "Station_ID;Date_Time|PCode;Result",
