@@ -116,12 +116,13 @@ Public Class clsDataLspcAir
 
     Public Overrides ReadOnly Property MaxDate() As Date
         Get
-            ' This reads from the start to the last record and may run on into later station
-            ' files. It returns 1/1/1901 if nothing is read and leaves the reader at the end.
+            ' This reads from the start to the last record of the station's own file. It returns
+            ' 1/1/1901 if nothing is read and leaves the reader at the end.
             Rewind()
             MaxDate = CDate("1/1/1901")
             Do While Read()
                 MaxDate = CDate(mItems(1))
+                If sr.EndOfStream Then Exit Do
             Loop
         End Get
     End Property

@@ -136,6 +136,13 @@ Public Class ModelOutputTests
     End Sub
 
     <Fact>
+    Public Sub LspcAirMaxDateOfItsOwnFile()
+        Dim f As String = TextReaderTests.NewFile("a1.air", "c Label       Description", "c AIRTEMP                 deg F", "", "c DATE/TIME             VALUES", "c yr mo dy hr mi", "a 2002 01 01 01 00 10.5")
+        File.WriteAllText(Path.Combine(Path.GetDirectoryName(f), "a2.air"), File.ReadAllText(f).Replace("2002", "2003"))
+        Assert.Equal(#1/1/2002 1:00:00 AM#, clsData.Instantiate(f).MaxDate)
+    End Sub
+
+    <Fact>
     Public Sub EfdcOutWithCallerYear()
         Dim f As String = TextReaderTests.NewFile("wq.out",
             "Year I J Day Layer TEM SAL",
