@@ -334,7 +334,7 @@ Public MustInherit Class clsData
 		ActiveStationID = StationID
 		Dim aDataTable As DataTable = SetupDataTable(enumDataTableColumns.Date_Result)
 		While Read()
-			aDataTable.Rows.Add(New Object() {Items("Date_Time"), Items(aPCodeIndex)})
+			aDataTable.Rows.Add(New Object() {Items("Date_Time"), Items(PCode)})
 		End While
 		Return aDataTable
 	End Function

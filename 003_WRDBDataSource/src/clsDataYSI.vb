@@ -86,7 +86,9 @@ Public Class clsDataYSI
 
             ' These nine names must stay in the same order as the values Read adds after
             ' Date_Time.
-            mFieldNames.AddRange({"Temp", "Cond", "SpCond", "DO", "pH", "Site", "Salinity", "TDS", "DOPctSat"})
+            mPCodes.AddRange({"Temp", "Cond", "SpCond", "DO", "pH", "Site", "Salinity", "TDS", "DOPctSat"})
+            mFieldNames.AddRange(mPCodes)
+            mStationIDs.Add(Path.GetFileNameWithoutExtension(_Filename))
         Catch e As Exception
             ' The error is reported through ErrorMsg and not rethrown, so the caller gets no
             ' exception.

@@ -37,6 +37,7 @@ Public Class FileFormatTests
         Assert.InRange(CDbl(dt.Rows(0)("DO")), 8.1, 8.3) 'saturation at 25 C, fresh water
         Assert.Equal(#3/2/1984#, d.MinDate)
         Assert.Equal(#3/2/1984 1:00:00 AM#, d.MaxDate)
+        Assert.InRange(CSng(d.GetDataTable(d.StationIDs.Single, "DO").Rows(1)("Result")), 8.1, 8.3)
         d.Close()
     End Sub
 
