@@ -614,16 +614,9 @@ Module modParadox
 
             Select Case .fType
                 Case enumFieldType.pxfDate, enumFieldType.pxfShort, enumFieldType.pxfLong, enumFieldType.pxfCurrency, enumFieldType.pxfNumber, enumFieldType.pxfLogical, enumFieldType.pxfTime, enumFieldType.pxfTimestamp, enumFieldType.pxfAutoInc
-                    ' Zero, False, empty and non-numeric values all leave every byte zero and skip
-                    ' the bit flip, so GetField reads them back as DBNull rather than as 0 or
-                    ' False.
-                    AllBytesZero = True
-                    For ByteIndex = 0 To FieldSize - 1
-                        If DataBytes(ByteIndex) <> 0 Then
-                            AllBytesZero = False
-                            Exit For
-                        End If
-                    Next
+                    ' Only an empty value leaves every byte zero and skips the bit flip, so GetField
+                    ' reads it back as DBNull; zero and False are flipped and read back as such.
+                    AllBytesZero = String.IsNullOrEmpty(Value)
 
                     ' Reverse bytes for integers and doubles and toggle the signed bit
                     If Not AllBytesZero Then

@@ -14,12 +14,12 @@ Public Class ParadoxTests
         dt.Columns.Add("Count", GetType(Integer))
         Dim pdox As String = Path.Combine(dir, "DATA.DB")
         Assert.True(clsDBParadox.CreateParadoxFile(pdox, dt))
-        Dim lines As String() = {"STATION_ID" & vbTab & "RESULT" & vbTab & "COUNT", "A" & vbTab & "1.5" & vbTab & "3", "B" & vbTab & "-2.25" & vbTab & "40"}
+        Dim lines As String() = {"STATION_ID" & vbTab & "RESULT" & vbTab & "COUNT", "A" & vbTab & "1.5" & vbTab & "3", "B" & vbTab & "-2.25" & vbTab & "40", "C" & vbTab & "0" & vbTab & "0"}
         Dim src As String = Path.Combine(dir, "in.txt")
         File.WriteAllLines(src, lines)
         Dim n As Integer
         Assert.True(clsDBParadox.ImportFromText(pdox, src, n))
-        Assert.Equal(2, n)
+        Assert.Equal(3, n)
         Dim dest As String = Path.Combine(dir, "out.txt")
         Assert.True(clsDBParadox.ExportToText(pdox, dest))
         Assert.Equal(lines, File.ReadAllLines(dest))
