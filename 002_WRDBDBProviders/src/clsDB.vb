@@ -2723,7 +2723,9 @@ Public MustInherit Class clsDB
 
       dbErrFile.Close()
 
-      If ImportErrors Then Process.Start(sErrFile)
+      If ImportErrors Then
+        If Type.GetType("Mono.Runtime") Is Nothing Then Process.Start(sErrFile) Else Process.Start("xdg-open", """" & IO.Path.GetFullPath(sErrFile) & """")
+      End If
 
       dbTransact.Commit()
       dbTransact.Dispose()

@@ -55,4 +55,15 @@ Public Class SQLiteTests
         Assert.Equal(lines, File.ReadAllLines(dest))
     End Sub
 
+    <Fact>
+    Public Sub ImportWithAShortLineKeepsTheGoodLines()
+        Dim db As clsDB = NewDatabase()
+        Dim src As String = Path.Combine(Path.GetDirectoryName(db.DataSource), "in.txt")
+        File.WriteAllLines(src, {"Station_ID" & vbTab & "Result", "A" & vbTab & "1", "B" & vbTab & "2", "C" & vbTab & "3", "X", "D" & vbTab & "4", "E" & vbTab & "5", "F" & vbTab & "6"})
+        Environment.SetEnvironmentVariable("DISPLAY", Nothing) 'the error log is offered to no window here: the desktop's opener falls back to BROWSER
+        Environment.SetEnvironmentVariable("BROWSER", "true")
+        Assert.True(db.ImportTable("Imported", src, Template()))
+        Assert.Equal(6, db.GetRecordCount("Imported"))
+    End Sub
+
 End Class
