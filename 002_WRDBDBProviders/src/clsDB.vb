@@ -2065,7 +2065,6 @@ Public MustInherit Class clsDB
       dt = dbConnection.GetSchema("ReservedWords")
       For Each row As DataRow In dt.Rows
         Dim t As String = "ReservedWord"
-        If dbType = enumDBType.MySQL Then t = "Reserved Word"
         lst.Add(CStr(row(t)))
       Next
       Return lst
