@@ -221,11 +221,11 @@ Public Class frmConnect
         .Items.Clear()
         Dim dbProv As clsDB.enumDBType
         Dim DBName As String
-        ' Walks every enum value up to and including Unknown but lists only the four supported server
-        ' types and SQLite (an outside database file), in enum order.
+        ' Walks every enum value up to and including Unknown but lists only the four supported
+        ' types, in enum order.
         For dbProv = 0 To clsDB.enumDBType.Unknown
           Select Case dbProv
-            Case clsDB.enumDBType.SQL_Server_2000, clsDB.enumDBType.Oracle_10g, clsDB.enumDBType.Firebird_4, clsDB.enumDBType.MySQL_4_5, clsDB.enumDBType.SQLite
+            Case clsDB.enumDBType.SQL_Server_2000, clsDB.enumDBType.Oracle_10g, clsDB.enumDBType.Firebird_4, clsDB.enumDBType.MySQL_4_5
               DBName = dbProv.ToString.Replace("_", " ")
               .Items.Add(DBName)
           End Select

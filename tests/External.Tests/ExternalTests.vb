@@ -4,14 +4,19 @@ Imports WRDB.Project
 Imports WRDB.External
 Imports Xunit
 
-''' <summary>External databases: an outside SQLite table mapped onto the WRDB fields and brought into a project.</summary>
+''' <summary>External databases: an outside MySQL table (on the MariaDB server of tests/DBProviders.Tests/mariadb-server.sh)
+''' mapped onto the WRDB fields and brought into a project.</summary>
 <Collection("External")>
 Public Class ExternalTests
     Implements IDisposable
 
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath, "wrdbext_" & Guid.NewGuid.ToString("N"))
     Private ReadOnly Ini As clsWRDBIniFile
-    Private ReadOnly OutsideFile As String
+    Private ReadOnly OutsideDB As String = Path.GetFileName(Dir)
+
+    Private Function Outside() As clsDB
+        Return clsDB.GetDataProvider(clsDB.enumDBType.MySQL, "127.0.0.1", OutsideDB, "wrdb", "wrdb-test")
+    End Function
 
     Public Sub New()
         Directory.CreateDirectory(Dir)
@@ -19,29 +24,27 @@ Public Class ExternalTests
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Dir)
         Ini = New clsWRDBIniFile
         Assert.StartsWith(Dir, Ini.FileName)
-        OutsideFile = Path.Combine(Dir, "outside.sdb")
-        Dim db As clsDB = clsDB.GetDataProvider(clsDB.enumDBType.SQLite, OutsideFile)
-        db.CreateDatabase(OutsideFile)
-        db.ExecuteNonQuery("CREATE TABLE Samples (Site TEXT, Param TEXT, SampleDate DATETIME, Value REAL, Qual TEXT, Agcy TEXT, Depth REAL)")
-        db.ExecuteNonQuery("INSERT INTO Samples VALUES ('S1', 'DO', '2020-05-01 10:30:00', 7.5, '<', 'EPD', 1.5)")
-        db.ExecuteNonQuery("INSERT INTO Samples VALUES ('S1', 'TEMP', '2020-05-01 10:30:00', 21.25, NULL, 'EPD', 1.5)")
-        db.ExecuteNonQuery("INSERT INTO Samples VALUES ('S2', 'DO', '2020-06-02 08:00:00', 6.1, NULL, 'USGS', NULL)")
-        db.ExecuteNonQuery("INSERT INTO Samples VALUES ('S3', 'DO', '2020-07-03 09:15:00', 5.0, NULL, 'USGS', 0.5)")
-        db.ExecuteNonQuery("CREATE TABLE Std (Station_ID TEXT, PCode TEXT, Date_Time DATETIME, Result REAL, RCode TEXT, CCode TEXT, Agency TEXT, LEW_Pct REAL, Depth_M REAL, LCode TEXT, SCode TEXT, QCode TEXT, Validated BIT, Create_Update DATETIME, Track_ID INTEGER)")
+        Dim db As clsDB = Outside()
+        db.CreateDatabase(OutsideDB)
+        db.ExecuteNonQuery("CREATE TABLE Samples (Site VARCHAR(10), Param VARCHAR(10), SampleTime DATETIME, Value DOUBLE, Note VARCHAR(5), Agcy VARCHAR(10), Depth DOUBLE)")
+        db.ExecuteNonQuery("INSERT INTO Samples VALUES ('S1', 'DO', '2020-05-01 10:30:00', 7.5, '<', 'EPD', 1.5), ('S1', 'TEMP', '2020-05-01 10:30:00', 21.25, NULL, 'EPD', 1.5), " &
+                           "('S2', 'DO', '2020-06-02 08:00:00', 6.1, NULL, 'USGS', NULL), ('S3', 'DO', '2020-07-03 09:15:00', 5.0, NULL, 'USGS', 0.5)")
+        db.ExecuteNonQuery("CREATE TABLE Std (Station_ID VARCHAR(25), PCode VARCHAR(10), Date_Time DATETIME, Result DOUBLE, RCode VARCHAR(1), CCode VARCHAR(2), Agency VARCHAR(10), LEW_Pct DOUBLE, Depth_M DOUBLE, LCode VARCHAR(5), SCode VARCHAR(5), QCode VARCHAR(5), Validated BIT, Create_Update DATETIME, Track_ID INT)")
         db.ExecuteNonQuery("INSERT INTO Std (Station_ID, PCode, Date_Time, Result, RCode, Agency, Depth_M) VALUES ('B1', 'TP', '2019-01-02 03:04:00', 0.12, 'J', 'Lab', 2.0)")
         db.Dispose()
-        Ini.ConnectionInfo("Lab") = New clsConnection("Lab", clsDB.enumDBType.SQLite, OutsideFile, "", "", "")
+        Ini.ConnectionInfo("Lab") = New clsConnection("Lab", clsDB.enumDBType.MySQL, "127.0.0.1", OutsideDB, "wrdb", "wrdb-test")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Outside().ExecuteNonQuery("DROP DATABASE " & OutsideDB)
         Directory.Delete(Dir, True)
     End Sub
 
-    ''' <summary>Mapping of Samples: Site, Param, SampleDate, Value, Qual (RCode), Agcy, Depth; stations S1 and S2 only</summary>
+    ''' <summary>Mapping of Samples: Site, Param, SampleTime, Value, Note (RCode), Agcy, Depth; stations S1 and S2 only</summary>
     Private Sub MapSamples(ByVal TableConnection As String)
         Dim m As New clsTableMapping(TableConnection)
         m.TableName = "Samples"
-        m.alFieldNames.AddRange(New String() {"Site", "Param", "SampleDate", "Value", "Qual", "(None)", "Agcy", "(None)", "Depth"})
+        m.alFieldNames.AddRange(New String() {"Site", "Param", "SampleTime", "Value", "Note", "(None)", "Agcy", "(None)", "Depth"})
         m.alSelectedStations.AddRange(New String() {"S1", "S2"})
         Ini.TableMappingInfo("Lab", TableConnection) = m
     End Sub
@@ -52,11 +55,15 @@ Public Class ExternalTests
         Return prj
     End Function
 
-    Private Shared Function Rows(ByVal DB As clsDB, ByVal Table As String, Optional ByVal Order As String = "Station_ID, PCode") As DataTable
+    ''' <summary>The WRDB fields Station_ID to Depth_M of the table's rows, field by field ("" for NULL)</summary>
+    Private Shared Function Fields(ByVal DB As clsDB, ByVal Table As String, Optional ByVal Order As String = "Station_ID, PCode") As String
         Dim dt As DataTable = Nothing
-        DB.AddTable(dt, String.Format("SELECT * FROM {0} ORDER BY {1}", Table, Order))
-        Return dt
+        DB.AddTable(dt, String.Format("SELECT Station_ID, PCode, Date_Time, Result, RCode, CCode, Agency, LEW_Pct, Depth_M FROM {0} ORDER BY {1}", Table, Order))
+        Return String.Join("; ", dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray.Select(Function(v) If(TypeOf v Is Date, CDate(v).ToString("yyyy-MM-dd HH:mm"), Convert.ToString(v, Globalization.CultureInfo.InvariantCulture))))))
     End Function
+
+    Private Const SamplesS1S2 As String = "S1|DO|2020-05-01 10:30|7.5|<||EPD||1.5; S1|TEMP|2020-05-01 10:30|21.25|||EPD||1.5; S2|DO|2020-06-02 08:00|6.1|||USGS||"
+    Private Const StdB1 As String = "B1|TP|2019-01-02 03:04|0.12|J||Lab||2"
 
     <Fact>
     Public Sub ImportMappedTableIntoProject()
@@ -68,23 +75,7 @@ Public Class ExternalTests
         Assert.True(ext.GetData(newPrj, tbl))
         Assert.Same(prj, newPrj)
         Assert.Equal(clsProject.DataPrefix & "Lab_Results", tbl)
-        Dim dt As DataTable = Rows(prj.DB, tbl)
-        Assert.Equal(3, dt.Rows.Count)
-        With dt.Rows(0)
-            Assert.Equal("S1", .Item("Station_ID"))
-            Assert.Equal("DO", .Item("PCode"))
-            Assert.Equal(New Date(2020, 5, 1, 10, 30, 0), CDate(.Item("Date_Time")))
-            Assert.Equal(7.5, CDbl(.Item("Result")))
-            Assert.Equal("<", .Item("RCode"))
-            Assert.True(IsDBNull(.Item("CCode")))
-            Assert.Equal("EPD", .Item("Agency"))
-            Assert.True(IsDBNull(.Item("LEW_Pct")))
-            Assert.Equal(1.5, CDbl(.Item("Depth_M")))
-        End With
-        Assert.Equal(21.25, CDbl(dt.Rows(1).Item("Result")))
-        Assert.Equal("TEMP", dt.Rows(1).Item("PCode"))
-        Assert.Equal("S2", dt.Rows(2).Item("Station_ID"))
-        Assert.True(IsDBNull(dt.Rows(2).Item("Depth_M")))
+        Assert.Equal(SamplesS1S2, Fields(prj.DB, tbl))
     End Sub
 
     Private Sub MapStd(ByVal TableConnection As String)
@@ -92,18 +83,6 @@ Public Class ExternalTests
         m.TableName = "Std"
         m.BypassMapping = True
         Ini.TableMappingInfo("Lab", TableConnection) = m
-    End Sub
-
-    Private Shared Sub AssertStdRow(ByVal r As DataRow)
-        Assert.Equal("B1", r("Station_ID"))
-        Assert.Equal("TP", r("PCode"))
-        Assert.Equal(New Date(2019, 1, 2, 3, 4, 0), CDate(r("Date_Time")))
-        Assert.Equal(0.12, CDbl(r("Result")))
-        Assert.Equal("J", r("RCode"))
-        Assert.True(IsDBNull(r("CCode")))
-        Assert.Equal("Lab", r("Agency"))
-        Assert.True(IsDBNull(r("LEW_Pct")))
-        Assert.Equal(2.0, CDbl(r("Depth_M")))
     End Sub
 
     <Fact>
@@ -115,9 +94,7 @@ Public Class ExternalTests
         Dim newPrj As clsProject = Nothing, tbl As String = ""
         Assert.True(ext.GetData(newPrj, tbl))
         Assert.Equal("Lab_Std", tbl)
-        Dim dt As DataTable = Rows(prj.DB, tbl)
-        Assert.Equal(1, dt.Rows.Count)
-        AssertStdRow(dt.Rows(0))
+        Assert.Equal(StdB1, Fields(prj.DB, tbl))
     End Sub
 
     <Fact>
@@ -129,10 +106,8 @@ Public Class ExternalTests
         Dim newPrj As clsProject = Nothing, tbl As String = ""
         Assert.True(ext.GetData(newPrj, tbl))
         Assert.Equal("Std", tbl)
-        Assert.Equal(clsDB.enumDBType.SQLite, newPrj.DB.DatabaseType)
-        Dim dt As DataTable = Rows(newPrj.DB, tbl)
-        Assert.Equal(1, dt.Rows.Count)
-        AssertStdRow(dt.Rows(0))
+        Assert.Equal(clsDB.enumDBType.MySQL, newPrj.DB.DatabaseType)
+        Assert.Equal(StdB1, Fields(newPrj.DB, tbl))
     End Sub
 
     <Fact>
@@ -143,12 +118,7 @@ Public Class ExternalTests
         Dim newPrj As clsProject = Nothing, tbl As String = ""
         Assert.True(ext.GetData(newPrj, tbl))
         Assert.Equal(clsDB.enumDBType.SQLite, newPrj.DB.DatabaseType)
-        Dim dt As DataTable = Rows(newPrj.DB, tbl)
-        Assert.Equal(3, dt.Rows.Count)
-        Assert.Equal("S2", dt.Rows(2).Item("Station_ID"))
-        Assert.Equal(New Date(2020, 6, 2, 8, 0, 0), CDate(dt.Rows(2).Item("Date_Time")))
-        Assert.Equal(6.1, CDbl(dt.Rows(2).Item("Result")))
-        Assert.Equal("USGS", dt.Rows(2).Item("Agency"))
+        Assert.Equal(SamplesS1S2, Fields(newPrj.DB, tbl))
     End Sub
 
     <Fact>
@@ -157,7 +127,7 @@ Public Class ExternalTests
         Ini.ConnectionInfo("Srv") = New clsConnection("Srv", clsDB.enumDBType.SQLServer, "localhost", "Water", "", "")
         Dim m As New clsTableMapping("Results")
         m.TableName = "Samples"
-        m.alFieldNames.AddRange(New String() {"Site", "Param", "SampleDate", "Value"})
+        m.alFieldNames.AddRange(New String() {"Site", "Param", "SampleTime", "Value"})
         Ini.TableMappingInfo("Srv", "Results") = m
         Dim prj As New clsProject("Test", True, "")
         prj.CreateTempProject(clsDB.GetDataProvider(clsDB.enumDBType.SQL_Server, "localhost", "Proj"))
@@ -184,23 +154,31 @@ Public Class ExternalTests
         frm.Show()
         Dim cboConnection As ComboBox = Ctl(Of ComboBox)(frm, "cboConnectionName")
         Assert.Contains("Lab", cboConnection.Items.Cast(Of String))
-        Assert.Contains("SQLite", Ctl(Of ComboBox)(frm, "cboDatabaseType").Items.Cast(Of String))
+        Dim cboType As ComboBox = Ctl(Of ComboBox)(frm, "cboDatabaseType")
+        Assert.DoesNotContain("SQLite", cboType.Items.Cast(Of String))
         cboConnection.Text = "Lab"
         ' The saved connection is read back into the fields
-        Assert.Equal("SQLite", Ctl(Of ComboBox)(frm, "cboDatabaseType").Text)
-        Assert.Equal(OutsideFile, Ctl(Of TextBox)(frm, "txtDataSource").Text)
+        Assert.Equal(clsDB.enumDBType.MySQL, [Enum].Parse(GetType(clsDB.enumDBType), cboType.Text.Replace(" ", "_")))
+        Assert.Equal({"127.0.0.1", OutsideDB, "wrdb", "wrdb-test"}, {"txtDataSource", "txtDatabaseName", "txtUserName", "txtPswd"}.Select(Function(n) Ctl(Of TextBox)(frm, n).Text).ToArray)
         Assert.Equal("Results", Ctl(Of ComboBox)(frm, "cboTables").Text)
-        ' Edit: another database file; OK tests the connection and saves it
-        Dim other As String = Path.Combine(Dir, "other.sdb")
-        File.Copy(OutsideFile, other)
-        Ctl(Of TextBox)(frm, "txtDataSource").Text = other
+        ' Test Connection: a wrong password fails, the right one connects
+        Ctl(Of TextBox)(frm, "txtPswd").Text = "wrong"
+        Using d As New DialogDriver()
+            Ctl(Of Button)(frm, "btnTest").PerformClick()
+            Assert.Equal("Unable to connect to database.", d.Messages.Last)
+            Ctl(Of TextBox)(frm, "txtPswd").Text = "wrdb-test"
+            Ctl(Of Button)(frm, "btnTest").PerformClick()
+            Assert.Equal("Successfully connected to database.", d.Messages.Last)
+        End Using
+        ' Edit: the server by name; OK tests the connection and saves it
+        Ctl(Of TextBox)(frm, "txtDataSource").Text = "localhost"
         Ctl(Of Button)(frm, "btnOK").PerformClick()
         Assert.Equal(DialogResult.OK, frm.DialogResult)
         frm.Dispose()
         Ini.Save()
         Dim c As clsConnection = New clsWRDBIniFile().ConnectionInfo("Lab")
-        Assert.Equal(clsDB.enumDBType.SQLite, c.DatabaseType)
-        Assert.Equal(other, c.ServerAddress)
+        Assert.Equal(clsDB.enumDBType.MySQL, c.DatabaseType)
+        Assert.Equal({"localhost", OutsideDB, "wrdb", "wrdb-test"}, {c.ServerAddress, c.DatabaseName, c.UserName, c.Password})
         ' Delete the table configuration
         frm = New frmConnect(Ini, New clsExternalData(Ini, Nothing))
         frm.Show()
@@ -220,10 +198,23 @@ Public Class ExternalTests
         Dim frm As New frmTableMapping(Ini, "Lab", "Results")
         frm.Show()
         Assert.Equal("Samples", Ctl(Of ComboBox)(frm, "cboTableName").Text)
+        ' View Table shows the outside table's rows
+        Dim viewed As String = ""
+        Using d As New DialogDriver(Function(f As Form)
+                                        If Not TypeOf f Is frmTableViewer Then Return False
+                                        Dim g As DataGridView = Ctl(Of DataGridView)(f, "dgTable")
+                                        viewed = f.Text & ": " & String.Join(" ", g.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(",", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) c.Value))))
+                                        f.Close()
+                                        Return True
+                                    End Function)
+            Ctl(Of Button)(frm, "btnViewTable").PerformClick()
+        End Using
+        Assert.Equal(String.Format("WRDB Table Viewer: Samples (First 4 of 4 records): S1,DO,{0},7.5,<,EPD,1.5 S1,TEMP,{0},21.25,,EPD,1.5 " &
+                     "S2,DO,{1},6.1,,USGS, S3,DO,{2},5,,USGS,0.5", #5/1/2020 10:30:00 AM#, #6/2/2020 8:00:00 AM#, #7/3/2020 9:15:00 AM#), viewed)
         Dim dg As DataGridView = Ctl(Of DataGridView)(frm, "dgFields")
         Assert.Equal("Station_ID", dg(0, 0).Value)
         ' The column choices are the provider's column list (upper case)
-        Dim cols() As String = {"SITE", "PARAM", "SAMPLEDATE", "VALUE", "QUAL", "(None)", "AGCY", "(None)", "DEPTH"}
+        Dim cols() As String = {"SITE", "PARAM", "SAMPLETIME", "VALUE", "NOTE", "(None)", "AGCY", "(None)", "DEPTH"}
         ' As the user picks each column: edit the cell, then leave the grid (Validated fills the station and parameter lists)
         For i As Integer = 0 To cols.Length - 1
             dg.CurrentCell = dg(1, i)
@@ -258,10 +249,7 @@ Public Class ExternalTests
         Dim prj As clsProject = NewProject()
         Dim newPrj As clsProject = Nothing, tbl As String = ""
         Assert.True(New clsExternalData(ini2, prj, "Lab", "Results", False).GetData(newPrj, tbl))
-        Dim dt As DataTable = Rows(prj.DB, tbl)
-        Assert.Equal(3, dt.Rows.Count)
-        Assert.Equal("<", dt.Rows(0).Item("RCode"))
-        Assert.Equal(New Date(2020, 6, 2, 8, 0, 0), CDate(dt.Rows(2).Item("Date_Time")))
+        Assert.Equal(SamplesS1S2, Fields(prj.DB, tbl))
     End Sub
 
     <Fact>
@@ -269,7 +257,7 @@ Public Class ExternalTests
         ' Station_ID unmapped: the station typed in the mapping form becomes a constant and filters nothing
         Dim m As New clsTableMapping("Lake")
         m.TableName = "Samples"
-        m.alFieldNames.AddRange(New String() {"(None)", "Param", "SampleDate", "Value"})
+        m.alFieldNames.AddRange(New String() {"(None)", "Param", "SampleTime", "Value"})
         m.alSelectedStations.Add("LAKE")
         m.alSelectedParameters.Add("DO")
         m.MinDate = New Date(2020, 5, 15)
@@ -278,11 +266,7 @@ Public Class ExternalTests
         Dim prj As clsProject = NewProject()
         Dim newPrj As clsProject = Nothing, tbl As String = ""
         Assert.True(New clsExternalData(Ini, prj, "Lab", "Lake", False).GetData(newPrj, tbl))
-        Dim dt As DataTable = Rows(prj.DB, tbl, "Date_Time")
-        Assert.Equal(2, dt.Rows.Count)
-        Assert.Equal(New Object() {"LAKE", "DO", New Date(2020, 6, 2, 8, 0, 0), 6.1}, New Object() {dt.Rows(0)("Station_ID"), dt.Rows(0)("PCode"), CDate(dt.Rows(0)("Date_Time")), CDbl(dt.Rows(0)("Result"))})
-        Assert.Equal(New Object() {"LAKE", "DO", New Date(2020, 7, 3, 9, 15, 0), 5.0}, New Object() {dt.Rows(1)("Station_ID"), dt.Rows(1)("PCode"), CDate(dt.Rows(1)("Date_Time")), CDbl(dt.Rows(1)("Result"))})
-        Assert.True(IsDBNull(dt.Rows(0)("Agency")))
+        Assert.Equal("LAKE|DO|2020-06-02 08:00|6.1|||||; LAKE|DO|2020-07-03 09:15|5|||||", Fields(prj.DB, tbl, "Date_Time"))
     End Sub
 
 End Class
