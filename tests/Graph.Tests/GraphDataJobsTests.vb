@@ -514,18 +514,26 @@ Public Class GraphDataJobsTests
     End Sub
 
 
-    ''' <summary>File > Manage External Databases opens the connection manager (009); a table of a connection made there
-    ''' (an outside SQLite table in WRDB fields) opens as a graph table and is drawn.</summary>
+    ''' <summary>File > Manage External Databases opens the connection manager (009); a table of a connection made there (an
+    ''' outside MySQL table with its own column names, on the server of tests/DBProviders.Tests/mariadb-server.sh, mapped onto
+    ''' the WRDB fields) opens as a graph table and is drawn, and is drawn again from the .graph file saved with it.</summary>
     <Fact>
     Public Sub ExternalConnectionTableDrawn()
-        Dim db As String = MakeSdb()
+        Dim dir As String = Path.GetDirectoryName(MakeCsv()), name As String = "wrdbgraph_" & Guid.NewGuid.ToString("N")
+        Dim db = WRDB.DBProviders.clsDB.GetDataProvider(WRDB.DBProviders.clsDB.enumDBType.MySQL, "127.0.0.1", name, "wrdb", "wrdb-test")
+        db.CreateDatabase(name)
+        db.ExecuteNonQuery("CREATE TABLE Samples (Site VARCHAR(10), SampleTime DATETIME, Param VARCHAR(10), Value DOUBLE, Note VARCHAR(20));" &
+                           "INSERT INTO Samples VALUES ('S1','2020-01-01 06:00:00','DO',6,NULL),('S1','2020-01-02 12:00:00','DO',5,'late'),('S2','2020-01-01 00:00:00','DO',7.5,NULL)")
         Dim Cfg As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.GetDirectoryName(db)) 'the WRDB settings file of this test
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", dir) 'the WRDB settings file of this test
         Dim f As frmGraph = ShowGraph()
+        Dim GraphFile As String = Path.Combine(dir, "External.graph")
         Try
             Dim Ini As New WRDB.Project.clsWRDBIniFile
-            Ini.ConnectionInfo("Lab") = New WRDB.Project.clsConnection("Lab", WRDB.DBProviders.clsDB.enumDBType.SQLite, db, "", "", "")
-            Ini.TableMappingInfo("Lab", "Res") = New WRDB.Project.clsTableMapping("Res") With {.TableName = "Results", .BypassMapping = True}
+            Ini.ConnectionInfo("Lab") = New WRDB.Project.clsConnection("Lab", WRDB.DBProviders.clsDB.enumDBType.MySQL, "127.0.0.1", name, "wrdb", "wrdb-test")
+            Dim m As New WRDB.Project.clsTableMapping("Res") With {.TableName = "Samples"}
+            m.alFieldNames.AddRange({"Site", "Param", "SampleTime", "Value"})
+            Ini.TableMappingInfo("Lab", "Res") = m
             Ini.Save()
             Dim Title As String = ""
             Using a As New Answer(Function(d As Form)
@@ -543,9 +551,18 @@ Public Class GraphDataJobsTests
             Assert.True(tbl.CreateExternalTable("Lab", "Res"))
             OpenTables.Add(tbl)
             Assert.Equal("(43831.25,6) (43832.5,5)", Pts(AddSeries(tbl, "S1", "DO").ZedCurve))
+            f.SaveSettings(GraphFile, False, False)
+            CloseGraph(f)
+            f = New frmGraph With {.LoadFile = GraphFile}
+            GraphForm = f
+            f.Show()
+            Application.DoEvents()
+            Assert.Equal(clsTable.enumTableType.External, OpenTables(0).TableType)
+            Assert.Equal("(43831.25,6) (43832.5,5)", Pts(ActiveGraphTab.Series(0).ZedCurve))
         Finally
             CloseGraph(f)
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Cfg)
+            db.ExecuteNonQuery("DROP DATABASE " & name)
         End Try
     End Sub
 
