@@ -286,7 +286,7 @@ Public MustInherit Class clsDB
   Private Function NullSQLString(ByVal SqlStringFormat As String, ByVal ParamArray Args() As String) As String
 
     Dim s As String = String.Format(SqlStringFormat, Args)
-    s = s.ToUpper
+    If dbType <> enumDBType.MySQL Then s = s.ToUpper 'MySQL table names are case-sensitive on Unix servers
     Dim i As Integer
     If s.Contains("WHERE ") Then
       i = s.LastIndexOf("WHERE ")
@@ -2065,7 +2065,6 @@ Public MustInherit Class clsDB
       dt = dbConnection.GetSchema("ReservedWords")
       For Each row As DataRow In dt.Rows
         Dim t As String = "ReservedWord"
-        If dbType = enumDBType.MySQL Then t = "Reserved Word"
         lst.Add(CStr(row(t)))
       Next
       Return lst
