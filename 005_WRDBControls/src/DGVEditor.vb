@@ -867,10 +867,10 @@ Public Class DGVEditor
                         Exit Sub
                     End Try
                     ' CrLf is reduced to Cr so Windows line ends split into one entry per
-                    ' line. RemoveEmptyEntries drops blank lines, including the trailing line
-                    ' break that spreadsheets append.
+                    ' line; a lone Lf (Mono's clipboard) splits too. RemoveEmptyEntries drops
+                    ' blank lines, including the trailing line break that spreadsheets append.
                     srClipBoard = srClipBoard.Replace(ControlChars.CrLf, ControlChars.Cr)
-                    ar = srClipBoard.Split(New Char() {ControlChars.Cr}, StringSplitOptions.RemoveEmptyEntries)
+                    ar = srClipBoard.Split(New Char() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
                     ' A single value (one line, one field) pasted over several selected cells
                     ' goes to the Else branch and fills the whole selection. Anything else is
                     ' pasted as a block starting at the top-left selected cell.

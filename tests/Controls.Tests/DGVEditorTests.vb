@@ -109,6 +109,16 @@ Public Class DGVEditorTests
     End Sub
 
     <Fact>
+    Public Sub CopyAndPasteBlockInSameGrid()
+        SelectBlock(0, 0, 2, 1)
+        Menu("Copy")
+        SelectBlock(0, 4, 0, 4)
+        Menu("Paste")
+        Assert.Equal({"ST0", "ST1"}, {dgv(0, 4).Value, dgv(0, 5).Value})
+        Assert.Equal(2.0, CDbl(dgv(2, 5).Value))
+    End Sub
+
+    <Fact>
     Public Sub DeleteRowsAndUndo()
         SelectBlock(0, 1, 2, 2)
         Menu("DeleteRows")
