@@ -1152,6 +1152,7 @@ Public Class DGVEditor
 
                         Application.UseWaitCursor = True
                         Application.DoEvents()
+                        AddUndo(dc, MaxRow, enumUndoAction.ChangeCell, x)
                         dgv.Item(dc, MaxRow).Value = DBNull.Value
                         For i As Integer = MinRow + 1 To MaxRow
                             AddUndo(dc, i, enumUndoAction.ChangeCell, x)
@@ -1191,6 +1192,7 @@ Public Class DGVEditor
 
                         Application.UseWaitCursor = True
                         Application.DoEvents()
+                        AddUndo(dc, MaxRow, enumUndoAction.ChangeCell, x)
                         dgv.Item(dc, MaxRow).Value = DBNull.Value
                         For i As Integer = MinRow + 1 To MaxRow
                             AddUndo(dc, i, enumUndoAction.ChangeCell, x)

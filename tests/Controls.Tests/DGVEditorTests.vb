@@ -158,6 +158,17 @@ Public Class DGVEditorTests
     End Sub
 
     <Fact>
+    Public Sub SeriesThenUndo()
+        SelectBlock(2, 0, 2, 3)
+        Using d As New DialogDriver(DialogDriver.Input("10"))
+            Menu("Series")
+        End Using
+        Assert.Equal(31.0, CDbl(dgv(2, 3).Value))
+        ed.Undo()
+        Assert.Equal(New Double() {1, 2, 3, 4}, Enumerable.Range(0, 4).Select(Function(r) CDbl(dgv(2, r).Value)).ToArray)
+    End Sub
+
+    <Fact>
     Public Sub StatsOfColumn()
         SelectBlock(2, 0, 2, 0)
         Using d As New DialogDriver(DialogDriver.Ok())
