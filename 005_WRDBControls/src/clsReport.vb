@@ -712,6 +712,8 @@ Public Class clsReport
 
 		If dr = Windows.Forms.DialogResult.OK Then
 			SetupPrint()
+			' The preview leaves its own print controller on the document; print to the printer.
+			If Preview Then printDoc.PrintController = New StandardPrintController
 			printDoc.Print()
 		ElseIf dr = Windows.Forms.DialogResult.Abort Then
 			PrintReportToPDF(True)

@@ -31,34 +31,51 @@ Public Class ReportTests
         GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(itm.Owner, New Object() {New ToolStripItemClickedEventArgs(itm)})
     End Sub
 
-    <Fact>
-    Public Sub PrintPreviewCreatesPdf()
-        Dim opened As String = FakeOpener()
-        Dim pdf As String = Path.Combine(Path.GetTempPath, "wrdbprev_" & Guid.NewGuid.ToString("N") & ".pdf")
+    ''' <summary>
+    ''' The grid's Print (the preview), answered once the preview shows a page with its menu item (1 "Quick Print",
+    ''' 2 "Create PDF") and then the further steps; gives the number of pages drawn.
+    ''' </summary>
+    Private Shared Function PrintFromPreview(ByVal item As Integer, ByVal ParamArray more As Func(Of Form, Boolean)()) As Integer
         Using frm As New Form, dgv As New DataGridView With {.Dock = DockStyle.Fill}, doc As New PrintDocument
             frm.Controls.Add(dgv)
             frm.Show()
             Dim ed As New DGVEditor(dgv, Nothing, DGVEditor.enumReportScaling.None, doc)
             ed.SetHeadings("Station~Result", True, 3)
             dgv(0, 0).Value = "Preview station"
-            Dim pagesPreviewed As Integer = 0
-            AddHandler doc.PrintPage, Sub(s, e) pagesPreviewed += 1
-            Dim createPdf As Func(Of Form, Boolean) =
+            Dim pages As Integer = 0
+            AddHandler doc.PrintPage, Sub(s, e) pages += 1
+            Dim click As Func(Of Form, Boolean) =
                 Function(f)
-                    If Not TypeOf f Is MyPrintPreviewDialog OrElse pagesPreviewed = 0 Then Return False
-                    f.ContextMenuStrip.Items(2).PerformClick()      ' "Create PDF"
+                    If Not TypeOf f Is MyPrintPreviewDialog OrElse pages = 0 Then Return False
+                    f.ContextMenuStrip.Items(item).PerformClick()
                     Return True
                 End Function
-            Using d As New DialogDriver(createPdf, DialogDriver.SaveAs(pdf))
+            Using d As New DialogDriver({click}.Concat(more).ToArray)
                 Menu(dgv, "Print")
                 Assert.Empty(d.Messages)
                 Assert.True(d.Done)
             End Using
-            Assert.Equal(1, pagesPreviewed)
+            Return pages
         End Using
+    End Function
+
+    <Fact>
+    Public Sub PrintPreviewCreatesPdf()
+        Dim opened As String = FakeOpener()
+        Dim pdf As String = Path.Combine(Path.GetTempPath, "wrdbprev_" & Guid.NewGuid.ToString("N") & ".pdf")
+        Assert.Equal(1, PrintFromPreview(2, DialogDriver.SaveAs(pdf)))
         Assert.Contains("Preview station", Run("pdftotext", pdf & " -"))
         Assert.True(WaitFor(Function() File.Exists(opened), 5))
         Assert.Equal(pdf, File.ReadAllLines(opened).First)
+    End Sub
+
+    ''' <summary>Quick Print in the preview sends the job to the default (cups-pdf) printer, which writes it as a PDF to ~/PDF.</summary>
+    <Fact>
+    Public Sub QuickPrintFromPreviewReachesPrinter()
+        Dim start As Date = Now.AddSeconds(-1)
+        Dim outDir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        PrintFromPreview(1)
+        Assert.True(WaitFor(Function() Directory.Exists(outDir) AndAlso Directory.GetFiles(outDir, "*.pdf").Any(Function(pdf) File.GetLastWriteTime(pdf) > start), 30))
     End Sub
 
     <Fact>
