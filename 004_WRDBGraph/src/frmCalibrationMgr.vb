@@ -243,7 +243,7 @@ Public Class frmCalibrationMgr
         Dim f As frmCalibrationRpt = New frmCalibrationRpt
 
         'Set selected dropdown calibration
-        f.cboCalibration.Text = cboCalibrationName.Text
+        f.DefaultCalibration = cboCalibrationName.Text
 
         'Open form
         f.ShowDialog(Me)

@@ -165,6 +165,37 @@ Public Class CalibrationTests
         End Try
     End Sub
 
+    ''' <summary>Display Calibration Statistics in the manager opens the report on the dataset selected there.</summary>
+    <Fact>
+    Public Sub StatisticsOpenOnSelectedDataset()
+        Dim dir As String = MakeDataFolder()
+        Dim Meas As clsTable = OpenTable(dir, "Measured.csv"), Sim As clsTable = OpenTable(dir, "Sim.csv")
+        For Each Name As String In {"Calib A", "Calib B"}
+            Dim c As clsCalibration = MakeCalibration(Meas, Sim) : c.Name = Name
+            Dim Cal As New clsTable
+            Assert.True(Cal.CreateCalibrationTable(c))
+            OpenTables.Add(Cal)
+        Next
+        Dim f As New frmCalibrationMgr, Shown As String = ""
+        Try
+            f.Show() : Application.DoEvents()
+            f.cboCalibrationName.SelectedIndex = 1
+            Using d As New DialogDriver(Function(x)
+                                            If Not TypeOf x Is frmCalibrationRpt Then Return False
+                                            Shown = CType(x, frmCalibrationRpt).cboCalibration.Text
+                                            x.Close()
+                                            Return True
+                                        End Function)
+                f.btnStats.PerformClick()
+                Assert.True(d.Done)
+            End Using
+            Assert.Equal("Calib B", Shown)
+        Finally
+            OpenTables.Clear()
+            f.Dispose()
+        End Try
+    End Sub
+
     ''' <summary>
     ''' The editor writes dates and depth limits back when their boxes are left (an empty depth box
     ''' is no limit); the split buttons' main part adds a station or parameter as their menus do.
