@@ -33,7 +33,7 @@ Public Class clsCalibration
         Dim Percentiles() As Double
     End Structure
 
-    Private Const CalibPrefix As String = "Calibration Stats: "
+    Private Const CalibPrefix As String = "Calibration Stats...: "
 
     Public Property Name As String
     Friend Property dictBranches As New Dictionary(Of String, clsBranch)

@@ -196,6 +196,27 @@ Public Class CalibrationTests
         End Try
     End Sub
 
+    ''' <summary>File > Page Setup shows a layout cell that holds calibration statistics as the combo's calibration entry.</summary>
+    <Fact>
+    Public Sub PageSetupShowsCalibrationCell()
+        Dim f As New frmGraph
+        Try
+            GraphForm = f : OpenTables = f._OpenTables
+            f.Show() : Application.DoEvents()
+            Dim Layout As New clsLayout("Calib")
+            Layout.PageContents(0)(0, 1) = clsCalibration.GetCalibrationString("Calib A", "Main", "Site", "DO")
+            Layouts(Layout.Name) = Layout
+            Using dlg As New frmLayout With {.DefaultLayoutName = Layout.Name}
+                dlg.Show(f)
+                Assert.Equal("Calibration Stats...", dlg.cboC0R1.Text)
+            End Using
+        Finally
+            Layouts.Remove("Calib")
+            f.Dispose()
+            GraphForm = Nothing
+        End Try
+    End Sub
+
     ''' <summary>
     ''' The editor writes dates and depth limits back when their boxes are left (an empty depth box
     ''' is no limit); the split buttons' main part adds a station or parameter as their menus do.
