@@ -10,6 +10,7 @@ Partial Public Class frmCalibration
             For Each Tbl As clsTable In OpenTables
                 If Tbl.TableName = cboTableSim.Text Then
                     Calibration.tblSimulated = Tbl
+                    IsEfdc = False : IsWasp = False
                     chkStationsSim.Items.Clear()
                     chkStationsSim.Items.AddRange(Tbl.GetStationList("").ToArray)
                     chkParmsSim.Items.Clear()

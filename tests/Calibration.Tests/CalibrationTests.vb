@@ -253,6 +253,28 @@ Public Class CalibrationTests
         End Try
     End Sub
 
+    ''' <summary>Switching the simulated table from an EFDC grid table back to a plain one brings back the general lists.</summary>
+    <Fact>
+    Public Sub SimulatedTableBackFromEfdc()
+        Dim dir As String = MakeDataFolder()
+        Dim Meas As clsTable = OpenTable(dir, "Measured.csv"), Sim As clsTable = OpenTable(dir, "Sim.csv"), Efdc As clsTable = OpenTable(dir, "EFDC.csv")
+        OpenTables.Add(Meas) : OpenTables.Add(Sim) : OpenTables.Add(Efdc)
+        Dim c As New clsCalibration("EFDC")
+        c.tblMeasured = Meas : c.tblSimulated = Efdc
+        Dim f As New frmCalibration(c)
+        Try
+            f.Show() : Application.DoEvents()
+            f.tabMain.SelectedTab = f.TabPage2 : Application.DoEvents()
+            Assert.True(f.tabSim.Visible)
+            f.cboTableSim.Text = Sim.TableName
+            Assert.Equal({"S1"}, f.chkStationsSim.Items.Cast(Of String).ToArray)
+            Assert.True(f.tblSimGeneral.Visible)
+        Finally
+            OpenTables.Clear()
+            f.Dispose()
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Build New Branches on an EFDC simulation: one longitudinal branch per J, its cells in order
     ''' of I with lengths from the cell sizes, each with the listed parameter at the checked depth.
