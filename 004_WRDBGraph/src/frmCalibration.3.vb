@@ -379,6 +379,8 @@ Partial Public Class frmCalibration
     End Sub
 
     Private Sub NewParm(ByVal AllStations As Boolean)
+        If ActiveStation() Is Nothing Then Exit Sub
+
         Try
             With Calibration
                 'Get parm name from user

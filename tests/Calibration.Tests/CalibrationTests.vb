@@ -275,6 +275,28 @@ Public Class CalibrationTests
         End Try
     End Sub
 
+    ''' <summary>New Parameter on a branch that has no station yet does nothing (as New Station does with no branch).</summary>
+    <Fact>
+    Public Sub NewParameterWithoutStation()
+        Dim dir As String = MakeDataFolder()
+        Dim Meas As clsTable = OpenTable(dir, "Measured.csv"), Sim As clsTable = OpenTable(dir, "Sim.csv")
+        OpenTables.Add(Meas) : OpenTables.Add(Sim)
+        Dim c As clsCalibration = MakeCalibration(Meas, Sim)
+        c.dictBranches("Main").dictStations.Clear()
+        Dim f As New frmCalibration(c)
+        Try
+            f.Show() : Application.DoEvents()
+            Using d As New DialogDriver(DialogDriver.Input("TP"))
+                f.btnParmsAgg.PerformClick()
+                Assert.Empty(d.Messages)
+            End Using
+            Assert.Empty(f.lstParmsAgg.Items)
+        Finally
+            OpenTables.Clear()
+            f.Dispose()
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Build New Branches on an EFDC simulation: one longitudinal branch per J, its cells in order
     ''' of I with lengths from the cell sizes, each with the listed parameter at the checked depth.
