@@ -10,6 +10,7 @@ Partial Public Class frmCalibration
             For Each Tbl As clsTable In OpenTables
                 If Tbl.TableName = cboTableSim.Text Then
                     Calibration.tblSimulated = Tbl
+                    IsEfdc = False : IsWasp = False
                     chkStationsSim.Items.Clear()
                     chkStationsSim.Items.AddRange(Tbl.GetStationList("").ToArray)
                     chkParmsSim.Items.Clear()
@@ -378,6 +379,8 @@ Partial Public Class frmCalibration
     End Sub
 
     Private Sub NewParm(ByVal AllStations As Boolean)
+        If ActiveStation() Is Nothing Then Exit Sub
+
         Try
             With Calibration
                 'Get parm name from user

@@ -867,10 +867,10 @@ Public Class DGVEditor
                         Exit Sub
                     End Try
                     ' CrLf is reduced to Cr so Windows line ends split into one entry per
-                    ' line. RemoveEmptyEntries drops blank lines, including the trailing line
-                    ' break that spreadsheets append.
+                    ' line; a lone Lf (Mono's clipboard) splits too. RemoveEmptyEntries drops
+                    ' blank lines, including the trailing line break that spreadsheets append.
                     srClipBoard = srClipBoard.Replace(ControlChars.CrLf, ControlChars.Cr)
-                    ar = srClipBoard.Split(New Char() {ControlChars.Cr}, StringSplitOptions.RemoveEmptyEntries)
+                    ar = srClipBoard.Split(New Char() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
                     ' A single value (one line, one field) pasted over several selected cells
                     ' goes to the Else branch and fills the whole selection. Anything else is
                     ' pasted as a block starting at the top-left selected cell.
@@ -1152,6 +1152,7 @@ Public Class DGVEditor
 
                         Application.UseWaitCursor = True
                         Application.DoEvents()
+                        AddUndo(dc, MaxRow, enumUndoAction.ChangeCell, x)
                         dgv.Item(dc, MaxRow).Value = DBNull.Value
                         For i As Integer = MinRow + 1 To MaxRow
                             AddUndo(dc, i, enumUndoAction.ChangeCell, x)
@@ -1191,6 +1192,7 @@ Public Class DGVEditor
 
                         Application.UseWaitCursor = True
                         Application.DoEvents()
+                        AddUndo(dc, MaxRow, enumUndoAction.ChangeCell, x)
                         dgv.Item(dc, MaxRow).Value = DBNull.Value
                         For i As Integer = MinRow + 1 To MaxRow
                             AddUndo(dc, i, enumUndoAction.ChangeCell, x)

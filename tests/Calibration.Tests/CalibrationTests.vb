@@ -165,6 +165,58 @@ Public Class CalibrationTests
         End Try
     End Sub
 
+    ''' <summary>Display Calibration Statistics in the manager opens the report on the dataset selected there.</summary>
+    <Fact>
+    Public Sub StatisticsOpenOnSelectedDataset()
+        Dim dir As String = MakeDataFolder()
+        Dim Meas As clsTable = OpenTable(dir, "Measured.csv"), Sim As clsTable = OpenTable(dir, "Sim.csv")
+        For Each Name As String In {"Calib A", "Calib B"}
+            Dim c As clsCalibration = MakeCalibration(Meas, Sim) : c.Name = Name
+            Dim Cal As New clsTable
+            Assert.True(Cal.CreateCalibrationTable(c))
+            OpenTables.Add(Cal)
+        Next
+        Dim f As New frmCalibrationMgr, Shown As String = ""
+        Try
+            f.Show() : Application.DoEvents()
+            f.cboCalibrationName.SelectedIndex = 1
+            Using d As New DialogDriver(Function(x)
+                                            If Not TypeOf x Is frmCalibrationRpt Then Return False
+                                            Shown = CType(x, frmCalibrationRpt).cboCalibration.Text
+                                            x.Close()
+                                            Return True
+                                        End Function)
+                f.btnStats.PerformClick()
+                Assert.True(d.Done)
+            End Using
+            Assert.Equal("Calib B", Shown)
+        Finally
+            OpenTables.Clear()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>File > Page Setup shows a layout cell that holds calibration statistics as the combo's calibration entry.</summary>
+    <Fact>
+    Public Sub PageSetupShowsCalibrationCell()
+        Dim f As New frmGraph
+        Try
+            GraphForm = f : OpenTables = f._OpenTables
+            f.Show() : Application.DoEvents()
+            Dim Layout As New clsLayout("Calib")
+            Layout.PageContents(0)(0, 1) = clsCalibration.GetCalibrationString("Calib A", "Main", "Site", "DO")
+            Layouts(Layout.Name) = Layout
+            Using dlg As New frmLayout With {.DefaultLayoutName = Layout.Name}
+                dlg.Show(f)
+                Assert.Equal("Calibration Stats...", dlg.cboC0R1.Text)
+            End Using
+        Finally
+            Layouts.Remove("Calib")
+            f.Dispose()
+            GraphForm = Nothing
+        End Try
+    End Sub
+
     ''' <summary>
     ''' The editor writes dates and depth limits back when their boxes are left (an empty depth box
     ''' is no limit); the split buttons' main part adds a station or parameter as their menus do.
@@ -195,6 +247,50 @@ Public Class CalibrationTests
             'shown again as the parameter is reselected: an empty box for no limit
             f.lstParmsAgg.SelectedIndex = -1 : f.lstParmsAgg.SelectedIndex = 0
             Assert.Equal({"0.5", ""}, {f.txtMinDepth.Text, f.txtMaxDepth.Text})
+        Finally
+            OpenTables.Clear()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>Switching the simulated table from an EFDC grid table back to a plain one brings back the general lists.</summary>
+    <Fact>
+    Public Sub SimulatedTableBackFromEfdc()
+        Dim dir As String = MakeDataFolder()
+        Dim Meas As clsTable = OpenTable(dir, "Measured.csv"), Sim As clsTable = OpenTable(dir, "Sim.csv"), Efdc As clsTable = OpenTable(dir, "EFDC.csv")
+        OpenTables.Add(Meas) : OpenTables.Add(Sim) : OpenTables.Add(Efdc)
+        Dim c As New clsCalibration("EFDC")
+        c.tblMeasured = Meas : c.tblSimulated = Efdc
+        Dim f As New frmCalibration(c)
+        Try
+            f.Show() : Application.DoEvents()
+            f.tabMain.SelectedTab = f.TabPage2 : Application.DoEvents()
+            Assert.True(f.tabSim.Visible)
+            f.cboTableSim.Text = Sim.TableName
+            Assert.Equal({"S1"}, f.chkStationsSim.Items.Cast(Of String).ToArray)
+            Assert.True(f.tblSimGeneral.Visible)
+        Finally
+            OpenTables.Clear()
+            f.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>New Parameter on a branch that has no station yet does nothing (as New Station does with no branch).</summary>
+    <Fact>
+    Public Sub NewParameterWithoutStation()
+        Dim dir As String = MakeDataFolder()
+        Dim Meas As clsTable = OpenTable(dir, "Measured.csv"), Sim As clsTable = OpenTable(dir, "Sim.csv")
+        OpenTables.Add(Meas) : OpenTables.Add(Sim)
+        Dim c As clsCalibration = MakeCalibration(Meas, Sim)
+        c.dictBranches("Main").dictStations.Clear()
+        Dim f As New frmCalibration(c)
+        Try
+            f.Show() : Application.DoEvents()
+            Using d As New DialogDriver(DialogDriver.Input("TP"))
+                f.btnParmsAgg.PerformClick()
+                Assert.Empty(d.Messages)
+            End Using
+            Assert.Empty(f.lstParmsAgg.Items)
         Finally
             OpenTables.Clear()
             f.Dispose()

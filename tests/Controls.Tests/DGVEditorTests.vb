@@ -109,6 +109,16 @@ Public Class DGVEditorTests
     End Sub
 
     <Fact>
+    Public Sub CopyAndPasteBlockInSameGrid()
+        SelectBlock(0, 0, 2, 1)
+        Menu("Copy")
+        SelectBlock(0, 4, 0, 4)
+        Menu("Paste")
+        Assert.Equal({"ST0", "ST1"}, {dgv(0, 4).Value, dgv(0, 5).Value})
+        Assert.Equal(2.0, CDbl(dgv(2, 5).Value))
+    End Sub
+
+    <Fact>
     Public Sub DeleteRowsAndUndo()
         SelectBlock(0, 1, 2, 2)
         Menu("DeleteRows")
@@ -145,6 +155,17 @@ Public Class DGVEditorTests
             Assert.True(d.Done)
         End Using
         Assert.Equal(New Double() {2, 2.5, 3, 3.5, 4}, Enumerable.Range(1, 5).Select(Function(r) CDbl(dgv(2, r).Value)).ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub SeriesThenUndo()
+        SelectBlock(2, 0, 2, 3)
+        Using d As New DialogDriver(DialogDriver.Input("10"))
+            Menu("Series")
+        End Using
+        Assert.Equal(31.0, CDbl(dgv(2, 3).Value))
+        ed.Undo()
+        Assert.Equal(New Double() {1, 2, 3, 4}, Enumerable.Range(0, 4).Select(Function(r) CDbl(dgv(2, r).Value)).ToArray)
     End Sub
 
     <Fact>
