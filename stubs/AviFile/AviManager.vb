@@ -81,7 +81,7 @@ Public Class VideoStream
         FourCC("LIST") : _W.Write(4 + 8 + 56 + 8 + 4 + 8 + 56 + 8 + 40) : FourCC("hdrl")
         FourCC("avih") : _W.Write(56)
         _W.Write(CInt(Math.Round(1000000 / _FrameRate)))   'microseconds per frame
-        _W.Write(CInt(FrameSize * _FrameRate))              'max bytes per second
+        _W.Write(CInt(Math.Min(FrameSize * _FrameRate, Integer.MaxValue)))  'max bytes per second
         _W.Write(0)                                         'padding granularity
         _W.Write(&H10)                                      'AVIF_HASINDEX
         _TotalFramesPos = _W.BaseStream.Position

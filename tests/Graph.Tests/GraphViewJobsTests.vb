@@ -189,12 +189,14 @@ Public Class GraphViewJobsTests
         End Try
     End Sub
 
-    ''' <summary>File > Movie writes an AVI with one frame per slider step, each the size of the graph.</summary>
+    ''' <summary>File > Movie writes an AVI with one frame per slider step, each the size of the graph, at the Fastest speed's 1000 frames a second.</summary>
     <Fact>
     Public Sub MovieToAvi()
         Dim dir As String = MakeDataFolder()
         Dim f As frmGraph = ShowGraph(dir)
         Try
+            f.Size = New Size(1200, 900) 'a frame of over 2 MB: over 2 GB a second
+            f.mnuViewAnimateSpeed.DropDownItems(4).PerformClick() 'Fastest
             f.tbAnim.Visible = True
             Application.DoEvents()
             f.trkAnim.SmallChange = 250000 'five steps
@@ -208,6 +210,7 @@ Public Class GraphViewJobsTests
             'main header: "avih", size, then microseconds per frame ... total frames at +16, width +32, height +36
             Dim h As Integer = Text.Encoding.ASCII.GetString(b).IndexOf("avih") + 8
             Dim Frames As Integer = 5
+            Assert.Equal(1000, BitConverter.ToInt32(b, h)) 'microseconds per frame
             Assert.Equal(Frames, BitConverter.ToInt32(b, h + 16))
             Assert.Equal(ActiveGraphTab.Zed.Width, BitConverter.ToInt32(b, h + 32))
             Assert.Equal(ActiveGraphTab.Zed.Height, BitConverter.ToInt32(b, h + 36))
