@@ -498,8 +498,6 @@ TryAgain:
 								If .CreateWRDB5Table(strProjectNames(iTableNum)) = False Then
 									strFilesNotFound &= strProjectNames(iTableNum) & "\n"
 									Continue For
-								Else
-									.CreateTempData()
 								End If
 
 							Case clsTable.enumTableType.WRDB4
@@ -559,12 +557,15 @@ TryAgain:
 
 						End Select
 
+						' A project query's table is made before TableName compiles its criteria from it
+						' (TableName reads TableFile until it is set).
+						.SqlString = strSqlStrings(iTableNum)
+						If .TableType = clsTable.enumTableType.WRDB5 Then .TableFile = strTableNames(iTableNum) : .CreateTempData()
 						.TableName = strTableNames(iTableNum)
 						' A converted text database gets a bracketed name with a #TXT suffix. For
 						' example, a TableFile of data.txt becomes "[data#TXT]".
 						If .IsConvertedDB Then _
 										.TableName = "[" & Path.GetFileNameWithoutExtension(.TableFile) & "#TXT]"
-						.SqlString = strSqlStrings(iTableNum)
 
 						'If a key does not exist for [Project name & table name], [Table name] or
 						'[Project name & table name] then add it

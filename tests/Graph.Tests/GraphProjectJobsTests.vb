@@ -126,4 +126,42 @@ Public Class GraphProjectJobsTests
         End Try
     End Sub
 
+    ''' <summary>A graph file of a project query (a SqlString with WHERE and TableName TMP_Query) opens again once the
+    ''' query's table is gone: the table is made anew from the query.</summary>
+    <Fact>
+    Public Sub GraphFileOfProjectQueryOpens()
+        Dim prj As clsProject = ProjectTable().WRDBProject
+        Dim Cfg As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", prj.WorkingDir) 'the WRDB settings file of this test
+        Dim ini As New clsWRDBIniFile
+        ini.SetKeyText("Projects", "Test", String.Join(vbTab, "SQLite", Path.Combine(prj.WorkingDir, "Project.sqlite"), "", "", ""))
+        ini.Save()
+        Dim tbl As New clsTable("", True)
+        Assert.True(tbl.CreateWRDB5Table("Test"))
+        tbl.SqlString = "SELECT * FROM Data WHERE Depth_M <= 2"
+        prj.DB.ExecuteNonQuery("CREATE TABLE TMP_Query AS " & tbl.SqlString) 'as the query left it
+        tbl.TableName = "TMP_Query"
+        Dim f As frmGraph = ShowGraph(tbl)
+        GroupFileName = Path.Combine(prj.WorkingDir, "Query.graph")
+        Try
+            Assert.True(ActiveGraphTab.AddSeries(tbl, "S1", "DO", Nothing, enumTimeWindow.All, "S1", "DO", "", clsSeries.enumYAxis.Left, clsSeries.enumYAxisIndex.Axis_1, True))
+            f.EnableMenus()
+            f.mnuFileSaveGroup.PerformClick()
+            CloseGraph(f)
+            prj.DB.DropTable("TMP_Query")
+            f = New frmGraph With {.LoadFile = GroupFileName}
+            GraphForm = f
+            Using d As New DialogDriver()
+                f.Show()
+                Application.DoEvents()
+                Assert.Empty(d.Messages)
+            End Using
+            Assert.Equal("TMP_Query", OpenTables(0).TableName)
+            Assert.Equal("(43831.25,8) (43831.25,6)", Pts(ActiveGraphTab.Series(0).ZedCurve))
+        Finally
+            CloseGraph(f)
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Cfg)
+        End Try
+    End Sub
+
 End Class
