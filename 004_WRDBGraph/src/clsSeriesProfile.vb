@@ -80,7 +80,7 @@ Friend Class clsSeriesLongProfile : Inherits clsSeries
                     End If
                 Next
 
-            ElseIf _Table.TableType = clsTable.enumTableType.WRDBData Then
+            ElseIf _Table.TableType = clsTable.enumTableType.WRDB5 OrElse _Table.TableType = clsTable.enumTableType.WRDB4 Then
                 Dim dr As System.Data.Common.DbDataReader
                 ' WRDB data is only read when plotting by river mile. The segment option leaves
                 ' the curve empty.

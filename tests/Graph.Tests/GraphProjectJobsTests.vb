@@ -164,4 +164,17 @@ Public Class GraphProjectJobsTests
         End Try
     End Sub
 
+    ''' <summary>A longitudinal profile of a project table: the branch's results at the date, at the river miles of the project's Stations.</summary>
+    <Fact>
+    Public Sub LongProfileOfProjectTable()
+        Dim f As frmGraph = ShowGraph(ProjectTable())
+        Try
+            Assert.True(f.ChangeGraphType(enumGraphType.LongProfile))
+            Assert.True(ActiveGraphTab.AddSeries(OpenTables(0), "Main", "DO", #1/1/2020 6:00:00 AM#, enumTimeWindow.None, "Main", "DO", "", clsSeries.enumYAxis.Left, clsSeries.enumYAxisIndex.Axis_1, True))
+            Assert.Equal("(10,8) (10,6)", Pts(ActiveGraphTab.Series(0).ZedCurve))
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
 End Class
