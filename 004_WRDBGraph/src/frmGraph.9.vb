@@ -80,9 +80,9 @@ Partial Public Class frmGraph
                 ' Count - 2 leaves the last tab page out of an all-graphs export.
                 LastTab = GraphForm.TabGraph.TabPages.Count - 2
             Else
-                FirstTab = GraphForm.TabGraph.SelectedIndex
-                ' For fixed layouts the range starts at the selected tab and spans one step per
-                ' entry in PageContents.
+                ' A fixed layout's images are its own pages, one step per entry in PageContents;
+                ' otherwise the range starts at the selected tab.
+                FirstTab = IIf(Resize And Not NewLayout.AutoAssign, 0, GraphForm.TabGraph.SelectedIndex)
                 LastTab = FirstTab + NewLayout.PageContents.Count - 1
 
             End If

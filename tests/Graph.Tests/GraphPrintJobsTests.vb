@@ -111,6 +111,34 @@ Public Class GraphPrintJobsTests
         End Using
     End Sub
 
+    ''' <summary>Send Image resized to a fixed layout, from its second graph's tab: the image is the layout's page, both graphs side by side.</summary>
+    <Fact>
+    Public Sub SendImageOfFixedLayoutFromSecondTab()
+        f.mnuTabCopy.PerformClick() 'Copy of Graph 1, now the selected tab
+        Dim lay As New clsLayout("Two up") With {.NumRows = 1, .NumCols = 2}
+        lay.PageContents(0)(0, 0) = "Graph 1" : lay.PageContents(0)(1, 0) = "Copy of Graph 1"
+        Layouts(lay.Name) = lay
+        Dim png As String = Path.Combine(Path.GetTempPath, "wrdbimg_" & Guid.NewGuid.ToString("N") & ".png")
+        Try
+            Using New DialogDriver(Answer(Of frmImage)(Sub(x)
+                                                             x.chkResize.Checked = True
+                                                             x.txtResolution.Text = "100" : x.txtWidth.Text = "6" : x.txtHeight.Text = "2"
+                                                             x.cboLayout.Text = "Two up"
+                                                             x.cboFormat.SelectedIndex = frmImage.enumFormat.File
+                                                             x.btnOK.PerformClick()
+                                                         End Sub), DialogDriver.SaveAs(png))
+                f.mnuFileImage.PerformClick()
+            End Using
+            Using img As New Bitmap(png)
+                Assert.Equal(New Size(600, 200), img.Size)
+                Assert.NotEqual(Color.White.ToArgb, img.GetPixel(150, 100).ToArgb) 'Graph 1 in the left cell
+                Assert.NotEqual(Color.White.ToArgb, img.GetPixel(450, 100).ToArgb) 'its copy in the right one
+            End Using
+        Finally
+            Layouts.Remove(lay.Name)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub SendToExcelShowsSeriesData()
         Using d As New DialogDriver()
