@@ -1314,10 +1314,10 @@ Partial Friend Class clsGraphTab
     Friend Shadows Sub Refresh()
         Dim NextSeries As clsSeries
         Try
-            ' Each series reloads its data, and the chart is rescaled and redrawn after each
-            ' one rather than once at the end.
+            ' Each data series reloads its data (a calculated one has no table to reload from), and
+            ' the chart is rescaled and redrawn after each one rather than once at the end.
             For Each NextSeries In Series
-                NextSeries.GetData()
+                If Not NextSeries.IsCalc Then NextSeries.GetData()
                 _Zed.AxisChange()
                 _Zed.Refresh()
             Next

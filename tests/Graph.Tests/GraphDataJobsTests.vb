@@ -455,8 +455,9 @@ Public Class GraphDataJobsTests
     End Sub
 
 
-    ''' <summary>Opens Tools > Manage Series on a graph of the given type, adds the station and PCode, runs Calc, closes; returns the calculated series.</summary>
-    Private Shared Function Calculate(ByVal Type As enumGraphType, ByVal sta As String, ByVal pcode As String, ByVal Calc As Action(Of frmSeries)) As clsSeries
+    ''' <summary>Opens Tools > Manage Series on a graph of the given type, adds the station and PCode, runs Calc, closes, runs After
+    ''' in the graph window; returns the calculated series.</summary>
+    Private Shared Function Calculate(ByVal Type As enumGraphType, ByVal sta As String, ByVal pcode As String, ByVal Calc As Action(Of frmSeries), Optional ByVal After As Action(Of frmGraph) = Nothing) As clsSeries
         Dim tbl As clsTable = CsvTable(MakeCsv())
         Dim f As frmGraph = ShowGraph(tbl)
         Try
@@ -475,6 +476,7 @@ Public Class GraphDataJobsTests
             End Using
             Assert.Equal(2, ActiveGraphTab.Series.Count)
             Assert.True(ActiveGraphTab.Series(1).IsCalc)
+            If After IsNot Nothing Then After(f)
             Return ActiveGraphTab.Series(1)
         Finally
             CloseGraph(f)
@@ -511,6 +513,32 @@ Public Class GraphDataJobsTests
         Dim c As clsSeries = Calculate(enumGraphType.Probability, "S2", "DO", Sub(s) s.mnuCalcProbNormal.PerformClick())
         Assert.Contains("Mean = 6.625", c.StatsText)
         Assert.Contains("Std Dev = 2.136", c.StatsText)
+    End Sub
+
+    ''' <summary>A graph file holding a probability fit opens again without a message, the fit's curve as it was saved; View > Refresh keeps it.</summary>
+    <Fact>
+    Public Sub ProbabilityFitSavedAndOpened()
+        Dim FileName As String = Path.Combine(Path.GetDirectoryName(MakeCsv()), "Fit.graph")
+        Dim c As clsSeries = Calculate(enumGraphType.Probability, "S2", "DO", Sub(s) s.mnuCalcProbNormal.PerformClick(),
+                                       Sub(g)
+                                           GroupFileName = FileName
+                                           g.mnuFileSaveGroup.PerformClick()
+                                       End Sub)
+        Dim f As New frmGraph With {.LoadFile = FileName}
+        GraphForm = f
+        Try
+            Using d As New DialogDriver()
+                f.Show()
+                Application.DoEvents()
+                Assert.Empty(d.Messages)
+                Assert.Equal(Pts(c.ZedCurve), Pts(ActiveGraphTab.Series(1).ZedCurve))
+                GraphViewJobsTests.ClickButton(f.mnuView.DropDown, f.mnuViewRefresh)
+                Assert.Empty(d.Messages)
+            End Using
+            Assert.Equal(Pts(c.ZedCurve), Pts(ActiveGraphTab.Series(1).ZedCurve))
+        Finally
+            CloseGraph(f)
+        End Try
     End Sub
 
 
