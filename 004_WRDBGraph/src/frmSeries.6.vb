@@ -373,6 +373,17 @@ Partial Public Class frmSeries
         End Try
     End Sub
 
+    Private EditValue As Object 'the value of the cell being edited, as its edit began
+
+    Private Sub dgSeries_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgSeries.CellBeginEdit
+        EditValue = dgSeries(e.ColumnIndex, e.RowIndex).Value
+    End Sub
+
+    Private Sub dgSeries_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgSeries.CellEndEdit
+        ' Mono's grid raises no CurrentCellDirtyStateChanged, so there a changed value is saved as its edit ends.
+        If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not Equals(EditValue, dgSeries(e.ColumnIndex, e.RowIndex).Value) Then SaveGrid()
+    End Sub
+
     Private Sub SaveGrid()
 
         Try

@@ -102,7 +102,7 @@ Public Class GraphDataJobsTests
         End Sub
     End Class
 
-    ''' <summary>Tools > Manage Series: a station and PCode picked in frmSeries are added to the graph and listed.</summary>
+    ''' <summary>Tools > Manage Series: a station and PCode picked in frmSeries are added to the graph and listed; a label typed in the series grid is the series' label.</summary>
     <Fact>
     Public Sub ManageSeriesAddsPickedSeries()
         Dim f As frmGraph = ShowGraph(CsvTable(MakeCsv()))
@@ -113,11 +113,16 @@ Public Class GraphDataJobsTests
                                                              s.lstStations.ClearSelected() : s.lstStations.SelectedItem = "S2"
                                                              s.lstPCodes.ClearSelected() : s.lstPCodes.SelectedItem = "DO"
                                                              s.btnAddLeft.PerformClick()
+                                                             s.dgSeries.CurrentCell = s.dgSeries(s.dgSeries.ColumnCount - 1, 0) 'Label, edited as a user does
+                                                             s.dgSeries.BeginEdit(True)
+                                                             s.dgSeries.EditingControl.Text = "Mine"
+                                                             s.dgSeries.EndEdit()
                                                              s.btnClose.PerformClick()
                                                          End Sub))
                 f.mnuToolsManage.PerformClick()
             End Using
             Assert.Equal(1, ActiveGraphTab.Series.Count)
+            Assert.Equal("Mine", ActiveGraphTab.Series(0).Label)
             Assert.Equal("(43831,7.5) (43832,6) (43832.5,4) (43833,9)", Pts(ActiveGraphTab.Series(0).ZedCurve))
             Assert.Equal(1, f.lstSeries.Items.Count)
         Finally
