@@ -380,8 +380,10 @@ Partial Public Class frmSeries
     End Sub
 
     Private Sub dgSeries_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgSeries.CellEndEdit
-        ' Mono's grid raises no CurrentCellDirtyStateChanged, so there a changed value is saved as its edit ends.
-        If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not Equals(EditValue, dgSeries(e.ColumnIndex, e.RowIndex).Value) Then SaveGrid()
+        ' Mono's grid raises no CurrentCellDirtyStateChanged, so there a changed value is saved as its edit ends
+        ' (a list cell whose edit the program ends, rebuilding the grid, comes back blank there: not an edit).
+        Dim Value As Object = dgSeries(e.ColumnIndex, e.RowIndex).Value
+        If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not Equals(EditValue, Value) AndAlso CStr(Value) <> "" Then SaveGrid()
     End Sub
 
     Private Sub SaveGrid()
