@@ -23,6 +23,7 @@ Public Class clsReport
 	Private CurrentSection As Integer = 0
 
 	Private sendToPDF As Boolean = False
+	Private monoPrinter As Boolean = False
 
 	Private sectionList As New List(Of clsSection)
 
@@ -945,7 +946,7 @@ Public Class clsReport
 		Else
 			' GDI+ measurement is bounded by printWidth, so long text is measured as wrapped at
 			' the printable width. The PDF branch is unbounded.
-			Return CType(g, Graphics).MeasureString(Text, Font, printWidth, CType(Format, StringFormat))
+			Return CType(g, Graphics).MeasureString(Text, CType(GetFont(Font), Font), printWidth, CType(Format, StringFormat))
 		End If
 	End Function
 
@@ -953,7 +954,7 @@ Public Class clsReport
 		If sendToPDF Then
 			Return ToSizeF(CType(g, XGraphics).MeasureString(Text, CType(GetFont(Font), XFont), CType(ManageStringFormat(StringAlignment.Near, True), XStringFormat)))
 		Else
-			Return CType(g, Graphics).MeasureString(Text, Font, printWidth, CType(ManageStringFormat(StringAlignment.Near, True), StringFormat))
+			Return CType(g, Graphics).MeasureString(Text, CType(GetFont(Font), Font), printWidth, CType(ManageStringFormat(StringAlignment.Near, True), StringFormat))
 		End If
 	End Function
 
@@ -963,12 +964,20 @@ Public Class clsReport
 			' In the PDF branch the width argument is not used.
 			Return ToSizeF(CType(g, XGraphics).MeasureString(Text, CType(GetFont(Font), XFont))).Height
 		Else
-			Return CType(g, Graphics).MeasureString(Text, Font, PrintWidth).Height
+			Return CType(g, Graphics).MeasureString(Text, CType(GetFont(Font), Font), PrintWidth).Height
 		End If
 	End Function
 
 
 	Private Sub printDoc_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+		' Mono's printer graphics place text at its coordinates read as points, while shapes and clips
+		' are in hundredths of an inch: text drawn in a rectangle lands outside it and is clipped away.
+		' There the page is drawn in points scaled to hundredths of an inch, with fonts enlarged to match.
+		monoPrinter = Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not printDoc.PrintController.IsPreview
+		If monoPrinter Then
+			e.Graphics.PageUnit = GraphicsUnit.Point
+			e.Graphics.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
+		End If
 		PrintPage(e.Graphics, e.HasMorePages)
 	End Sub
 
@@ -1090,6 +1099,8 @@ Public Class clsReport
 		If sendToPDF Then
 			' A new XFont is built for each call from the GDI+ font's name, size and style.
 			Return New XFont(Font.Name, Font.Size, Font.Style)
+		ElseIf monoPrinter Then
+			Return New Font(Font.FontFamily, Font.Size / 0.72F, Font.Style)
 		Else
 			Return Font
 		End If

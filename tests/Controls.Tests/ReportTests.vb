@@ -75,7 +75,9 @@ Public Class ReportTests
         Dim start As Date = Now.AddSeconds(-1)
         Dim outDir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         PrintFromPreview(1)
-        Assert.True(WaitFor(Function() Directory.Exists(outDir) AndAlso Directory.GetFiles(outDir, "*.pdf").Any(Function(pdf) File.GetLastWriteTime(pdf) > start), 30))
+        Dim printed As Func(Of String) = Function() If(Directory.Exists(outDir), Directory.GetFiles(outDir, "*.pdf").FirstOrDefault(Function(pdf) File.GetLastWriteTime(pdf) > start AndAlso File.ReadAllText(pdf).TrimEnd.EndsWith("%%EOF")), Nothing)
+        Assert.True(WaitFor(Function() printed() IsNot Nothing, 30))
+        Assert.Contains("Preview station", Run("pdftotext", printed() & " -"))
     End Sub
 
     <Fact>
