@@ -76,7 +76,11 @@ Public Class GraphDataJobsTests
             Next
             Busy = True
             Try
-                If top IsNot Nothing AndAlso Steps.Count > 0 AndAlso Steps.Peek()(top) Then Steps.Dequeue()
+                If top IsNot Nothing AndAlso Steps.Count > 0 AndAlso Steps.Peek()(top) Then
+                    Steps.Dequeue()
+                ElseIf top IsNot Nothing AndAlso top.GetType.Name.Contains("MessageBox") Then
+                    top.DialogResult = DialogResult.OK 'a box no step takes, e.g. Mono's grid now and then in SetCellFormatList: go on
+                End If
             Finally
                 Busy = False
             End Try
