@@ -286,7 +286,7 @@ Public MustInherit Class clsDB
   Private Function NullSQLString(ByVal SqlStringFormat As String, ByVal ParamArray Args() As String) As String
 
     Dim s As String = String.Format(SqlStringFormat, Args)
-    If dbType <> enumDBType.MySQL Then s = s.ToUpper 'MySQL table names are case-sensitive on Unix servers
+    s = s.ToUpper
     Dim i As Integer
     If s.Contains("WHERE ") Then
       i = s.LastIndexOf("WHERE ")

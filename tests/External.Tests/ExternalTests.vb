@@ -26,8 +26,8 @@ Public Class ExternalTests
         Assert.StartsWith(Dir, Ini.FileName)
         Dim db As clsDB = Outside()
         db.CreateDatabase(OutsideDB)
-        db.ExecuteNonQuery("CREATE TABLE Samples (Site VARCHAR(10), Param VARCHAR(10), SampleTime DATETIME, Value DOUBLE, Note VARCHAR(5), Agcy VARCHAR(10), Depth DOUBLE)")
-        db.ExecuteNonQuery("INSERT INTO Samples VALUES ('S1', 'DO', '2020-05-01 10:30:00', 7.5, '<', 'EPD', 1.5), ('S1', 'TEMP', '2020-05-01 10:30:00', 21.25, NULL, 'EPD', 1.5), " &
+        db.ExecuteNonQuery("CREATE TABLE LabData (Site VARCHAR(10), Param VARCHAR(10), SampleTime DATETIME, Value DOUBLE, Note VARCHAR(5), Agcy VARCHAR(10), Depth DOUBLE)")
+        db.ExecuteNonQuery("INSERT INTO LabData VALUES ('S1', 'DO', '2020-05-01 10:30:00', 7.5, '<', 'EPD', 1.5), ('S1', 'TEMP', '2020-05-01 10:30:00', 21.25, NULL, 'EPD', 1.5), " &
                            "('S2', 'DO', '2020-06-02 08:00:00', 6.1, NULL, 'USGS', NULL), ('S3', 'DO', '2020-07-03 09:15:00', 5.0, NULL, 'USGS', 0.5)")
         db.ExecuteNonQuery("CREATE TABLE Std (Station_ID VARCHAR(25), PCode VARCHAR(10), Date_Time DATETIME, Result DOUBLE, RCode VARCHAR(1), CCode VARCHAR(2), Agency VARCHAR(10), LEW_Pct DOUBLE, Depth_M DOUBLE, LCode VARCHAR(5), SCode VARCHAR(5), QCode VARCHAR(5), Validated BIT, Create_Update DATETIME, Track_ID INT)")
         db.ExecuteNonQuery("INSERT INTO Std (Station_ID, PCode, Date_Time, Result, RCode, Agency, Depth_M) VALUES ('B1', 'TP', '2019-01-02 03:04:00', 0.12, 'J', 'Lab', 2.0)")
@@ -40,10 +40,10 @@ Public Class ExternalTests
         Directory.Delete(Dir, True)
     End Sub
 
-    ''' <summary>Mapping of Samples: Site, Param, SampleTime, Value, Note (RCode), Agcy, Depth; stations S1 and S2 only</summary>
+    ''' <summary>Mapping of LabData (listed as Labdata): Site, Param, SampleTime, Value, Note (RCode), Agcy, Depth; stations S1 and S2 only</summary>
     Private Sub MapSamples(ByVal TableConnection As String)
         Dim m As New clsTableMapping(TableConnection)
-        m.TableName = "Samples"
+        m.TableName = "Labdata"
         m.alFieldNames.AddRange(New String() {"Site", "Param", "SampleTime", "Value", "Note", "(None)", "Agcy", "(None)", "Depth"})
         m.alSelectedStations.AddRange(New String() {"S1", "S2"})
         Ini.TableMappingInfo("Lab", TableConnection) = m
@@ -191,13 +191,15 @@ Public Class ExternalTests
 
     <Fact>
     Public Sub MapTableInMappingForm()
-        ' A table configuration that names the outside table and maps no field yet
+        ' A new table configuration: the user picks the outside table LabData, listed in proper case as on Windows
         Dim m As New clsTableMapping("Results")
-        m.TableName = "Samples"
         Ini.TableMappingInfo("Lab", "Results") = m
         Dim frm As New frmTableMapping(Ini, "Lab", "Results")
         frm.Show()
-        Assert.Equal("Samples", Ctl(Of ComboBox)(frm, "cboTableName").Text)
+        Dim cbo As ComboBox = Ctl(Of ComboBox)(frm, "cboTableName")
+        cbo.SelectedItem = "Labdata"
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cbo, New Object() {EventArgs.Empty})
+        Assert.Equal("Labdata", cbo.Text)
         ' View Table shows the outside table's rows
         Dim viewed As String = ""
         Using d As New DialogDriver(Function(f As Form)
@@ -209,7 +211,7 @@ Public Class ExternalTests
                                     End Function)
             Ctl(Of Button)(frm, "btnViewTable").PerformClick()
         End Using
-        Assert.Equal(String.Format("WRDB Table Viewer: Samples (First 4 of 4 records): S1,DO,{0},7.5,<,EPD,1.5 S1,TEMP,{0},21.25,,EPD,1.5 " &
+        Assert.Equal(String.Format("WRDB Table Viewer: Labdata (First 4 of 4 records): S1,DO,{0},7.5,<,EPD,1.5 S1,TEMP,{0},21.25,,EPD,1.5 " &
                      "S2,DO,{1},6.1,,USGS, S3,DO,{2},5,,USGS,0.5", #5/1/2020 10:30:00 AM#, #6/2/2020 8:00:00 AM#, #7/3/2020 9:15:00 AM#), viewed)
         Dim dg As DataGridView = Ctl(Of DataGridView)(frm, "dgFields")
         Assert.Equal("Station_ID", dg(0, 0).Value)
@@ -256,7 +258,7 @@ Public Class ExternalTests
     Public Sub UnmappedStationTakesTypedStationAndDatesFilter()
         ' Station_ID unmapped: the station typed in the mapping form becomes a constant and filters nothing
         Dim m As New clsTableMapping("Lake")
-        m.TableName = "Samples"
+        m.TableName = "Labdata"
         m.alFieldNames.AddRange(New String() {"(None)", "Param", "SampleTime", "Value"})
         m.alSelectedStations.Add("LAKE")
         m.alSelectedParameters.Add("DO")
