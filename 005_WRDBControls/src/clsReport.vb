@@ -1100,7 +1100,8 @@ Public Class clsReport
 			' A new XFont is built for each call from the GDI+ font's name, size and style.
 			Return New XFont(Font.Name, Font.Size, Font.Style)
 		ElseIf monoPrinter Then
-			Return New Font(Font.FontFamily, Font.Size / 0.72F, Font.Style)
+			' Enlarged for the 0.72 transform, and scaled by 72/96: Mono's printer draws text at 96/72 of its point size
+			Return New Font(Font.FontFamily, Font.Size * 0.75F / 0.72F, Font.Style)
 		Else
 			Return Font
 		End If

@@ -39,7 +39,7 @@ Public Class ReportTests
         Using frm As New Form, dgv As New DataGridView With {.Dock = DockStyle.Fill}, doc As New PrintDocument
             frm.Controls.Add(dgv)
             frm.Show()
-            Dim ed As New DGVEditor(dgv, Nothing, DGVEditor.enumReportScaling.None, doc)
+            Dim ed As New DGVEditor(dgv, New Font("DejaVu Sans", 8), DGVEditor.enumReportScaling.None, doc)
             ed.SetHeadings("Station~Result", True, 3)
             dgv(0, 0).Value = "Preview station"
             Dim pages As Integer = 0
@@ -78,6 +78,9 @@ Public Class ReportTests
         Dim printed As Func(Of String) = Function() If(Directory.Exists(outDir), Directory.GetFiles(outDir, "*.pdf").FirstOrDefault(Function(pdf) File.GetLastWriteTime(pdf) > start AndAlso File.ReadAllText(pdf).TrimEnd.EndsWith("%%EOF")), Nothing)
         Assert.True(WaitFor(Function() printed() IsNot Nothing, 30))
         Assert.Contains("Preview station", Run("pdftotext", printed() & " -"))
+        ' The text prints at its own size, as in the preview: "Preview" in DejaVu Sans 8 pt is 8 x 3.932 em = 31.5 pt wide
+        Dim word As Match = Regex.Match(Run("pdftotext", "-bbox " & printed() & " -"), "xMin=""([\d.]+)"" yMin=""[\d.]+"" xMax=""([\d.]+)""[^>]*>Preview<")
+        Assert.InRange(Double.Parse(word.Groups(2).Value, Globalization.CultureInfo.InvariantCulture) - Double.Parse(word.Groups(1).Value, Globalization.CultureInfo.InvariantCulture), 30.0, 33.0)
     End Sub
 
     <Fact>
