@@ -24,6 +24,7 @@ Public Class DGVEditor
 
     ' Required for context menu events.
     Private MouseDownCell As DataGridViewCell
+    Private ShortcutKey As Keys = Keys.None
 
     Private printdoc As PrintDocument = Nothing
     Private ReportScaling As enumReportScaling
@@ -501,8 +502,28 @@ Public Class DGVEditor
             modCommon.ErrorMsg("", ex)
         End Try
     End Sub
+    Private Sub dgv_PreviewKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles dgv.PreviewKeyDown
+        ' Under Mono the menu takes its shortcut keys but raises no ItemClicked for them: after the key's message,
+        ' the item goes through mnu_ItemClicked as a click does (on Windows the menu raises ItemClicked itself).
+        ' Mono's grid would also start an edit on the shortcut's letter: no edit starts until that key is up.
+        ShortcutKey = Keys.None
+        If Type.GetType("Mono.Runtime") Is Nothing Then Exit Sub
+        For Each itm As ToolStripItem In mnu.Items
+            If TypeOf itm Is ToolStripMenuItem AndAlso CType(itm, ToolStripMenuItem).ShortcutKeys = e.KeyData AndAlso itm.Enabled Then
+                ShortcutKey = e.KeyCode
+                dgv.BeginInvoke(Sub() mnu_ItemClicked(mnu, New ToolStripItemClickedEventArgs(itm)))
+            End If
+        Next
+    End Sub
+    Private Sub dgv_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgv.KeyUp
+        If e.KeyCode = ShortcutKey Then ShortcutKey = Keys.None
+    End Sub
+    Private Sub dgv_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgv.CellBeginEdit
+        e.Cancel = ShortcutKey <> Keys.None
+    End Sub
     Private Sub dgv_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgv.MouseDown
         Try
+            ShortcutKey = Keys.None
             ' Remember current edit cell on right mouse click or drag selection.
             Dim x As DataGridView.HitTestInfo = sender.HitTest(e.X, e.Y)
             If x.Type <> DataGridViewHitTestType.Cell Then Exit Sub
@@ -514,6 +535,10 @@ Public Class DGVEditor
                     If Not .Item(x.ColumnIndex, x.RowIndex).Selected Then
                         .ClearSelection()
                         .Item(x.ColumnIndex, x.RowIndex).Selected = True
+                    Else
+                        ' Mono's grid selects the clicked cell alone after this handler: select the block again after it.
+                        Dim cells() As DataGridViewCell = .SelectedCells.Cast(Of DataGridViewCell).ToArray
+                        .BeginInvoke(Sub() Array.ForEach(cells, Sub(c) c.Selected = True))
                     End If
                 End With
             ElseIf e.Button = MouseButtons.Left Then

@@ -118,6 +118,36 @@ Public Class DGVEditorTests
         Assert.Equal(2.0, CDbl(dgv(2, 5).Value))
     End Sub
 
+    ' A mouse-down or key-down on the grid as Windows Forms raises it (the grid's own handling included).
+    Private Sub Raise(ByVal method As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv, New Object() {e})
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub RightClickInsideBlockKeepsIt()
+        SelectBlock(0, 0, 2, 2)
+        Dim r As Rectangle = dgv.GetCellDisplayRectangle(1, 1, False)
+        Raise("OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, r.X + 3, r.Y + 3, 0))
+        Assert.Equal(9, dgv.SelectedCells.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ShortcutKeysCopyAndPaste()
+        Clipboard.SetText("x")
+        SelectBlock(0, 0, 2, 1)
+        Raise("OnPreviewKeyDown", New PreviewKeyDownEventArgs(Keys.Control Or Keys.C))
+        Assert.StartsWith("ST0" & vbTab & vbTab & "1", Clipboard.GetText)
+        SelectBlock(0, 4, 0, 4)
+        Raise("OnPreviewKeyDown", New PreviewKeyDownEventArgs(Keys.Control Or Keys.V))
+        Assert.Equal({"ST0", "ST1"}, {dgv(0, 4).Value, dgv(0, 5).Value})
+        ' The shortcut's letter starts no edit until its key is up
+        Assert.False(dgv.BeginEdit(True))
+        Raise("OnKeyUp", New KeyEventArgs(Keys.V))
+        Assert.True(dgv.BeginEdit(True))
+        dgv.CancelEdit()
+    End Sub
+
     <Fact>
     Public Sub DeleteRowsAndUndo()
         SelectBlock(0, 1, 2, 2)
