@@ -122,7 +122,8 @@ Public Class clsBlob
 			Dim Text As String = My.Computer.FileSystem.ReadAllText(FileName)
 			' Commas become tabs so comma-separated files load as well. Lines are then split
 			' on carriage returns.
-			Text = Text.Replace(vbCrLf, vbCr).Replace(",", vbTab)
+			Text = Text.Replace(vbCrLf, vbCr).Replace(vbLf, vbCr).Replace(",", vbTab)
+			If Not Text.EndsWith(vbCr) Then Text &= vbCr
 			Dim lines() As String = Text.Split(New Char() {vbCr})
 			' The header and the empty string after the final line break are not counted. A
 			' header, 3 rows and a trailing newline split into 5 pieces, giving NumRec 3.
