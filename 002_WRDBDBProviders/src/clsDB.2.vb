@@ -26,17 +26,17 @@ Public Class DbSqlException
 		MyBase.New(TimeoutMsg(ex) + ErrorMsg, ex)
 	End Sub
 	Public Sub New(ErrorMsg As String, SQLString As String)
-		MyBase.New(String.Format("{0}\n\nThe SQL string was:\n\n{1}", ErrorMsg, FormatSQL(SQLString)))
+		MyBase.New(String.Format("{0}" & vbCrLf & vbCrLf & "The SQL string was:" & vbCrLf & vbCrLf & "{1}", ErrorMsg, FormatSQL(SQLString)))
 	End Sub
 	Public Sub New(ErrorMsg As String, SQLString As String, ByRef ex As Exception)
-		MyBase.New(String.Format("{0}{1}\n\nThe SQL string was:\n\n{2}", TimeoutMsg(ex), ErrorMsg, FormatSQL(SQLString)), ex)
+		MyBase.New(String.Format("{0}{1}" & vbCrLf & vbCrLf & "The SQL string was:" & vbCrLf & vbCrLf & "{2}", TimeoutMsg(ex), ErrorMsg, FormatSQL(SQLString)), ex)
 	End Sub
 	Public Shared Function TimeoutMsg(ex As Exception) As String
 		' Walks the whole InnerException chain, so a timeout wrapped several levels deep still
 		' adds the warning. ex must not be Nothing on entry.
 		Do
 			If ex.Message.ToLower.Contains("timeout") Then
-				Return "Warning! A database timeout error occurred. You can increase the command timeout setting under Project Preferences to allow longer queries to execute without error. In addition, consider adding indices to your data tables to speed up queries.\n\n"
+				Return "Warning! A database timeout error occurred. You can increase the command timeout setting under Project Preferences to allow longer queries to execute without error. In addition, consider adding indices to your data tables to speed up queries." & vbCrLf & vbCrLf
 			End If
 			ex = ex.InnerException
 		Loop While ex IsNot Nothing
@@ -284,8 +284,8 @@ Public Class clsDBMySQL
 		ElseIf DataType Is GetType(DateTime) Then
 			fbtype = MySqlDbType.DateTime
 		ElseIf DataType Is GetType(Double) Then
-			' Double maps to Float and Boolean to Byte here, unlike the Firebird mapping.
-			fbtype = MySqlDbType.Float
+			' Boolean maps to Byte here, unlike the Firebird mapping.
+			fbtype = MySqlDbType.Double
 		ElseIf DataType Is GetType(Integer) Then
 			fbtype = MySqlDbType.Int32
 		ElseIf DataType Is GetType(Boolean) Then
@@ -372,8 +372,8 @@ Public Class clsDBMySQL
 			Loop
 			Return cols
 		Catch ex As Exception
-			' An error gives an empty list, but a connection that cannot open gives Nothing.
-			Return New List(Of String)
+			' An error is rethrown, but a connection that cannot open gives Nothing.
+			Throw
 		Finally
 			If read IsNot Nothing Then read.Close()
 			CloseConnection()

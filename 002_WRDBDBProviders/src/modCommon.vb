@@ -21,10 +21,9 @@ Namespace Global.WRDB
     End Function
 
     Public Function FormatSQL(ByVal Sql As String) As String
-        ' Only uppercase keywords with single spaces on both sides match. VB does not process
-        ' escapes, so "\n" inserts a backslash and an n.
-        Return Sql.Replace(" FROM ", "\n  FROM ").Replace(" WHERE ", "\n  WHERE ").Replace(" AND ", "\n    AND ").Replace(" ORDER ", "\n  ORDER " _
-            ).Replace(" GROUP ", "\n  GROUP ").Replace(" LEFT OUTER JOIN ", "\n  LEFT OUTER JOIN ").Replace(" UNION ", "\nUNION\n")
+        ' Only uppercase keywords with single spaces on both sides match.
+        Return Sql.Replace(" FROM ", vbCrLf & "  FROM ").Replace(" WHERE ", vbCrLf & "  WHERE ").Replace(" AND ", vbCrLf & "    AND ").Replace(" ORDER ", vbCrLf & "  ORDER " _
+            ).Replace(" GROUP ", vbCrLf & "  GROUP ").Replace(" LEFT OUTER JOIN ", vbCrLf & "  LEFT OUTER JOIN ").Replace(" UNION ", vbCrLf & "UNION" & vbCrLf)
     End Function
 
     Public Function MyDateTimeFormat() As String
