@@ -87,20 +87,24 @@ Public Class clsDBAccess
 			' name.
 			.RenameFile(Me.DataSource, IO.Path.GetFileName(sBackupDBName))
 			' Engine Type 5 makes the compacted output a Jet 4.0 file.
+			Dim bKeepBackup As Boolean = False
 			Try
 				'Compact database using the backup file as input
-				jet.CompactDatabase(Me.Connection.ConnectionString.Replace(".mdb", "-backup.mdb"), Me.Connection.ConnectionString & ";Jet OLEDB:Engine Type=5")
+				Dim srcBuilder As New OleDbConnectionStringBuilder(Me.Connection.ConnectionString)
+				srcBuilder.DataSource = sBackupDBName
+				jet.CompactDatabase(srcBuilder.ConnectionString, Me.Connection.ConnectionString & ";Jet OLEDB:Engine Type=5")
 			Catch ex As Exception
 				Try
 					' The original name is restored before rethrowing. A failed restore is
 					' ignored so the compaction error is the one raised.
 					.RenameFile(sBackupDBName, IO.Path.GetFileName(Me.DataSource))
 				Catch ex2 As Exception
+					bKeepBackup = True
 				End Try
 				Throw
 			Finally
 				' This runs whether or not compaction succeeded.
-				If My.Computer.FileSystem.FileExists(sBackupDBName) Then My.Computer.FileSystem.DeleteFile(sBackupDBName)
+				If Not bKeepBackup AndAlso My.Computer.FileSystem.FileExists(sBackupDBName) Then My.Computer.FileSystem.DeleteFile(sBackupDBName)
 			End Try
 		End With
 	End Sub
