@@ -387,9 +387,9 @@ Public Class clsDBParadox
                 ' For lack of a better term, "put" the record
                 ' into the database
                 If Not PutNextRecord(PDBinaryW, PDoxHeader, PDoxHeader2, PDoxData, blockNum, FieldData) Then
-                    ' A failed put stops the import, but the function still returns True with
+                    ' A failed put stops the import and the function returns False, with
                     ' NumRec counting only the records written.
-                    Exit While
+                    Return False
                 End If
 
                 NumRec += 1
@@ -413,9 +413,15 @@ Public Class clsDBParadox
             If objWorking IsNot Nothing Then
                 objWorking.Close()
                 objWorking.Dispose()
+            End If
 
+            If PDBinaryR IsNot Nothing Then
                 PDBinaryR.Close()
+            End If
+            If PDBinaryW IsNot Nothing Then
                 PDBinaryW.Close()
+            End If
+            If PDFile IsNot Nothing Then
                 PDFile.Close()
                 PDFile.Dispose()
             End If
@@ -529,9 +535,12 @@ Public Class clsDBParadox
             If objWriter IsNot Nothing Then
                 objWriter.Close()
                 objWriter.Dispose()
+            End If
 
+            If PDBinary IsNot Nothing Then
                 PDBinary.Close()
-
+            End If
+            If PDFile IsNot Nothing Then
                 PDFile.Close()
                 PDFile.Dispose()
             End If
