@@ -75,9 +75,9 @@ Public Class clsDBSQLServerCE
                     ' leaving Connection set so CreateDatabase can make the file later.
                     Connection.Open()
                 Catch ex As SqlCeInvalidDatabaseFormatException
-                    Dim eng As New SqlCeEngine(.ConnectionString)
-                    eng.Upgrade()
-                    eng.Dispose()
+                    Using eng As New SqlCeEngine(.ConnectionString)
+                        eng.Upgrade()
+                    End Using
                 Catch ex As SqlCeException
                     ' This matches on message text, so any other wording of a missing-file error
                     ' is rethrown.
@@ -107,8 +107,9 @@ Public Class clsDBSQLServerCE
         End With
 
         Try
-            Dim eng As New SqlCeEngine(esb.ConnectionString)
-            eng.CreateDatabase()
+            Using eng As New SqlCeEngine(esb.ConnectionString)
+                eng.CreateDatabase()
+            End Using
             Return True
         Catch ex As Exception
             Throw New ApplicationException("Unable to create SQL Server CE database: " & DatabaseName, ex)
