@@ -101,10 +101,14 @@ Public Class clsDBSQLite
 
     Private Sub bwExecuteNonQuery_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwExecuteNonQuery.DoWork
         Dim Sql As String = CStr(e.Argument)
-        ' IsQueryBusy is set on the worker thread and cleared in RunWorkerCompleted;
+        ' IsQueryBusy is set and cleared on the worker thread;
         ' RepairDatabase polls it.
         IsQueryBusy = True
-        e.Result = ExecuteNonQuery(Sql)
+        Try
+            e.Result = ExecuteNonQuery(Sql)
+        Finally
+            IsQueryBusy = False
+        End Try
     End Sub
 
     Private Sub bwExecuteNonQuery_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwExecuteNonQuery.RunWorkerCompleted
@@ -195,8 +199,12 @@ Public Class clsDBSQLite
     End Sub
 
     Private Sub bwGetRecordCount_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwGetRecordCount.RunWorkerCompleted
+        IsQueryBusy = False
+        bwGetRecordCount.Dispose()
+        bwGetRecordCount = Nothing
+        If Connection IsNot Nothing Then Connection.Close()
         If e.Error IsNot Nothing Then
-            ' A worker error is rethrown here, so the cleanup lines below do not run in that case.
+            ' A worker error is rethrown here, after the cleanup above.
             Throw e.Error
         ElseIf e.Cancelled Then
             ' -1 marks a cancelled count.
@@ -204,10 +212,6 @@ Public Class clsDBSQLite
         Else
             RecordCount = CInt(e.Result)
         End If
-        IsQueryBusy = False
-        bwGetRecordCount.Dispose()
-        bwGetRecordCount = Nothing
-        Connection.Close()
     End Sub
 
 End Class
