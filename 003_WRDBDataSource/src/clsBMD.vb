@@ -98,6 +98,7 @@ Partial Public Class clsBMD
         Dim vIndex As Integer
         Dim ConcBytes() As Byte
 
+        Try
         If _CreateFile Then
 
             _Header.Signature = "BMD"
@@ -105,7 +106,7 @@ Partial Public Class clsBMD
             _Header.Producer = Chr(9)
             _Header.Version = 2
             _Header.StartTime = _Times(0)
-            _Header.EndTime = _Times(_Times.Length - 1)
+            _Header.EndTime = _Times(_Header.NumTimes - 1)
 
             _BW.Seek(0, IO.SeekOrigin.Begin)
 
@@ -124,7 +125,7 @@ Partial Public Class clsBMD
             _BW.Write(_Header.EndTime)
 
             For vIndex = 0 To _Header.NumVars - 1
-                _BW.Write((TestNull(_VarNames(vIndex), "").Trim.PadRight(VarNameSize, vbNullChar) & TestNull(_VarUnits(vIndex), "").Trim.PadRight(VarUnitSize, vbNullChar)).ToCharArray)
+                _BW.Write((TestNull(_VarNames(vIndex), "").Trim.PadRight(VarNameSize, vbNullChar).Substring(0, VarNameSize) & TestNull(_VarUnits(vIndex), "").Trim.PadRight(VarUnitSize, vbNullChar).Substring(0, VarUnitSize)).ToCharArray)
             Next
 
             ComputeLocs()
@@ -181,10 +182,12 @@ Partial Public Class clsBMD
 
         End If
 
+        Finally
         If Not _BR Is Nothing Then _BR.Close()
         If Not _BW Is Nothing Then _BW.Close()
 
         _File.Close()
+        End Try
 
     End Sub
 
@@ -274,10 +277,12 @@ Partial Public Class clsBMD
             ReDim _Conc(_Header.NumTimes - 1, _Header.NumSegments - 1, _Header.NumVars - 1)
             Return True
         Catch oEx As OutOfMemoryException
+            If Not _CreateFile Then
             _BR.Close()
             _File.Close()
             _File = New System.IO.FileStream(_FileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read, BufferSize_Small, IO.FileOptions.RandomAccess)
             _BR = New System.IO.BinaryReader(_File, System.Text.Encoding.ASCII)
+            End If
             RaiseEvent RevertingToDiskBased()
             _InRam = False
             Return False
