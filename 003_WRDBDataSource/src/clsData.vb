@@ -114,7 +114,7 @@ Public MustInherit Class clsData
 				aReader.Close()
 				' Both model outputs use the .OUT extension, so the first line tells them
 				' apart: a line starting with "TT" is read as LSPC, anything else as EFDC.
-				If aLine.StartsWith("TT") Then
+				If aLine IsNot Nothing AndAlso aLine.StartsWith("TT") Then
 					aData = New clsDataLspcOut
 					aData.Initialize(FileName)
 				Else
