@@ -51,7 +51,7 @@ Public Class clsDataBMD
 				' with units "mg/L" gives "DO (mg/L)". A repeat of the same name and units is not
 				' added again.
 				aVarName = .VarName(v).Replace(vbNullChar, "").Trim & _
-					IIf(.VarUnits(v).Trim = "", "", " (" & .VarUnits(v).Replace(vbNullChar, "").Trim & ")")
+					IIf(.VarUnits(v).Replace(vbNullChar, "").Trim = "", "", " (" & .VarUnits(v).Replace(vbNullChar, "").Trim & ")")
 				If Not mFieldNames.Contains(aVarName) Then
 					mFieldNames.Add(aVarName)
 					mPCodes.Add(aVarName)
@@ -169,8 +169,8 @@ Public Class clsDataBMD
 		Else
 			Throw New ApplicationException("BMD file does not contain the station: " & StationID)
 		End If
-		If ContainsFieldName(PCode) Then
-			aPCodeIndex = mPCodes.IndexOf(PCode)
+		If mPCodes.Contains(PCode) Then
+			aPCodeIndex = VarIndex(PCode)
 		Else
 			Throw New ApplicationException("BMD file does not contain the column: " & PCode)
 		End If
@@ -202,8 +202,8 @@ Public Class clsDataBMD
 			End If
 		Next
 		Dim aPCodeIndex As Integer = -1
-		If ContainsFieldName(PCode) Then
-			aPCodeIndex = mPCodes.IndexOf(PCode)
+		If mPCodes.Contains(PCode) Then
+			aPCodeIndex = VarIndex(PCode)
 		Else
 			Throw New ApplicationException("BMD file does not contain the column: " & PCode)
 		End If
@@ -242,8 +242,8 @@ Public Class clsDataBMD
 			End If
 		Next
 		Dim aPCodeIndex As Integer = -1
-		If ContainsFieldName(PCode) Then
-			aPCodeIndex = mPCodes.IndexOf(PCode)
+		If mPCodes.Contains(PCode) Then
+			aPCodeIndex = VarIndex(PCode)
 		Else
 			Throw New ApplicationException("BMD file does not contain the column: " & PCode)
 		End If
@@ -268,6 +268,16 @@ Public Class clsDataBMD
 
 		aIndex = Nothing
 		Return aDataTable
+	End Function
+
+	Private Function VarIndex(ByVal PCode As String) As Integer
+		With _BMD
+			For v As Integer = 0 To .NumVars - 1
+				If (.VarName(v).Replace(vbNullChar, "").Trim & _
+					IIf(.VarUnits(v).Replace(vbNullChar, "").Trim = "", "", " (" & .VarUnits(v).Replace(vbNullChar, "").Trim & ")")) = PCode Then Return v
+			Next
+		End With
+		Return -1
 	End Function
 
 	Public Overrides Sub Close()
