@@ -30,7 +30,7 @@ Public Class clsDataCuahsiSta
 
         ' The whole XML file is read and flattened into mDataTable here, so Read and
         ' PercentComplete work only from memory afterwards.
-        Using lFs As New FileStream(mFilename, FileMode.Open)
+        Using lFs As New FileStream(mFilename, FileMode.Open, FileAccess.Read)
             Dim Readmode As XmlReadMode = mDataSet.ReadXml(lFs)
             ' A file that yields no tables leaves mDataTable empty, and Read then returns
             ' False at once.
