@@ -66,7 +66,10 @@ Public Class clsDataDSS
             Case Is > 0
                 ErrMsg = "Error executing FORTRAN open statement"
         End Select
-        If istat <> 0 Then Throw New IO.IOException(ErrMsg & ": " & Trim(DSS_File) & "; operation aborted.")
+        If istat <> 0 Then
+            temp = FORTRANCLOSEFILE(iunitsize)
+            Throw New IO.IOException(ErrMsg & ": " & Trim(DSS_File) & "; operation aborted.")
+        End If
 
         Dim DataSetUnits As New Compatibility.VB6.FixedLengthString(20)
         mUnits = ""
@@ -111,7 +114,11 @@ Public Class clsDataDSS
 
             ' Status values from 1 to 10 do not abort the read; only values above 10 do. A
             ' code not listed above gives an empty message prefix.
-            If istat > 10 Then Throw New IO.InvalidDataException(ErrMsg & ": " & Trim(DSSPath) & "; operation aborted.")
+            If istat > 10 Then
+                ZCLOSE(ListOfPathnames(1))
+                temp = FORTRANCLOSEFILE(iunitsize)
+                Throw New IO.InvalidDataException(ErrMsg & ": " & Trim(DSSPath) & "; operation aborted.")
+            End If
 
             ReDim mDate_Time(Err - 1)
             ' Spaces are inserted into "01JAN2000" to give "01 JAN 2000", followed by the
@@ -124,8 +131,8 @@ Public Class clsDataDSS
             ' Index 5 is the E part, the interval, e.g. "1HOUR".
             lTimeInterval = DSSPath.Split("/"c)(5)
             ' Despite its name, lTimeIntervalMinutes holds days: "15MIN" gives 15/1440,
-            ' "1HOUR" gives 1/24, "1WEEK" gives 7. MON and YEAR count as 30 and 365 days, so
-            ' stamps do not follow calendar month or year boundaries.
+            ' "1HOUR" gives 1/24, "1WEEK" gives 7. MON and YEAR count as 30 and 365 days here,
+            ' but the stamps below step by calendar months and years.
             If Right(lTimeInterval, 3) = "MIN" Then
                 lTimeIntervalMinutes = Val(Left(lTimeInterval, Len(lTimeInterval) - 3)) / 60 / 24
             Else
@@ -144,6 +151,8 @@ Public Class clsDataDSS
                                 If Right(lTimeInterval, 4) = "YEAR" Then
                                     lTimeIntervalMinutes = Val(Left(lTimeInterval, Len(lTimeInterval) - 4)) * 365
                                 Else
+                                    ZCLOSE(ListOfPathnames(1))
+                                    temp = FORTRANCLOSEFILE(iunitsize)
                                     Throw New IO.InvalidDataException("Invalid time interval: " & lTimeInterval)
                                 End If
                             End If
@@ -154,20 +163,26 @@ Public Class clsDataDSS
 
             For lIndex As Integer = 0 To nvals - 1
                 ' E.g. a first value at 01:00 with 1HOUR puts index 3 at 04:00.
-                mDate_Time(lIndex) = RoundDateTime(Date.FromOADate(lFirstDate.ToOADate + Date.FromOADate(lIndex * lTimeIntervalMinutes).ToOADate))
+                If Right(lTimeInterval, 3) = "MON" Then
+                    mDate_Time(lIndex) = RoundDateTime(lFirstDate.AddMonths(lIndex * CInt(Val(Left(lTimeInterval, Len(lTimeInterval) - 3)))))
+                ElseIf Right(lTimeInterval, 4) = "YEAR" Then
+                    mDate_Time(lIndex) = RoundDateTime(lFirstDate.AddYears(lIndex * CInt(Val(Left(lTimeInterval, Len(lTimeInterval) - 4)))))
+                Else
+                    mDate_Time(lIndex) = RoundDateTime(Date.FromOADate(lFirstDate.ToOADate + Date.FromOADate(lIndex * lTimeIntervalMinutes).ToOADate))
+                End If
             Next
 
             ' The units keep the fixed-length padding to 8 characters.
             mUnits = cUnits.Value
         End If
 
-        If lError Then
-            Throw New IO.InvalidDataException("The selected data path does not contain Regular Time Series data.")
-        End If
-
         ' The DSS file is closed before its message unit, reversing the open order.
         ZCLOSE(ListOfPathnames(1))
         temp = FORTRANCLOSEFILE(iunitsize)
+
+        If lError Then
+            Throw New IO.InvalidDataException("The selected data path does not contain Regular Time Series data.")
+        End If
     End Sub
 
     Private Function getCatalog() As Boolean
@@ -209,6 +224,9 @@ Public Class clsDataDSS
 
         ' ZOPNCA reports success here with -1, and any other value aborts.
         If Err <> -1 Then
+            temp = FORTRANCLOSEFILE(maxpath)
+            ZCLOSE(ListOfPathnames(1))
+            temp = FORTRANCLOSEFILE(iunitsize)
             Throw New IO.FileLoadException("Unable to open catalog: " & DSS_File & "; operation aborted.")
         End If
 
