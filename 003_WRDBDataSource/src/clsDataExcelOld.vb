@@ -171,12 +171,14 @@ Public Class clsDataExcelOld
     '</Summary>
     Public Overrides Function PercentComplete() As Double
         ' This is record-based and rounded to a whole percent, so record 50 of 200 gives 25.
+        If mNumRecords = 0 Then Return 0
         Return CInt(mRecordNum * 100 / mNumRecords)
     End Function
 
     Public Overrides Sub Close()
         MyBase.Close()
         mDataReader.Close()
+        mConnection.Close()
     End Sub
 
 #Region " IDisposable Support "
