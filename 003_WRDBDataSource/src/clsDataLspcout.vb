@@ -77,6 +77,7 @@ Public Class clsDataLspcOut
         Do
             mLastLineRead = sr.ReadLine
             If sr.EndOfStream() Then
+                sr.Close()
                 Throw New ApplicationException("Unable to find constituent names in " & _FileName)
             End If
         Loop Until mLastLineRead.Trim = "TT Label"
@@ -226,6 +227,7 @@ Public Class clsDataLspcOut
             Rewind()
             Dim lLastDate As Date
             If Read() Then
+                lLastDate = CDate(Me(1))
                 With csv
                     ' Later rows come straight from csv, so only the current file is scanned.
                     Do While .ReadNextRecord()
