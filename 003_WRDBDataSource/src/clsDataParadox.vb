@@ -96,7 +96,9 @@ Public Class clsDataParadox
                 ' Closing the writer flushes the text file before MyBase.Initialize opens it.
                 sw.Close()
                 sw.Dispose()
-                br.Close()
+            End If
+            If Not br Is Nothing Then br.Close()
+            If Not fs Is Nothing Then
                 fs.Close()
                 fs.Dispose()
             End If
