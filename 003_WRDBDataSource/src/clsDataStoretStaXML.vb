@@ -39,7 +39,7 @@ Public Class clsDataStoretStaXML
             mDataTable.Columns.Add(s, GetType(String))
         Next
 
-        Using fs As Object = New FileStream(mFilename, FileMode.Open)
+        Using fs As Object = New FileStream(mFilename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
             ' ReadXml infers tables from the nesting and names the relations Parent_Child, which
             ' the GetChildRows calls below rely on.
             Dim lReadMode As XmlReadMode = mDataSet.ReadXml(fs)
