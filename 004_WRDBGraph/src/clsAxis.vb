@@ -255,7 +255,7 @@ Imports ZedGraph
         Get
             With _Axis.Scale
                 If ActiveGraphTab.GraphType = enumGraphType.FlowDuration And _AxisType = enumAxis.XAxis Then
-                    Return .Max = 0
+                    Return .Min = 0
                 Else
                     Return .MinAuto
                 End If
@@ -379,6 +379,11 @@ Imports ZedGraph
                     End If
                 Else
                     .MaxAuto = value
+                End If
+                If .IsLog Then
+                    Dim ldstAxis As structAxisExtra = AxisExtra(_Axis.Tag)
+                    ldstAxis.AutoMaxLog = value
+                    _Axis.Tag = ldstAxis
                 End If
             End With
             FixLogScale()
