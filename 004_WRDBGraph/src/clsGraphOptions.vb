@@ -64,7 +64,7 @@ Friend Class clsGraphOptions
             ' The FontScaleFactor setter re-applies the stored title, legend and note fonts and
             ' rescales every axis font. So the fonts must be assigned before this line.
             FontScaleFactor = 1.4 'matches default for clsAxis new
-            ShowPoints = True
+            ShowPoints = GetSetting("WRDBGRAPH", "GraphOptions", "ShowPoints", True)
             With _Zed
                 .PointDateFormat = MyDateTimeFormat()
                 .PointValueFormat = "N3"
@@ -174,8 +174,8 @@ Friend Class clsGraphOptions
                 Axis.LabelFont = Axis.LabelFont 'forces a scale and adjust of the current font size
                 For i As Integer = 0 To 4
                     ' At most five Y axes are rescaled. The index is bounded by YAxisList.Count
-                    ' for both Y and Y2 axes.
-                    If i <= _Zed.GraphPane.YAxisList.Count - 1 Then
+                    ' for Y axes and by Y2AxisList.Count for Y2 axes.
+                    If i <= If(xy = 1, _Zed.GraphPane.YAxisList.Count, _Zed.GraphPane.Y2AxisList.Count) - 1 Then
                         Axis = New clsAxis(_Zed, Choose(xy, clsAxis.enumAxis.YAxis, clsAxis.enumAxis.Y2Axis), i, _FontScaleFactor)
                         Axis.TitleFont = Axis.TitleFont 'forces a scale and adjust of the current font size
                         Axis.LabelFont = Axis.LabelFont 'forces a scale and adjust of the current font size
