@@ -111,7 +111,7 @@ Partial Friend Class clsGraphTab
                 Dim dblX, dblY As Double
 
                 'Find the object in the graph that was nearest to where the user clicked.
-                If (_Zed.GraphPane.FindNearestObject(New PointF(e.X, e.Y), _Zed.CreateGraphics, NearestObject, Index)) AndAlso _
+                If FindNearestWithGraphics(New PointF(e.X, e.Y), NearestObject, Index) AndAlso _
                     Not TypeOf NearestObject Is ZedGraph.LineItem Then
                     ' A curve hit is excluded by the condition above and falls to the Else
                     ' branch. Axis, legend and pane hits are edited here.
@@ -149,6 +149,7 @@ Partial Friend Class clsGraphTab
                         Dim Options As New frmOptions
                         Options.TabControl1.SelectedIndex = 1
                         Options.ShowDialog(GraphForm)
+                        Options.Dispose()
                         Options = Nothing
                     End If
                 End If
@@ -181,6 +182,12 @@ Partial Friend Class clsGraphTab
             ErrorMsg("", ex)
         End Try
     End Sub
+
+    Private Function FindNearestWithGraphics(ByVal Pt As PointF, ByRef Obj As Object, ByRef Index As Integer) As Boolean
+        Using g As Graphics = _Zed.CreateGraphics
+            Return _Zed.GraphPane.FindNearestObject(Pt, g, Obj, Index)
+        End Using
+    End Function
 
     Private Sub _Zed_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles _Zed.MouseLeave
         'Moves mouse away from graph control
@@ -282,8 +289,7 @@ Partial Friend Class clsGraphTab
                     Dim CurveIndex As Integer
 
                     With _Zed.GraphPane
-                        If (_Zed.GraphPane.FindNearestObject(New PointF(e.X, e.Y), _Zed.CreateGraphics, NearestObject, _
-                            CurveIndex)) Then
+                        If FindNearestWithGraphics(New PointF(e.X, e.Y), NearestObject, CurveIndex) Then
                             If TypeOf (NearestObject) Is XAxis Then
                                 GraphForm.tabProperties.SelectedIndex = 2
                                 GraphForm.cboAxis.SelectedIndex = 0
@@ -544,7 +550,7 @@ Partial Friend Class clsGraphTab
             ' act on the object and indexes stored here.
             NearestObject = Nothing
             Dim CmdID As Integer
-            _Zed.GraphPane.FindNearestObject(CType(mousePt, PointF), _Zed.CreateGraphics, NearestObject, CmdID)
+            FindNearestWithGraphics(CType(mousePt, PointF), NearestObject, CmdID)
             With menuStrip.Items
                 .Add(ZoomPrev)
                 .Add(mnuZoomLimits)
@@ -566,10 +572,12 @@ Partial Friend Class clsGraphTab
                     'Allows you to set the max of axis to 0 quickly
                     If Not TypeOf NearestObject Is XAxis Then menuStrip.Items.Add(AxisMax0)
 
-                    ' SelectedAxisIndex is 1 for YAxis hits and 2 for every other axis, X2Axis
-                    ' included. ZedAxes checks for the X axis before it uses this value.
+                    ' SelectedAxisIndex is 1 for YAxis hits, 0 for X2Axis hits and 2 for every
+                    ' other axis. ZedAxes checks for the X axis before it uses this value.
                     If TypeOf NearestObject Is YAxis Then
                         SelectedAxisIndex = 1
+                    ElseIf TypeOf NearestObject Is X2Axis Then
+                        SelectedAxisIndex = 0
                     Else 'Y2Axis
                         SelectedAxisIndex = 2
                     End If
@@ -635,6 +643,7 @@ Partial Friend Class clsGraphTab
             End If
             NextOptions.ShowDialog()
 
+            NextOptions.Dispose()
             NextOptions = Nothing
             GraphForm.pgAxes.Refresh()
         Catch ex As Exception
@@ -667,6 +676,7 @@ Partial Friend Class clsGraphTab
         Dim Options As New frmOptions
         Options.TabControl1.SelectedIndex = 1
         Options.ShowDialog(GraphForm)
+        Options.Dispose()
         Options = Nothing
     End Sub
 
@@ -901,13 +911,13 @@ Partial Friend Class clsGraphTab
     ''' <param name="BaseSeries">An existing clsSeries, used when animating (and perhaps later, for other cases, where it is desirable to add a series on the basis of a pre-exisxting one which may have slightly different data.)  </param>
     ''' <param name="zc"></param>
     Friend Shadows Function AddSeries(ByVal BaseSeries As clsSeries, ByVal zc As LineItem, ByVal FitStats As String) As Boolean
+        Dim NewSer As clsSeries = Nothing
         Try
             ' The new series goes just after BaseSeries in Series, and its curve just before
             ' BaseSeries' curve in CurveList. If BaseSeries is not in Series, IndexOf gives -1
             ' and the series goes first. If its curve is not in CurveList, Insert(-1) throws
             ' and False is returned.
             Dim InsertPos As Integer = _Series.IndexOf(BaseSeries) + 1
-            Dim NewSer As clsSeries = Nothing
             Select Case _GraphType
                 Case enumGraphType.TimeSeries
                     NewSer = New clsSeriesTimeSeries(_Zed)
@@ -973,6 +983,10 @@ Partial Friend Class clsGraphTab
 
         Catch ex As Exception
             ErrorMsg("", ex)
+            If NewSer IsNot Nothing Then
+                NewSer.RemoveZedCurve()
+                _Series.Remove(NewSer)
+            End If
             Return False
         End Try
     End Function
@@ -1158,8 +1172,7 @@ Partial Friend Class clsGraphTab
                     Case clsTable.enumTableType.Calibration 'Calibration
                         ' Calibration data start at the earlier of the first simulated and
                         ' first measured dates, taking item 0 of each list as its earliest. If
-                        ' the simulated list is empty, tempdate stays Date.MinValue, and no
-                        ' measured date is earlier than that.
+                        ' the simulated list is empty, the first measured date is used.
                         If NewSer.Table.Calibration.tblSimulated.GetDateList(StationID, PCode).Count > 0 Then
                             tempdate = CDate(NewSer.Table.Calibration.tblSimulated.GetDateList(StationID, PCode).Item(0))
                         End If
@@ -1167,7 +1180,7 @@ Partial Friend Class clsGraphTab
                         With NewSer.Table.Calibration.tblMeasured.GetDateList(StationID, PCode)
                             If .Count > 0 Then
                                 MeasuredDate = CDate(.Item(0))
-                                If MeasuredDate < tempdate Then
+                                If MeasuredDate < tempdate OrElse tempdate = Date.MinValue Then
                                     tempdate = CDate(MeasuredDate)
                                 End If
                             End If
@@ -1205,6 +1218,9 @@ Partial Friend Class clsGraphTab
                                         NewSer.Table.TableName, SafeStationID, SafePCode), "1/1/2000"))
                             End Select
                         Catch ex As Exception
+                            ErrorMsg("Unable to add series.", ex)
+                            NewSer.RemoveZedCurve()
+                            Series.Remove(NewSer)
                             Return False
                         End Try
                 End Select
@@ -1292,6 +1308,10 @@ Partial Friend Class clsGraphTab
             Return True
         Catch ex As OutOfMemoryException
             ErrorMsg("WRDB Graph has run out of memory trying to load the BMD file. You can unload all BMD files, select Options | Program Settings | Reduce memory usage by BMD files, and reload them; although performance will be reduced, you will no longer get these error messages.", ex)
+            If NewSer IsNot Nothing Then
+                NewSer.RemoveZedCurve()
+                Series.Remove(NewSer)
+            End If
         Catch ex As Exception
             ErrorMsg("Unable to add series; data file may be corrupted.", ex)
             If NewSer IsNot Nothing Then
@@ -1384,15 +1404,17 @@ Partial Friend Class clsGraphTab
                 .ProfileXPlot = SourceGraphTab.ProfileXPlot
 
                 For Each SeriesData In SourceGraphTab.Series
+                    Dim Added As Boolean
                     If SeriesData.IsCalc Then
                         ' Data series are re-added with AutoYAxisIndex False, so each keeps
                         ' its source axis index.
-                        .AddSeries(SeriesData.ZedCurve, SeriesData.StatsText)
+                        Added = .AddSeries(CType(SeriesData.ZedCurve.Clone, LineItem), SeriesData.StatsText)
                     Else
-                        .AddSeries(SeriesData.Table, SeriesData.StationID, SeriesData.PCode, SeriesData.DateTime, _
+                        Added = .AddSeries(SeriesData.Table, SeriesData.StationID, SeriesData.PCode, SeriesData.DateTime, _
                             SeriesData.TimeWindow, SeriesData.StationList, SeriesData.PCodeList, _
                             SeriesData.DateList, SeriesData.YAxis, SeriesData.YAxisIndex, False)
                     End If
+                    If Not Added Then Continue For
                     ' This relies on both AddSeries overloads appending the new series to the
                     ' end of Series.
                     With .Series.Item(.Series.Count - 1)
