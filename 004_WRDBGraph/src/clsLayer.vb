@@ -52,6 +52,7 @@ Public MustInherit Class clsLayer
                          "\n\nWe recommend that you use a full-featured GIS program " & _
                          "to assign or convert projections to all shapefiles you intend to view with WRDB.", _
                          Path.GetFileName(FileName)) = DialogResult.Cancel Then
+                            NewMap.Close()
                             Return Nothing
                         End If
                     Else
@@ -158,6 +159,7 @@ Public MustInherit Class clsLayer
                         End If
                     Next
 
+                    If MaxColorIndex >= DefaultLayerColor.Length - 1 Then MaxColorIndex = -1
                     If TypeOf layer Is clsLayerPoint Then
                         With DirectCast(layer, clsLayerPoint)
                             ' The point defaults set here are a size of 10 and square markers.
@@ -401,7 +403,9 @@ Public Class clsLayerPoint
         MyBase.Load(IniFile, LayerNum)
         With IniFile
             ' The colour is read back from the name Save wrote with Color.Name.
-            PointColor = Color.FromName(.GetKey("Layer_" & LayerNum, clsWRDBIniFile.enumKey.MapPointColor, "Unknown"))
+            Dim ColorName As String = .GetKey("Layer_" & LayerNum, clsWRDBIniFile.enumKey.MapPointColor, "Unknown")
+            Dim Argb As Integer
+            PointColor = If(Not Color.FromName(ColorName).IsKnownColor AndAlso Integer.TryParse(ColorName, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, Argb), Color.FromArgb(Argb), Color.FromName(ColorName))
             PointSize = CSng(.GetKey("Layer_" & LayerNum, clsWRDBIniFile.enumKey.MapPointSize, "10"))
             ' Parses the enum name that Save wrote with ToString. A missing value becomes
             ' ptSquare.
