@@ -218,7 +218,7 @@ Friend Class clsSeriesFlowDuration
                 For i As Integer = 0 To vals.Count - 1
                     ' Ascending values get falling percents, so each percent is the share of
                     ' values at or above that value; 5 values plot at 100, 75, 50, 25 and 0.
-                    pct = Math.Round(100 - CType(i, Double) / (vals.Count - 1) * 100, 3)
+                    pct = Math.Round(100 - CType(i, Double) / Math.Max(vals.Count - 1, 1) * 100, 3)
                     .AddPoint(pct, vals(i))
                     Application.DoEvents()
                 Next
