@@ -282,7 +282,7 @@ Friend MustInherit Class clsSeries
     End Property
 
     Friend Function GetPCodeList(ByVal StationID As String) As String
-        Dim Rdr As System.Data.Common.DbDataReader
+        Dim Rdr As System.Data.Common.DbDataReader = Nothing
 
         Dim PCodes As String
 
@@ -320,6 +320,7 @@ Friend MustInherit Class clsSeries
             Return ""
 
         Finally
+            If Rdr IsNot Nothing AndAlso Not Rdr.IsClosed Then Rdr.Close()
             Application.UseWaitCursor = False
 
         End Try
@@ -337,7 +338,7 @@ Friend MustInherit Class clsSeries
 
     Friend Function GetDateList(ByVal StationID As String, ByVal PCode As String) As String
         Dim Dates As String
-        Dim Rdr As System.Data.Common.DbDataReader
+        Dim Rdr As System.Data.Common.DbDataReader = Nothing
 
         Try
             'If table-based then return the current list
@@ -369,6 +370,7 @@ Friend MustInherit Class clsSeries
             Return ""
 
         Finally
+            If Rdr IsNot Nothing AndAlso Not Rdr.IsClosed Then Rdr.Close()
             Application.UseWaitCursor = False
 
         End Try
@@ -612,10 +614,9 @@ Friend MustInherit Class clsSeries
         End Get
         Set(ByVal value As String)
             _StatsText = value
-            ' The If only acts when stats are already shown. A non-empty text then always moves
-            ' the note back to TopRight, overriding any chosen StatsPosition.
+            ' The If only acts when stats are already shown. A non-empty text then keeps the
+            ' chosen StatsPosition.
             If (_StatsText <> "") And _StatsVisible Then
-                _StatsPosition = enumNotePosition.TopRight
                 _StatsVisible = True
             End If
             SetStats()
