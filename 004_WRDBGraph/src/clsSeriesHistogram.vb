@@ -126,7 +126,7 @@ Friend Class clsSeriesHistogram
         If _StationID <> "" And _PCode <> "" Then
 
             Dim dblY As Double
-            Dim sum As Single = 0.0!
+            Dim sum As Double = 0.0
             Dim minY As Double = Double.MaxValue
             Dim maxY As Double = Double.MinValue
             Dim Count As Integer = 0
@@ -151,9 +151,10 @@ Friend Class clsSeriesHistogram
             ' The 1e-6 widens the range so the maximum lands in the last bin. For example, min 0,
             ' max 8 and 8 bins gives step 1.000000125, and 8 maps to bin 7, not 8.
             Dim step_ As Double = (maxY - minY + 0.000001) / _NumIntervals
-            Dim r(0 To _NumIntervals - 1) As Integer
-            ' When every value is equal, no value is binned and all bars have zero height.
-            If minY <> maxY Then
+            Dim r(0 To Math.Max(_NumIntervals, 0) - 1) As Integer
+            ' Values are binned only when there are values and at least one bin. When every value
+            ' is equal, all of them land in bin 0.
+            If Count > 0 AndAlso _NumIntervals > 0 Then
                 For Each Value As Double In ArrValues
                     Dim n As Integer = CInt(Int((Value - minY) / step_))
                     r(n) += 1
@@ -166,13 +167,15 @@ Friend Class clsSeriesHistogram
 
             ' Each bin is drawn as (left,0), (left,f), (right,f), (right,0), where f is its
             ' fraction of Count. For example, 3 of 12 values gives 0.25.
-            For i As Integer = 0 To _NumIntervals - 1
-                Dim Value As Double = minY + (step_ * i)
-                crv.AddPoint(Value, 0)
-                crv.AddPoint(Value, CDbl(r(i)) / CDbl(Count))
-                crv.AddPoint(Value + step_, CDbl(r(i)) / CDbl(Count))
-                crv.AddPoint(Value + step_, 0)
-            Next
+            If Count > 0 Then
+                For i As Integer = 0 To _NumIntervals - 1
+                    Dim Value As Double = minY + (step_ * i)
+                    crv.AddPoint(Value, 0)
+                    crv.AddPoint(Value, CDbl(r(i)) / CDbl(Count))
+                    crv.AddPoint(Value + step_, CDbl(r(i)) / CDbl(Count))
+                    crv.AddPoint(Value + step_, 0)
+                Next
+            End If
 
             ' Runs after the curve is built, so it only affects the stats text.
             If Count = 0 Then
