@@ -65,7 +65,7 @@ Friend Class clsSeriesLongProfile : Inherits clsSeries
                 For tSub = 0 To _Table.dsBMD.NumSegments - 1
                     sSeg = _Table.dsBMD.SegmentName(tSub)
                     If _Table.StationSupport.ContainsKey(sSeg) Then
-                        If _StationID = "All Branches" OrElse _StationID = _Table.StationSupport(sSeg).BranchID AndAlso _Table.StationSupport(sSeg).RiverMile >= 0 Then
+                        If (_StationID = "All Branches" AndAlso (_ProfXPlot = clsGraphTab.enumProfileXPlot.SegmentNum OrElse _Table.StationSupport(sSeg).RiverMile >= 0)) OrElse (_StationID = _Table.StationSupport(sSeg).BranchID AndAlso _Table.StationSupport(sSeg).RiverMile >= 0) Then
                             If Not Single.IsNaN(cAr(tSub)) Then
                                 ' X is the river mile or the 1-based segment number, depending on
                                 ' ProfXPlot.
@@ -181,8 +181,8 @@ Friend Class clsSeriesLongProfile : Inherits clsSeries
             Q75 = lst(0)
             Exit Sub
         ElseIf lst.Count Mod 4 = 0 Then
-            Q25 = lst((lst.Count - 1) / 4)
-            Q75 = lst((lst.Count - 1) * 3 / 4)
+            Q25 = lst(Math.Floor((lst.Count - 1) / 4.0)) + (lst(Math.Ceiling((lst.Count - 1) / 4.0)) - lst(Math.Floor((lst.Count - 1) / 4.0))) * ((lst.Count - 1) / 4.0 - Math.Floor((lst.Count - 1) / 4.0))
+            Q75 = lst(Math.Floor((lst.Count - 1) * 3 / 4.0)) + (lst(Math.Ceiling((lst.Count - 1) * 3 / 4.0)) - lst(Math.Floor((lst.Count - 1) * 3 / 4.0))) * ((lst.Count - 1) * 3 / 4.0 - Math.Floor((lst.Count - 1) * 3 / 4.0))
         Else
             Dim i As Double
             Dim fl, fh As Integer
