@@ -137,8 +137,8 @@ Friend Class clsSeriesScatter
             Dim maxX As Double = Double.MinValue
             Dim minY As Double = Double.MaxValue
             Dim maxY As Double = Double.MinValue
-            Dim SumY As Single = 0.0!
-            Dim SumX As Single = 0.0!
+            Dim SumY As Double = 0.0
+            Dim SumX As Double = 0.0
 
             Dim crv As ZedGraph.LineItem = ZedCurve
             crv.Clear()
