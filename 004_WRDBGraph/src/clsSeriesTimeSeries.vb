@@ -152,7 +152,7 @@ Friend Class clsSeriesTimeSeries
                             If sclDateOnly = clsAxis.enumScaleType.Date_Julian Then
                                 ' Julian scale puts every sample in the same year so seasons
                                 ' from different years overlay on one axis.
-                                dt_temp = New Date(1900, dt_temp.Month, dt_temp.Day, dt_temp.Hour, dt_temp.Minute, dt_temp.Second)
+                                dt_temp = New Date(1904, dt_temp.Month, dt_temp.Day, dt_temp.Hour, dt_temp.Minute, dt_temp.Second)
                             End If
                             _ZedCurve.AddPoint(dt_temp.ToOADate, CDbl(row_temp.Item(1)))
                         Next
@@ -163,7 +163,7 @@ Friend Class clsSeriesTimeSeries
                         For Each row_temp In dt_measured.Rows
                             dt_temp = CDate(row_temp.Item(0))
                             If sclDateOnly = clsAxis.enumScaleType.Date_Julian Then
-                                dt_temp = New Date(1900, dt_temp.Month, dt_temp.Day, dt_temp.Hour, dt_temp.Minute, dt_temp.Second)
+                                dt_temp = New Date(1904, dt_temp.Month, dt_temp.Day, dt_temp.Hour, dt_temp.Minute, dt_temp.Second)
                             End If
                             _ZedCurveMeas.AddPoint(dt_temp.ToOADate, CDbl(row_temp.Item(1)))
                         Next
@@ -269,7 +269,7 @@ Friend Class clsSeriesTimeSeries
 
                     ' Math.Max(..., 1) avoids dividing by zero. For example, NumExceed 3 with
                     ' 12 points gives 25.0%.
-                    _StatsText = String.Format("Station: {0}\nPCode: {1}\nCount: {2}\nNon-Calc: {3}\nNon-Det: {4}\nExceed: {5} ({11:N1}%)\nMin Date: {6}\nMax Date: {7}\nMin Value: {8:N3}\nMax Value: {9:N3}\nMean Value: {10:N3}", _StationID, _PCode, ln.NPts, Table.NumNonCalc, Table.NumNonDetect, Table.NumExceed, MinDate.ToString(MyDateTimeFormat), MaxDate.ToString(MyDateTimeFormat), minVal, maxVal, _AvgValue / Math.Max(ln.NPts, 1), Table.NumExceed * 100.0 / Math.Max(ln.NPts, 1))
+                    _StatsText = String.Format("Station: {0}\nPCode: {1}\nCount: {2}\nNon-Calc: {3}\nNon-Det: {4}\nExceed: {5} ({11:N1}%)\nMin Date: {6}\nMax Date: {7}\nMin Value: {8:N3}\nMax Value: {9:N3}\nMean Value: {10:N3}", _StationID, _PCode, dt_Station.DefaultView.Count, Table.NumNonCalc, Table.NumNonDetect, Table.NumExceed, MinDate.ToString(MyDateTimeFormat), MaxDate.ToString(MyDateTimeFormat), minVal, maxVal, _AvgValue / Math.Max(dt_Station.DefaultView.Count, 1), Table.NumExceed * 100.0 / Math.Max(dt_Station.DefaultView.Count, 1))
                     ln = Nothing
                 End If
             End If
