@@ -50,12 +50,12 @@ Public Class clsUpdates
                 location = UpdateLocation
 
                 'the following lines were needed to query a directory listing from my.computer.Network.DownloadFile
-                If Not location.ToUpper.StartsWith("HTTP://") Then location = "http://" & location
+                If Not location.ToUpper.StartsWith("HTTP://") AndAlso Not location.ToUpper.StartsWith("HTTPS://") Then location = "http://" & location
                 If Not location.EndsWith("/") Then location &= "/"
                 Dim Request As HttpWebRequest = WebRequest.Create(location)
 
                 With Request
-                    Dim Response As HttpWebResponse = .GetResponse
+                    Using Response As HttpWebResponse = .GetResponse
                     Dim dataStream As Stream = Response.GetResponseStream()
 
                     ' Open the stream using a StreamReader for easy access.
@@ -78,6 +78,7 @@ Public Class clsUpdates
                     reader.Close()
                     reader.Dispose()
                     dataStream.Dispose()
+                    End Using
                 End With 'Request
                 'END OF WORKAROUND OF my.computer.network.downloadfile
             Else
@@ -141,7 +142,7 @@ Public Class clsUpdates
                             newerFile = item
                         End If
                         If newFileVersion.CompareTo(majorVersion) > 0 Then
-                            If newFileVersion.ToString(2) > appVersion.ToString(2) Then
+                            If New System.Version(newFileVersion.ToString(2)).CompareTo(New System.Version(appVersion.ToString(2))) > 0 Then
                                 majorVersion = newFileVersion
                                 majorUpdateAvailable = True
                             End If
@@ -164,11 +165,11 @@ Public Class clsUpdates
                     Dim DLScript As String = String.Empty
                     Dim FilePath1 As String = String.Empty
                     DLScript = My.Computer.FileSystem.SpecialDirectories.Temp & "\Install.vbs"
-                    Dim DLScriptHandle As New StreamWriter(DLScript, False)
-                    DLScriptHandle.WriteLine("set shell=createobject(""wscript.shell"")")
                     Dim UpdateDir As String = ProgDir & "\Setup Files"
                     If Not My.Computer.FileSystem.DirectoryExists(UpdateDir) Then My.Computer.FileSystem.CreateDirectory(UpdateDir)
                     Dim setupFileInProgDirCt As Integer = My.Computer.FileSystem.GetFiles(UpdateDir, FileIO.SearchOption.SearchTopLevelOnly, String.Format("Setup {0}*.exe", _BaseName)).Count
+                    Dim DLScriptHandle As New StreamWriter(DLScript, False)
+                    DLScriptHandle.WriteLine("set shell=createobject(""wscript.shell"")")
 
                     If DownloadFile(UpdateLocation, UpdateDir, newerFile) Then
                         DLScriptHandle.WriteLine("shell.run '''{0}\{1}'' /SP /SILENT /NOICONS /TYPE=update /DIR=''{2}''',1,true".Replace("'", """"), UpdateDir, newerFile.Replace("_rename", ""), ProgDir)
@@ -252,7 +253,7 @@ Public Class clsUpdates
 
                 'get URL
                 Dim location As String = SourcePath
-                If Not location.ToUpper.StartsWith("HTTP://") Then location = "http://" & location
+                If Not location.ToUpper.StartsWith("HTTP://") AndAlso Not location.ToUpper.StartsWith("HTTPS://") Then location = "http://" & location
                 If Not location.EndsWith("/") Then location &= "/"
 
                 'get file size
