@@ -277,6 +277,9 @@ Partial Public Class frmCalibration
                 ClearCheckboxes(Choose(b, chkStationsMeas, chkParmsMeas, chkStationsSim, chkParmsSim))
             Next
             'Fill the checklists w current sta
+            txtLength.Enabled = lstStationsAgg.SelectedIndex <> -1
+            mnuDeleteSta.Enabled = lstStationsAgg.SelectedIndex <> -1
+            mnuDeleteStaAll.Enabled = lstStationsAgg.SelectedIndex <> -1
             If lstStationsAgg.SelectedIndex = -1 Then Exit Sub
             Dim Sta As clsStation = ActiveStation()
             txtLength.Text = Sta.Length
@@ -289,10 +292,6 @@ Partial Public Class frmCalibration
                 lstParmsAgg.SelectedIndex = IIf(lstParmsAgg.Items.Count = 0, -1, 0)
             End If
             Sta = Nothing
-
-            txtLength.Enabled = lstStationsAgg.SelectedIndex <> -1
-            mnuDeleteSta.Enabled = lstStationsAgg.SelectedIndex <> -1
-            mnuDeleteStaAll.Enabled = lstStationsAgg.SelectedIndex <> -1
         Catch ex As Exception
             ErrorMsg("", ex)
         End Try
@@ -426,12 +425,16 @@ Partial Public Class frmCalibration
                             If Not sta.dictParameters.ContainsKey(ParmName) Then
                                 sta.dictParameters.Add(ParmName, New clsParameter(ParmName))
                             End If
+                            For Each pc As String In Parm.lstParametersMeas
+                                If Not sta.dictParameters(ParmName).lstParametersMeas.Contains(pc) Then sta.dictParameters(ParmName).lstParametersMeas.Add(pc)
+                            Next
+                            For Each pc As String In Parm.lstParametersSim
+                                If Not sta.dictParameters(ParmName).lstParametersSim.Contains(pc) Then sta.dictParameters(ParmName).lstParametersSim.Add(pc)
+                            Next
                             Dim Parm0 As clsParameter = Nothing
                             If sta.dictParameters.TryGetValue(lstParmsAgg.Text, Parm0) Then
                                 Dim Parm1 As clsParameter = Nothing
                                 If sta.dictParameters.TryGetValue(ParmName, Parm1) Then
-                                    Parm1.lstParametersMeas.AddRange(Parm.lstParametersMeas)
-                                    Parm1.lstParametersSim.AddRange(Parm.lstParametersSim)
                                     For Each StaMeas As String In Parm0.lstStationsMeas
                                         If Not Parm1.lstStationsMeas.Contains(StaMeas) Then Parm1.lstStationsMeas.Add(StaMeas)
                                     Next
@@ -454,10 +457,10 @@ Partial Public Class frmCalibration
                             ' other stations of the branch.
                             If sta.Name <> ActiveStation.Name AndAlso sta.dictParameters.ContainsKey(ParmName) Then
                                 For Each StaMeas As String In sta.dictParameters(ParmName).lstParametersMeas
-                                    ActiveStation.dictParameters(ParmName).lstParametersMeas.Add(StaMeas)
+                                    If Not ActiveStation.dictParameters(ParmName).lstParametersMeas.Contains(StaMeas) Then ActiveStation.dictParameters(ParmName).lstParametersMeas.Add(StaMeas)
                                 Next
                                 For Each StaSim As String In sta.dictParameters(ParmName).lstParametersSim
-                                    ActiveStation.dictParameters(ParmName).lstParametersSim.Add(StaSim)
+                                    If Not ActiveStation.dictParameters(ParmName).lstParametersSim.Contains(StaSim) Then ActiveStation.dictParameters(ParmName).lstParametersSim.Add(StaSim)
                                 Next
                             End If
                         Next
