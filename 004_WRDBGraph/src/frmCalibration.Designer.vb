@@ -249,7 +249,7 @@ Partial Class frmCalibration
         Me.lstParmsAgg.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
-        Me.lstParmsAgg.ContextMenuStrip = Me.mnuStaList
+        Me.lstParmsAgg.ContextMenuStrip = Me.mnuParmList
         Me.lstParmsAgg.FormattingEnabled = True
         Me.HelpProvider1.SetHelpString(Me.lstParmsAgg, "Each aggregate station has a unique list of aggregate parameters. You can map a si" & _
                 "ngle measured and simulated parameter to this at one or more depths (EFDC stores " & _
