@@ -160,16 +160,16 @@ Public Class frmCalibrationMgr
             Exit Sub
         End If
 
-        'Clear fields
-        txtTblMeasured.Text = ""
-        txtTblSimulated.Text = ""
-        txtNumBranches.Text = ""
-
         'Open edit form
         Dim f As frmCalibration = New frmCalibration(New clsCalibration(strName))
         With f
             .Text &= " - " & strName
             If .ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                'Clear fields
+                txtTblMeasured.Text = ""
+                txtTblSimulated.Text = ""
+                txtNumBranches.Text = ""
+
                 'Save calibration
                 Dim c As clsTable = New clsTable
                 ' The table must be in OpenTables before Text is set, because selecting the name
@@ -179,6 +179,7 @@ Public Class frmCalibrationMgr
                 cboCalibrationName.Items.Add(strName)
                 cboCalibrationName.Text = strName
             End If
+            .Dispose()
         End With
         f = Nothing
 
