@@ -131,7 +131,7 @@ Public Class frmCalibrationRpt
         'copy HTML table to clipboard
         'include version number 1.0 and byte offset header information
         'so that the table may be pasted and recognized by other programs
-        Dim html As String = String.Format("Version:1.0{0}StartHTML:0000000105{0}EndHTML:{1,10:0}{0}StartFragment:0000000105{0}EndFragment:{1,10:0}{0}", vbCrLf, rptHTML.DocumentText.Length + 105)
+        Dim html As String = String.Format("Version:1.0{0}StartHTML:0000000105{0}EndHTML:{1,10:0}{0}StartFragment:0000000105{0}EndFragment:{1,10:0}{0}", vbCrLf, System.Text.Encoding.UTF8.GetByteCount(rptHTML.DocumentText) + 105)
         Clipboard.SetDataObject(New DataObject(DataFormats.Html, html & rptHTML.DocumentText))
     End Sub
 
