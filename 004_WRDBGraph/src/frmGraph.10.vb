@@ -69,7 +69,7 @@ Partial Public Class frmGraph
             End If
             F = Nothing
         End If
-        If OpenTables.Count = 1 Then Return OpenTables(0)
+        If OpenTables.Count = 1 AndAlso Not CalibrationOnly Then Return OpenTables(0)
         Dim L As New frmClose
         L.Text = "Select Table"
         L.btnSelectAll.Enabled = False
@@ -192,7 +192,7 @@ Partial Public Class frmGraph
                 End With
             End If
             For Each PCode As String In PCodes
-                If sender Is mnuToolsBuildMultiP Or sender Is mnuToolsBuildCalib Then AddGraphTab()
+                If sender Is mnuToolsBuildMultiP Then AddGraphTab()
                 For Each StationID As String In Table.GetStationListByPCode(PCode)
                     If StationIDs.Contains(StationID) Then
                         ' Only the text before the first " - " is used as the code. For example,
@@ -500,6 +500,7 @@ BuildCleanup:
                 For TabCount As Integer = 0 To TabGraph.TabCount - 2
                     With ActiveGraphTab(TabCount)
                         ' Only the first series on each tab is used to compute limits.
+                        If .Series.Count = 0 Then Continue For
                         Dim S As clsSeries = .Series(0)
                         Dim Limits = New LineItem(S.Label, New PointPairList, Drawing.Color.Fuchsia, SymbolType.None, 1)
                         Dim R As String = ""
