@@ -37,7 +37,10 @@ Partial Public Class frmGraph
     ''' </summary>
     Private Sub PrintGraphPane(ByVal Html As String, ByVal BaseDimension As Double, ByVal PrintWidth As Double, ByVal PrintHeight As Double, ByVal XOffset As Double, ByVal YOffset As Double, ByVal g As Graphics)
 
-        Dim ScreenDPI As Integer = CInt(Me.CreateGraphics.DpiX)
+        Dim ScreenDPI As Integer
+        Using ScreenGraphics As Graphics = Me.CreateGraphics
+            ScreenDPI = CInt(ScreenGraphics.DpiX)
+        End Using
         Dim PrintDPI As Integer = CInt(g.DpiX)
         Dim DPIRatio As Double
 
@@ -257,6 +260,7 @@ Partial Public Class frmGraph
             SaveDlg.Dispose()
             Return False
         End If
+        SaveDlg.Dispose()
         SaveDlg = Nothing
 
         'Save settings to file
@@ -716,6 +720,7 @@ Partial Public Class frmGraph
 
         With New frmOptions
             .ShowDialog(Me)
+            .Dispose()
         End With
 
     End Sub
