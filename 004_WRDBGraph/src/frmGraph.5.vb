@@ -465,6 +465,7 @@ TryAgain:
 
 							End With
 
+							frm.Dispose()
 							Exit Sub
 
 						End If
