@@ -30,11 +30,12 @@ Partial Public Class frmGraph
         Dim Text As String                              'stores the text associated with text objects
         Try
             WriteProgress(Me, "Saving to {0}...", FileName)
-            ' The old file is removed first so that no section from an earlier, larger save
-            ' survives. Because this happens before anything else, an exception later in the
-            ' method leaves no file at this path.
-            If My.Computer.FileSystem.FileExists(FileName) Then My.Computer.FileSystem.DeleteFile(FileName)
-            iniFile = New clsIniFile(FileName, True)
+            ' The workspace is written to a fresh temporary file so that no section from an
+            ' earlier, larger save survives. The old file is only replaced once that file has
+            ' been saved, so an exception in the method leaves the old file at this path.
+            Dim TempFileName As String = FileName & ".tmp"
+            If My.Computer.FileSystem.FileExists(TempFileName) Then My.Computer.FileSystem.DeleteFile(TempFileName)
+            iniFile = New clsIniFile(TempFileName, True)
             iniFile.SetKeyText("Layouts", "ActiveLayoutName", ActiveLayoutName)    'store the name of the active layout
             iniFile.SetKeyText("Layouts", "NumLayouts", Layouts.Count)  'Store the number of graph tabs
             ' For Each over Layouts.Values gives no index, so I1 numbers the sections Layout0 to
@@ -265,9 +266,10 @@ Partial Public Class frmGraph
             Next
             ' Only a full save clears the modified flag, because a format-only file does not hold
             ' the tables or all the graphs.
-            If Not FormatOnly Then _IsModified = False
             iniFile.Save()
             iniFile = Nothing
+            My.Computer.FileSystem.MoveFile(TempFileName, FileName, True)
+            If Not FormatOnly Then _IsModified = False
         Catch ex As Exception
             ErrorMsg("", ex)
         Finally
@@ -306,7 +308,7 @@ Partial Public Class frmGraph
 
     ''' <summary>
     ''' The key names match those LoadAxis reads, and the third arguments match its defaults (True,
-    ''' 0, 100). MagAuto is never written, so LoadAxis keeps the axis's current value for it.
+    ''' 0, 100).
     ''' </summary>
     Private Sub SaveAxis(ByVal Axis As clsAxis, ByVal ini As clsIniFile, ByVal Section As String)
         With Axis
@@ -322,6 +324,7 @@ Partial Public Class frmGraph
             ini.SetKeyText(Section, "Max", .Max, 100)
             ini.SetKeyText(Section, "GridLines", .GridLines, True)
             ini.SetKeyText(Section, "GridLinesMinor", .GridLinesMinor, True)
+            ini.SetKeyText(Section, "MagAuto", .MagAuto)
             ini.SetKeyText(Section, "AutoTitle", .AutoTitle, True)
             ini.SetKeyText(Section, "MinLimit", .MinLimit)
             ini.SetKeyText(Section, "MaxLimit", .MaxLimit)
