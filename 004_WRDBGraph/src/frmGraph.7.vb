@@ -19,8 +19,8 @@ Partial Public Class frmGraph
     ''' </summary>
     Private Sub LoadFont(ByRef fnt As Font, ByVal ini As clsIniFile, ByVal Section As String, ByVal KeyPrefix As String, Optional ByVal LegacyFonts As Boolean = False)
         Dim FontName As String = ini.GetKeyText(Section, KeyPrefix & "FontFamily", CStr(IIf(LegacyFonts, "Tahoma", fnt.FontFamily.Name)))
-        ' CInt drops fractional sizes, so a stored 8.25 loads as 8.
-        Dim FontSize As Integer = CInt(ini.GetKeyText(Section, KeyPrefix & "FontSize", CStr(IIf(LegacyFonts, 10, fnt.Size))))
+        ' CSng keeps fractional sizes, so a stored 8.25 loads as 8.25.
+        Dim FontSize As Single = CSng(ini.GetKeyText(Section, KeyPrefix & "FontSize", CStr(IIf(LegacyFonts, 10, fnt.Size))))
         Dim Bold As Boolean = CBool(ini.GetKeyText(Section, KeyPrefix & "FontIsBold", CStr(IIf(LegacyFonts, False, fnt.Bold))))
         Dim Italic As Boolean = CBool(ini.GetKeyText(Section, KeyPrefix & "FontIsItalic", CStr(IIf(LegacyFonts, False, fnt.Italic))))
         Dim Underline As Boolean = CBool(ini.GetKeyText(Section, KeyPrefix & "FontIsUnderline", CStr(IIf(LegacyFonts, False, fnt.Underline))))
@@ -368,6 +368,7 @@ Partial Public Class frmGraph
                     End If
 
                     Call UpdateTabDropdown()
+                    Call .Dispose()
                     Return True
                 Else
                     Call .Dispose()
