@@ -96,6 +96,7 @@ Partial Public Class frmGraph
 
                 '******************************
                 Dim Img As Bitmap
+                Dim FirstImage As Boolean = (j = FirstTab)
 
                 '******************************
                 'Are we using thumbnails, or constructing a full design?
@@ -109,7 +110,10 @@ Partial Public Class frmGraph
                     Dim gPic As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Img)
                     ' A new Bitmap starts transparent, so painting it white keeps the margins and
                     ' unfilled cells white.
-                    gPic.FillRectangle(New SolidBrush(Color.White), New Rectangle(0, 0, Img.Width, Img.Height))
+                    Using WhiteBrush As New SolidBrush(Color.White)
+                        gPic.FillRectangle(WhiteBrush, New Rectangle(0, 0, Img.Width, Img.Height))
+                    End Using
+                    gPic.Dispose()
                     gPic = Nothing
 
                     '******************************
@@ -124,8 +128,9 @@ Partial Public Class frmGraph
                         ' This labels a page of a multi-cell layout. The total page count rounds
                         ' up: 7 tabs in a 2x2 layout give 7/4 + 0.99 = 2.74, so "of 2", and 8 tabs
                         ' give 2.99, still 2.
-                        ImageType = String.Format("{0}-{1} of {2}", NewLayout.Name, (j - FirstTab) / (NewLayout.NumRows * NewLayout.NumCols) + 1, _
-                                                   Int((LastTab - FirstTab + 1) / (NewLayout.NumRows * NewLayout.NumCols) + 0.99))
+                        Dim CellsPerImage As Integer = If(NewLayout.AutoAssign, NewLayout.NumRows * NewLayout.NumCols, 1)
+                        ImageType = String.Format("{0}-{1} of {2}", NewLayout.Name, (j - FirstTab) \ CellsPerImage + 1, _
+                                                   Int((LastTab - FirstTab + 1) / CellsPerImage + 0.99))
                     End If
 
                     Dim RowHeight As Double
@@ -149,7 +154,9 @@ Partial Public Class frmGraph
                             'If using autoassignment, we have the scaling specifications for each tab stored
                             'internally. Otherwise we must determine it from the grid specs
                             If NewLayout.AutoAssign Then
-                                RenderGraphPane(ActiveGraphTab(j), Width, ColWidth, RowHeight, XPos, YPos, Resolution, Graphics.FromImage(Img))
+                                Using gCell As Graphics = Graphics.FromImage(Img)
+                                    RenderGraphPane(ActiveGraphTab(j), Width, ColWidth, RowHeight, XPos, YPos, Resolution, gCell)
+                                End Using
                                 j += 1
                                 ' When the tabs run out part way through a page, the remaining
                                 ' cells stay white. The same check after the column loop also ends
@@ -176,12 +183,16 @@ Partial Public Class frmGraph
                                         ' the cell blank.
                                         If clsCalibration.TryParseCalibrationString(NewLayout.PageContents(j)(k, i), TokenType, TokenName, Token, TabName) Then
                                             Dim Table As String = CalibrationTable(TokenType).Calibration.CreateReport(Token, TabName, HTMLBuilder.clsHTMLBuilder.enumFontSize.xTiny)
-                                            RenderGraphPane(Table, PageWidth, ColWidth, RowHeight, XPos, YPos, Resolution, Graphics.FromImage(Img))
+                                            Using gCell As Graphics = Graphics.FromImage(Img)
+                                                RenderGraphPane(Table, PageWidth, ColWidth, RowHeight, XPos, YPos, Resolution, gCell)
+                                            End Using
 
                                         Else
                                             For l = 0 To TabGraph.TabCount - 1
                                                 If TabGraph.TabPages(l).Text = NewLayout.PageContents(j)(k, i) Then
-                                                    RenderGraphPane(ActiveGraphTab(l), PageWidth, ColWidth, RowHeight, XPos, YPos, Resolution, Graphics.FromImage(Img))
+                                                    Using gCell As Graphics = Graphics.FromImage(Img)
+                                                        RenderGraphPane(ActiveGraphTab(l), PageWidth, ColWidth, RowHeight, XPos, YPos, Resolution, gCell)
+                                                    End Using
                                                     Exit For
                                                 End If
 
@@ -213,9 +224,9 @@ Partial Public Class frmGraph
                         Dim FileImageType As System.Drawing.Imaging.ImageFormat = Imaging.ImageFormat.Jpeg
 
                         sFile = CType(GetSetting("WRDBGRAPH", "SendToImage", "Directory", AppDataPath), String) & "\" & ImageType & ".jpg"
-                        ' In ExpertMode, once j no longer equals FirstTab, images go straight to
+                        ' In ExpertMode, every image after the first goes straight to
                         ' the remembered directory as JPEG with no dialog.
-                        If ExpertMode And j <> FirstTab Then
+                        If ExpertMode And Not FirstImage Then
                             Img.Save(sFile, FileImageType)
                         Else
                             Dim SavageDialog As New SaveFileDialog
@@ -251,6 +262,7 @@ Partial Public Class frmGraph
                             Else
                                 ' Cancelling ends the whole export, including any pages still to
                                 ' come.
+                                SavageDialog.Dispose()
                                 Exit Sub
 
                             End If
@@ -347,7 +359,10 @@ Partial Public Class frmGraph
         ' The control is reconfigured only for this render, and each changed setting is put back
         ' afterwards. Dock is restored to Fill, not to its previous value.
         With GraphTab
-            Dim Pixel As Integer = CType(.Zed.CreateGraphics().DpiX, Integer)
+            Dim Pixel As Integer
+            Using gZed As Graphics = .Zed.CreateGraphics()
+                Pixel = CType(gZed.DpiX, Integer)
+            End Using
 
             .Zed.Visible = False
             .Zed.GraphPane.IsFontsScaled = True
@@ -375,6 +390,7 @@ Partial Public Class frmGraph
             Dim bm As System.Drawing.Image = .Zed.GraphPane.GetImage(.Zed.Width, .Zed.Height, CSng(Resolution))
             ' Offsets are in inches and are multiplied by dpi to give the pixel position.
             g.DrawImage(bm, New Point(CInt(XOffset * Resolution), CInt(YOffset * Resolution)))
+            bm.Dispose()
 
             .GraphOptions.FontScaleFactor = tempFSF
             .Zed.Dock = Windows.Forms.DockStyle.Fill
@@ -463,8 +479,8 @@ Partial Public Class frmGraph
 
         If ColorDlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             ActiveGraphTab().DrawColor = CType(ColorDlg.Color, System.Drawing.Color)
-            ColorDlg.Dispose()
         End If
+        ColorDlg.Dispose()
         ColorDlg = Nothing
 
     End Sub
@@ -550,15 +566,18 @@ Partial Public Class frmGraph
             SaveFileDialog.Title = "Select Archive"
 
             If SaveFileDialog.ShowDialog(Me) = Windows.Forms.DialogResult.Cancel Then
+                SaveFileDialog.Dispose()
                 Exit Sub
 
             End If
             Dim sFile As String = SaveFileDialog.FileName
+            SaveFileDialog.Dispose()
             SaveFileDialog = Nothing
 
             ' Removing an existing archive first means the new one holds only this run's files.
             If My.Computer.FileSystem.FileExists(sFile) Then My.Computer.FileSystem.DeleteFile(sFile)
             Dim Zip As ICSharpCode.SharpZipLib.Zip.ZipFile = ICSharpCode.SharpZipLib.Zip.ZipFile.Create(sFile)
+            Try
 
             bReportArchiveErrorData = False
             ' The form stays disabled while archiving, and Finally re-enables it and clears the
@@ -610,7 +629,9 @@ Partial Public Class frmGraph
             Zip.BeginUpdate()
             Zip.Add(GroupFileName)
             Zip.CommitUpdate()
-            Zip.Close()
+            Finally
+                Zip.Close()
+            End Try
 
             frmInfoMsg.ShowInfoMsg("Send to Archive", "Archive file {0} has been created containing the .Graph " & _
                 "file and all the data files referenced by it." & _
