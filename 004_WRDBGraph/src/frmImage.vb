@@ -74,8 +74,8 @@ Public Class frmImage
     End Sub
 
     Private Sub txtWidth_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtWidth.Validating, txtResolution.Validating
-        If Val(txtWidth.Text) = 0 Then
-            WarningMsg("You must enter a non-zero numeric value for the width.")
+        If Val(CType(sender, TextBox).Text) = 0 Then
+            WarningMsg("You must enter a non-zero numeric value for the " & IIf(sender Is txtWidth, "width", "resolution") & ".")
             e.Cancel = True
         End If
     End Sub
