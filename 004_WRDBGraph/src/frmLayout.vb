@@ -10,8 +10,10 @@ Public Class frmLayout
         'Må löste hantering, men åtminstone hanteras stängning med ex Alt-F4
         If chkHide.Checked Then
             ' The key is the form caption, while Load reads the literal "Page Setup", so the two
-            ' match only while the caption stays "Page Setup". Only a checked box is written.
+            ' match only while the caption stays "Page Setup". Both states are written.
             SaveSetting("WRDBGRAPH", "InfoMsgHidden", Me.Text, chkHide.Checked)
+        Else
+            SaveSetting("WRDBGRAPH", "InfoMsgHidden", Me.Text, False)
         End If
     End Sub
 
@@ -114,12 +116,12 @@ Public Class frmLayout
         End If
         With lay.Margins
             ' Margins are in hundredths of an inch and shown in inches: 75 becomes "0.75".
-            txtLeft.Text = CStr(.Left / 100)
-            txtRight.Text = CStr(.Right / 100)
-            txtTop.Text = CStr(.Top / 100)
-            txtBottom.Text = CStr(.Bottom / 100)
+            txtLeft.Text = (.Left / 100).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            txtRight.Text = (.Right / 100).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            txtTop.Text = (.Top / 100).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            txtBottom.Text = (.Bottom / 100).ToString(System.Globalization.CultureInfo.InvariantCulture)
         End With
-        txtRowCol.Text = lay.RowColMargin
+        txtRowCol.Text = lay.RowColMargin.ToString(System.Globalization.CultureInfo.InvariantCulture)
         chkBorders.Checked = lay.DrawBorders
         lay = Nothing
         FillingForm = False
@@ -323,6 +325,7 @@ Public Class frmLayout
             If .Count > 1 Then
                 .RemoveAt(sclPage.Value)
                 sclPage.Maximum -= 1
+                UpdatePage()
             Else
                 WarningMsg("You must keep at least one page in your layout.")
             End If
@@ -347,8 +350,8 @@ Public Class frmLayout
         Dim nCol As Integer
 
         With Layouts(cboLayout.Text)
-            For nRow = 0 To .NumRows - 1
-                For nCol = 0 To .NumCols - 1
+            For nRow = 0 To 2
+                For nCol = 0 To 1
                     ' A calibration cell holds a longer string that starts with the list entry, so
                     ' the combo shows only the entry.
                     If .PageContents(sclPage.Value)(nCol, nRow).StartsWith("Calibration Stats...") Then
