@@ -65,12 +65,12 @@ Public Class frmSelectDate
             End Select
             Dim cmd As System.Data.Common.DbDataReader = s.Table.WRDBProject.DB.ExecuteReader( _
                 "SELECT DISTINCT Date_Time from {0} WHERE Station_ID='{1}' AND PCode='{2}' AND Depth_M IS NOT NULL", s.Table.TableName, Replace(sid, "'", "''"), Replace(Pcode, "'", "''"))
-            While Not cmd Is Nothing And cmd.Read
+            While Not cmd Is Nothing AndAlso cmd.Read
                 Dim d As Date = cmd.GetDateTime(0)
                 ' The same date can come from several series, so it is kept once.
                 If Not List.Contains(d) Then List.Add(d)
             End While
-            cmd.Close()
+            If Not cmd Is Nothing Then cmd.Close()
         Next
         List.Sort()
         lstDate.Items.Clear()
