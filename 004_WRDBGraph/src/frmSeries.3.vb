@@ -37,7 +37,7 @@ Partial Public Class frmSeries
                 'Add each p-code distinct combo selected as a series to the graph
                 Dim cbo As ComboBox = cboBranch
                 Dim sbBranchList As New System.Text.StringBuilder
-                For i As Integer = 1 To cbo.Items.Count - 1
+                For i As Integer = 0 To cbo.Items.Count - 1
                     sbBranchList.Append(IIf(i = 0, "", ";") & cbo.Items(i))
                 Next
                 StationList = sbBranchList.ToString
@@ -193,11 +193,6 @@ Partial Public Class frmSeries
                 ' lists.
                 dgSeries.RowCount += 1
                 ix = dgSeries.Rows.Count - 1
-                dgvSeries.SetCellFormatList(ix, .StationList, PCodeListX, .StationList, .PCodeList, .DateList, FilterString)
-                dgSeries(0, ix).Value = StationIDX
-                dgSeries(1, ix).Value = PCodeX
-                dgSeries(2, ix).Value = .StationID
-                dgSeries(3, ix).Value = .PCode
                 Dim sDate As String = .DateTime
                 Dim IsNewDate As Boolean = True
                 If .DateList IsNot Nothing Then
@@ -208,6 +203,11 @@ Partial Public Class frmSeries
                     End If
                 End If
                 If IsNewDate = True Then .DateList &= ";" & sDate
+                dgvSeries.SetCellFormatList(ix, .StationList, PCodeListX, .StationList, .PCodeList, .DateList, FilterString)
+                dgSeries(0, ix).Value = StationIDX
+                dgSeries(1, ix).Value = PCodeX
+                dgSeries(2, ix).Value = .StationID
+                dgSeries(3, ix).Value = .PCode
                 dgSeries(4, ix).Value = sDate
                 dgSeries(5, ix).Value = [Enum].GetName(GetType(modGraph.enumTimeWindow), .TimeWindow).Replace("_", " ").Trim
                 If .IsCalc Then
