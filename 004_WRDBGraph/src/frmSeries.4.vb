@@ -67,8 +67,8 @@ Partial Public Class frmSeries
                     ' fails to load.
                     SaveSetting("WRDBGRAPH", "General", "LastOpenDir", Path.GetDirectoryName(frm.FileName))
 
-                    ' Each pass adds exactly one table, so tData(i) is the table just added for
-                    ' file i.
+                    ' Each pass adds one table for file i, so the last table in tData is the one
+                    ' just added for file i.
                     For i = 0 To frm.FileNames.Length - 1
                         Me.Cursor = Cursors.WaitCursor
                         WriteProgress(GraphForm, "Loading {0}...", frm.SafeFileNames(i))
@@ -79,40 +79,42 @@ Partial Public Class frmSeries
                         'Either Create a BMD or WRDBData table
                         Select Case Path.GetExtension(frm.SafeFileNames(i).ToUpper)
                             Case ".BMD"
-                                If tData(i).CreateBMDTable(frm.FileNames(i), "") = False Then
+                                If tData(tData.Count - 1).CreateBMDTable(frm.FileNames(i), "") = False Then
                                     ' Any failed load exits the whole routine. Tables already
                                     ' loaded in this batch never reach OpenTables, but the Finally
                                     ' block still runs.
                                     Exit Sub
                                 End If
-                                tData(i).TableName = frm.SafeFileNames(i)
+                                tData(tData.Count - 1).TableName = frm.SafeFileNames(i)
                             Case ".OUT", ".AIR"
                                 ' OUT and AIR files are only loaded from the first selected file.
                                 ' At any later position the loop stops and the remaining files are
                                 ' skipped.
                                 If i > 0 Then
+                                    tData.RemoveAt(tData.Count - 1)
                                     Exit For
                                 End If
                                 If tData(i).CreateWRDBDataTable(frm.FileNames(0), "") = False Then
                                     Exit Sub
                                 End If
                             Case ".TXT", ".CSV", ".DBF", ".DB"
-                                If tData(i).CreateDatabaseTable(Path.GetDirectoryName(frm.FileNames(i)), frm.SafeFileNames(i), "") = False Then
+                                If tData(tData.Count - 1).CreateDatabaseTable(Path.GetDirectoryName(frm.FileNames(i)), frm.SafeFileNames(i), "") = False Then
                                     Exit Sub
                                 End If
                             Case Else
                                 'Show the table selection dialog
-                                Dim frmSelect As New frmSelectTable(frm.FileNames(0), ExpertMode)
-                                frmSelect.InitialDatabaseFile = frm.FileNames(0)
+                                Dim frmSelect As New frmSelectTable(frm.FileNames(i), ExpertMode)
+                                frmSelect.InitialDatabaseFile = frm.FileNames(i)
+                                Dim tSelected As New List(Of clsTable)
                                 If frmSelect.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                                    tData = frmSelect.SelectedTables
-                                Else
-                                    tData.Clear()
+                                    tSelected = frmSelect.SelectedTables
                                 End If
                                 Call frmSelect.Dispose()
-                                If tData.Count = 0 Then
+                                If tSelected.Count = 0 Then
                                     Exit Sub
                                 End If
+                                tData.RemoveAt(tData.Count - 1)
+                                tData.AddRange(tSelected)
                                 frmSelect = Nothing
                         End Select
                     Next
@@ -138,6 +140,8 @@ Partial Public Class frmSeries
                             OpenTables.Add(t)
                             lstFiles.Items.Add(t.ToString)
                             lstFiles.SelectedIndex = lstFiles.Items.Count - 1
+                        Else
+                            t.Dispose()
                         End If
                     Next
                 Else
@@ -176,6 +180,8 @@ Partial Public Class frmSeries
                         WriteProgress(GraphForm, "Loading {0}...", t.TableName)
                         OpenTables.Add(t)
                         lstFiles.Items.Add(t.ToString)
+                    Else
+                        t.Dispose()
                     End If
                 Next
                 ' This runs even when every chosen table was a duplicate, and then selects the
