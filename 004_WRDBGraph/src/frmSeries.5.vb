@@ -59,9 +59,7 @@ Partial Public Class frmSeries
                         y2intx = Double.MinValue
                     Else
                         'Interpolate between point i2-1 and point i2:
-                        With crv2.Points(i2 - 1)
-                            y2intx = .Y + (x - .X) / (t2(i2) - .X) * (y2(i2) - .Y)
-                        End With
+                        y2intx = y2(i2 - 1) + (x - t2(i2 - 1)) / (t2(i2) - t2(i2 - 1)) * (y2(i2) - y2(i2 - 1))
                     End If
                 End If
                 ' Double.MinValue marks "no value", so a crv2 value of exactly Double.MinValue is
@@ -307,7 +305,7 @@ Partial Public Class frmSeries
                         CritDateTime = CritDateTime.AddMonths(1)
                         CritDateTime = CritDateTime.AddDays(-1)
                         If Criteria.TryGetCriteria(StationID, PCode, CritDateTime, "", 0.0, CritMin, CritMax, "", False, True) AndAlso CritMin <> Double.MinValue Then
-                            newcrv.AddPoint(CritDateTime.ToOADate, MonthMinDurPoint)
+                            newcrv.AddPoint(CritDateTime.ToOADate, CritMin)
                         End If
                         ' Variable is raised only when the start and end of the same month return
                         ' different limits.
@@ -423,8 +421,8 @@ Partial Public Class frmSeries
                 Dim datacount As Integer
                 ' The window runs from i - Period\2 to i + Period\2, so it spans 2*(Period\2)+1
                 ' points, and Period 4 averages 5 points. With Period 5 and 10 points, centres run
-                ' from 3 to 8, and centre 8 averages only indices 6 to 9.
-                For i As Integer = Int((Period + 1) / 2) To .NPts - Int(Period / 2)
+                ' from 3 to 7, and centre 7 averages indices 5 to 9.
+                For i As Integer = Int((Period + 1) / 2) To .NPts - 1 - Period \ 2
                     Value = 0.0
                     datacount = 0
                     For i2 As Integer = i - Period \ 2 To i + Period \ 2
