@@ -186,6 +186,7 @@ Partial Public Class frmSeries
             ZStart = modProbability.NormalInv(1 / (basecrv.NPts + 1))
             ZEnd = modProbability.NormalInv(basecrv.NPts / (basecrv.NPts + 1))
             ZInc = (ZEnd - ZStart) / 100
+            If ZInc = 0 Then ZInc = 1
             Dim XVal As Double
 
             For z As Double = ZStart To ZEnd Step ZInc
