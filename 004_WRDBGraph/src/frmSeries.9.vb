@@ -63,10 +63,11 @@ Partial Public Class frmSeries
 #End Region
 
     Private Sub btnCriteria_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCriteria.Click
+        Dim frmSCrit As frmSeriesCriteria = Nothing
         Try
             Dim tbl As clsTable = OpenTables(lstFiles.SelectedIndex)
             Dim reader As System.Data.Common.DbDataReader
-            Dim frmSCrit As New frmSeriesCriteria
+            frmSCrit = New frmSeriesCriteria
 
             Dim minDate As DateTime = Date.MinValue
             Dim maxDate As DateTime = Date.MaxValue
@@ -138,6 +139,8 @@ Partial Public Class frmSeries
 
 
             With frmSCrit
+                If minDate < .dtStart.MinDate Then minDate = .dtStart.MinDate
+                If maxDate > .dtEnd.MaxDate Then maxDate = .dtEnd.MaxDate
                 .dtStart.Value = minDate
                 .dtEnd.Value = maxDate
                 .txtDepthMin.Text = CStr(minDepth)
@@ -192,6 +195,7 @@ Partial Public Class frmSeries
         Finally
             ' Restores the cursor even when an error was caught.
             Me.Cursor = Cursors.Default
+            If frmSCrit IsNot Nothing Then frmSCrit.Dispose()
         End Try
     End Sub
 
