@@ -42,8 +42,9 @@ Public Class frmVerifyTables
                 If dlgTable.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                     ' Only the first selected table replaces this row.
                     newTable = dlgTable.SelectedTables(0)
-                Else : Exit Sub
+                Else : dlgTable.Dispose() : Exit Sub
                 End If
+                dlgTable.Dispose()
                 dlgTable = Nothing
                 .Item(0, e.RowIndex).Value = newTable.TableType
                 .Item(1, e.RowIndex).Value = ""
