@@ -43,7 +43,7 @@ Public Class CollapsibleSplitter
     Private Function CollapsedDistance() As Integer
         ' Panel1 fixed collapses to the left or top edge at 0; otherwise the splitter goes to the
         ' far edge; for example, Width 400 and SplitterWidth 4 give 396.
-        Return IIf(Me.FixedPanel = System.Windows.Forms.FixedPanel.Panel1, 0, Me.Width - Me.SplitterWidth)
+        Return IIf(Me.FixedPanel = System.Windows.Forms.FixedPanel.Panel1, 0, IIf(Me.Orientation = Orientation.Horizontal, Me.Height, Me.Width) - Me.SplitterWidth)
     End Function
     'toggle bar
     Private Sub ToggleSplitter()
@@ -117,10 +117,10 @@ Public Class CollapsibleSplitter
                 ' The min size is zeroed first, or the collapsed distance set next would not be
                 ' accepted.
                 If CollapsedDistance() = 0 Then
-                    m_MinSize = Me.Panel1MinSize
+                    If Not IsCollapsed OrElse Me.Panel1MinSize <> 0 Then m_MinSize = Me.Panel1MinSize
                     Me.Panel1MinSize = 0
                 Else
-                    m_MinSize = Me.Panel2MinSize
+                    If Not IsCollapsed OrElse Me.Panel2MinSize <> 0 Then m_MinSize = Me.Panel2MinSize
                     Me.Panel2MinSize = 0
                 End If
                 Me.SplitterDistance = IIf(Value, CollapsedDistance, m_ExpandedDistance)
