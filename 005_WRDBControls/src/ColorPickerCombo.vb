@@ -28,7 +28,7 @@ Public Class ColorPickerCombo
             Implements IComparer(Of Color).Compare
 
             ' Transparent always sorts before any other colour.
-            If c1 = Color.Transparent Then Return -1
+            If c1 = Color.Transparent Then Return If(c2 = Color.Transparent, 0, -1)
             If c2 = Color.Transparent Then Return 1
             If c1.GetHue() > c2.GetHue() Then Return 1
             If c1.GetHue() < c2.GetHue() Then Return -1
@@ -89,12 +89,14 @@ Public Class ColorPickerCombo
     End Sub
 
     Friend Shared Sub DrawColorItem(ByVal g As Graphics, ByVal Rect As Rectangle, ByVal ItemColor As Color, ByVal ItemFont As Font)
-        Dim sf As New StringFormat
+        Dim sf As StringFormat
         sf = New StringFormat
         sf.LineAlignment = StringAlignment.Center
         sf.Alignment = StringAlignment.Center
 
-        g.FillRectangle(New SolidBrush(ItemColor), Rect)
+        Using fillBrush As New SolidBrush(ItemColor)
+            g.FillRectangle(fillBrush, Rect)
+        End Using
         g.DrawRectangle(Pens.Black, Rect)
 
         Dim b As Brush = Brushes.Black
