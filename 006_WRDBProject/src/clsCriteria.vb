@@ -190,9 +190,11 @@ Public Class clsCriteria : Implements IDisposable
 			End If
 			IsNonDetect = (rcd.NonDetect_PCode Or rcd.NonDetect_Result)
 			' Quotes are doubled so that apostrophes in IDs don't break the filter expression.
-			critRows = dtCriteria.Select("Station_ID='" & StationID.Replace("'", "''") & "' AND PCode='" & PCode.Replace("'", "''") & "'")
+			critRows = dtCriteria.Select("Station_ID='" & StationID.Replace("'", "''") & "' AND PCode='" & PCode.Replace("'", "''") & "'", "Priority DESC, MonthList DESC")
+			If critRows.Length = 0 Then critRows = dtCriteria.Select("Station_ID='' AND PCode='" & PCode.Replace("'", "''") & "'", "Priority DESC, MonthList DESC")
 			If critRows Is Nothing Then Return False
-			' Rows are checked in order. A blank month list applies all year. A list like "5,6,7"
+			' Rows are checked from highest priority down, month lists before blank ones at equal
+			' priority. A blank month list applies all year. A list like "5,6,7"
 			' is matched against DateTime.Month, and non-numeric entries are ignored.
 			For Each critRow In critRows
 				If TestNull(critRow.Item("MonthList"), "") = "" Then
