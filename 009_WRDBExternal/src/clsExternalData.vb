@@ -229,7 +229,7 @@ Public Class clsExternalData
                         ' date alone.
                         If fldYearMonth <> "(None)" And fldDay <> "(None)" Then
                             'If the day and year and month were also mapped, then concatenate them all together
-                            Mapping.alFieldNames(i) = String.Format("CONVERT(DATETIME, CASE WHEN ISNUMERIC(SUBSTRING({0},1,2))=1 AND ISNUMERIC(SUBSTRING({0},4,2))=1 AND LEN({0})=5 AND ISNUMERIC({2}) THEN DATEADD(HOUR,  CONVERT(INT,SUBSTRING({0},1,2)), DATEADD(MINUTE,CONVERT(INT,SUBSTRING({0},4,2)), CONVERT(DATETIME,{1}+RIGHT('00'+CONVERT(CHAR(2),{2}),2),112))) ELSE NULL END)", fldTime, fldYearMonth, fldDay)
+                            Mapping.alFieldNames(i) = String.Format("CONVERT(DATETIME, CASE WHEN ISNUMERIC(SUBSTRING({0},1,2))=1 AND ISNUMERIC(SUBSTRING({0},4,2))=1 AND LEN({0})=5 AND ISNUMERIC({2})=1 THEN DATEADD(HOUR,  CONVERT(INT,SUBSTRING({0},1,2)), DATEADD(MINUTE,CONVERT(INT,SUBSTRING({0},4,2)), CONVERT(DATETIME,{1}+RIGHT('00'+CONVERT(CHAR(2),{2}),2),112))) ELSE NULL END)", fldTime, fldYearMonth, fldDay)
                         ElseIf fldDate <> "(None)" Then
                             'If the date was also mapped, then concatenate those
                             Mapping.alFieldNames(i) = String.Format("CONVERT(DATETIME, CASE WHEN ISNUMERIC(SUBSTRING({0},1,2))=1 AND ISNUMERIC(SUBSTRING({0},4,2))=1 AND LEN({0})=5 THEN DATEADD(HOUR,  CONVERT(INT,SUBSTRING({0},1,2)), DATEADD(MINUTE,CONVERT(INT,SUBSTRING({0},4,2)), {1})) ELSE {1} END)", fldTime, fldDate)
@@ -257,7 +257,7 @@ Public Class clsExternalData
                     Dim PCode As String = ""
                     If i = 0 AndAlso Mapping.alSelectedStations.Count > 0 Then
                         PCode = Mapping.alSelectedStations(0)
-                    ElseIf Mapping.alSelectedParameters.Count > 0 Then
+                    ElseIf i = 1 AndAlso Mapping.alSelectedParameters.Count > 0 Then
                         PCode = Mapping.alSelectedParameters(0)
                     End If
                     SelectClause &= String.Format("{0} '{1}' AS {2}", IIf(SelectClause = "", "", ", "), Replace(PCode, "'", "''"), WRDB_Fields(i))
@@ -519,7 +519,7 @@ SkipToNext:
                                                                 ' its trailing space.
                                                                 PhysicalChemical = Left(PCode.ToUpper.Split(IIf(ActiveDataSource.DataType = clsData.enumDataType.CEDRWR, "(", " "))(0), 10)
                                                                 ResultValue = GetItem(ActiveDataSource, PCode)
-                                                                If IsDate(DateTime) AndAlso DateTime >= Mapping.MinDate AndAlso DateTime <= Mapping.MaxDate Then
+                                                                If DateTime <> Date.MinValue AndAlso DateTime >= Mapping.MinDate AndAlso DateTime <= Mapping.MaxDate Then
                                                                     DataTable.InsertRecordFast(New clsDataRecord(Station, DateTime, PhysicalChemical, ResultValue, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing))
                                                                 End If
                                                             End If
@@ -531,7 +531,7 @@ SkipToNext:
                                                                 Dim ResultValue As Object
                                                                 Dim PhysicalChemical As String
                                                                 Dim LEWPct As Object
-                                                                Dim Depth As Single
+                                                                Dim Depth As Object
                                                                 Dim DateTime As Date
                                                                 If ActiveDataSource.DataType = clsData.enumDataType.DBFPar Then
                                                                     Station = Station.Split(" ")(0)
@@ -541,7 +541,7 @@ SkipToNext:
                                                                 ResultValue = GetItem(ActiveDataSource, PCode)
                                                                 LEWPct = GetItem(ActiveDataSource, dctMappedFields, WRDB_Fields(7))
                                                                 Depth = GetItem(ActiveDataSource, dctMappedFields, WRDB_Fields(8))
-                                                                If IsDate(DateTime) AndAlso DateTime >= Mapping.MinDate AndAlso DateTime <= Mapping.MaxDate Then
+                                                                If DateTime <> Date.MinValue AndAlso DateTime >= Mapping.MinDate AndAlso DateTime <= Mapping.MaxDate Then
                                                                     DataTable.InsertRecordFast(New clsDataRecord(Station, DateTime, PhysicalChemical, ResultValue, Nothing, Nothing, LEWPct, Depth, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing))
                                                                 End If
                                                             End If
@@ -557,7 +557,7 @@ SkipToNext:
                                                         Dim Level As String = Left(DatasetName.Split("/")(3), 10)
                                                         Dim DateTime As Date = Nothing : Date.TryParse(GetItem(ActiveDataSource, dctMappedFields, WRDB_Fields(2)), DateTime)
                                                         Dim ResultValue As Object = GetItem(ActiveDataSource, dctMappedFields, WRDB_Fields(3))
-                                                        If IsDate(DateTime) AndAlso DateTime >= Mapping.MinDate AndAlso DateTime <= Mapping.MaxDate Then
+                                                        If DateTime <> Date.MinValue AndAlso DateTime >= Mapping.MinDate AndAlso DateTime <= Mapping.MaxDate Then
                                                             DataTable.InsertRecordFast(New clsDataRecord(PhysicalChemical, DateTime, Level, ResultValue, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing))
                                                         End If
                                                     Case Else
@@ -569,7 +569,7 @@ SkipToNext:
                                                         Dim PhysicalChemical As String = TestNull(GetItem(ActiveDataSource, dctMappedFields, WRDB_Fields(1)), "")
                                                         Dim DateTime As Date = Nothing : Date.TryParse(GetItem(ActiveDataSource, dctMappedFields, WRDB_Fields(2)), DateTime)
                                                         Dim ResultValue As Object = GetItem(ActiveDataSource, dctMappedFields, WRDB_Fields(3))
-                                                        If .alSelectedStations.Contains(Station) AndAlso .alSelectedParameters.Contains(PhysicalChemical) AndAlso IsDate(DateTime) AndAlso DateTime >= Mapping.MinDate AndAlso DateTime <= Mapping.MaxDate Then
+                                                        If .alSelectedStations.Contains(Station) AndAlso .alSelectedParameters.Contains(PhysicalChemical) AndAlso DateTime <> Date.MinValue AndAlso DateTime >= Mapping.MinDate AndAlso DateTime <= Mapping.MaxDate Then
                                                             DataTable.InsertRecordFast(New clsDataRecord(Station, DateTime, PhysicalChemical, ResultValue, GetItem(ActiveDataSource, dctMappedFields, WRDB_Fields(5)), GetItem(ActiveDataSource, dctMappedFields, WRDB_Fields(4)), GetItem(ActiveDataSource, dctMappedFields, WRDB_Fields(7)), GetItem(ActiveDataSource, dctMappedFields, WRDB_Fields(8)), GetItem(ActiveDataSource, dctMappedFields, WRDB_Fields(6)), Nothing, Nothing, Nothing, Nothing, Nothing))
                                                         End If
                                                 End Select
@@ -580,7 +580,10 @@ SkipToNext:
                                             End Try
                                             Dim PercentDone As Long = ActiveDataSource.PercentComplete()
                                             RaiseEvent Progress(DB, -1, 100, "Reading record " & i.ToString("N0"))
-                                            If Me.IsCancelled Then Exit For
+                                            If Me.IsCancelled Then
+                                                DataTable.Close(clsDataTable.enumEndTransaction.Cancel, False)
+                                                Return False
+                                            End If
                                             i += 1
                                         Loop
                                     Next
@@ -591,6 +594,7 @@ SkipToNext:
 
                     DataTable.Close(clsDataTable.enumEndTransaction.Commit, CreatePermanent)
                 Case enumSQLType.ViewMapped
+                    NewProject = ActiveProject
                     'Create a view
                     With ActiveProject
                         ' Both the table and the view with this name are dropped, so CREATE VIEW
