@@ -81,8 +81,9 @@ Public Class frmConnect
         ErrorMsg("Unable to connect to database.", ex)
         Return False
       Catch ex As Exception
-        ' Any failure other than DbSqlException while creating the provider returns False with no
-        ' message of its own.
+        ' Any failure other than DbSqlException while creating the provider is reported and
+        ' returns False.
+        ErrorMsg("Unable to connect to database.", ex)
         Return False
       End Try
       ' --- If not, try to figure out why
@@ -130,11 +131,14 @@ Public Class frmConnect
             Next
             DbsTbl.Dispose()
             DbsTbl = Nothing
+            DB.Connection.Close()
             ' Check if database name is correct
             If Not DbExists Then
               WarningMsg("The selected database was not found. Please contact your database administrator for assistance.")
               Return False
             End If
+            WarningMsg("The selected database was found but could not be opened. Please check all connection and security settings.")
+            Return False
           Case clsDB.enumDBType.Oracle_10g
             Try
               If DB.Connection Is Nothing Then
@@ -162,7 +166,7 @@ Public Class frmConnect
             End Try
         End Select
       End If
-      ' After the fallback path, DB refers to the system-database provider, not the one for the
+      ' The system-database fallback always returns above, so DB here is the provider for the
       ' named database.
       DB.Connection.Close() ' Initial connection was opened to provider for initial check - now close it
       ' If we made it this far, return true!
@@ -296,7 +300,7 @@ Public Class frmConnect
         c = Nothing
         ' Windows security is not stored; an empty saved user name is read back as integrated
         ' security.
-        chkWindowsSecurity.Checked = txtUserName.Text = ""
+        chkWindowsSecurity.Checked = DbType = clsDB.enumDBType.SQL_Server_2000 AndAlso txtUserName.Text = ""
         ' Grab table mapping list and populate the form fields
         With cboTables.Items
           .Clear()
