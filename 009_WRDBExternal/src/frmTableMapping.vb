@@ -557,7 +557,7 @@ Public Class frmTableMapping
             tabs = Me.TabControl1.TabPages
             Select Case Me.DataType
                 Case enumDataType.WRDBDataSource
-                    If Me.DataSource.StationIDs.Count = 0 Then
+                    If Me.DataSource.PCodes.Count = 0 Then
                         If tabs.Contains(tpPCodes) Then tabs.Remove(tpPCodes)
                     Else
                         If Not tabs.Contains(tpPCodes) Then tabs.Add(tpPCodes)
