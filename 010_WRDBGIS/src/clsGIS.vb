@@ -31,7 +31,7 @@ Public MustInherit Class clsLayer
 
     'reference the shapefile
     Friend Function ShapeFile(ByVal hdl As Integer) As Shapefile
-        Return Map.Layers(hdl)
+        Return CType(Map.Layers(hdl), FeatureLayer).DataSet
     End Function
     Friend Function ShapeFile() As Shapefile
         Return Layer.DataSet
@@ -219,7 +219,11 @@ Public Class clsLayerPoint : Inherits clsLayer
         With IniFile
 
             'load settings
-            PointColor = Color.FromName(.GetKey("Layer_" & LayerNum, Project.clsWRDBIniFile.enumKey.keyMapLayerPointColor, "Unknown"))
+            Dim cs As String = .GetKey("Layer_" & LayerNum, Project.clsWRDBIniFile.enumKey.keyMapLayerPointColor, "Unknown")
+            Dim clr As Color = Color.FromName(cs)
+            Dim argb As Integer
+            If Not clr.IsKnownColor AndAlso Integer.TryParse(cs, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then clr = Color.FromArgb(argb)
+            If clr.IsKnownColor OrElse clr.A <> 0 Then PointColor = clr
             PointSize = .GetKey("Layer_" & LayerNum, Project.clsWRDBIniFile.enumKey.keyMapLayerPointSize, "10")
             ' A point symbolizer with the ellipse shape is built before the saved type is read.
             PointType = PointShape.Ellipse
