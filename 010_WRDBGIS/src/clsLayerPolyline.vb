@@ -20,7 +20,11 @@ Public Class clsLayerPolyline
             ' Color, width and pattern are applied one after another. Each setter builds its
             ' stroke from the other two current values, so every step keeps what the earlier steps
             ' set.
-            LineColor = Color.FromName(.GetKey("Layer_" & LayerNum, WRDB.Project.clsWRDBIniFile.enumKey.LayerColor, "Black"))
+            Dim cs As String = .GetKey("Layer_" & LayerNum, WRDB.Project.clsWRDBIniFile.enumKey.LayerColor, "Black")
+            Dim c As Color = Color.FromName(cs)
+            Dim argb As Integer
+            If Not c.IsKnownColor AndAlso Integer.TryParse(cs, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then c = Color.FromArgb(argb)
+            LineColor = c
             ' The stored text is converted implicitly; a missing key gives width 0.
             LineWidth = .GetKey("Layer_" & LayerNum, WRDB.Project.clsWRDBIniFile.enumKey.LayerLineWidth, "0")
             LinePattern = Drawing.Drawing2D.DashStyle.Solid
@@ -34,7 +38,8 @@ Public Class clsLayerPolyline
     Friend Overrides Sub Save(ByVal IniFile As WRDB.Project.clsWRDBIniFile, ByVal LayerNum As Integer)
         MyBase.Save(IniFile, LayerNum)
         With IniFile
-            ' Colors are stored by Color.Name and read back with Color.FromName.
+            ' Colors are stored by Color.Name and read back with Color.FromName, or as ARGB hex
+            ' when the name is not a known color.
             .SetKey("Layer_" & LayerNum, WRDB.Project.clsWRDBIniFile.enumKey.LayerColor, LineColor.Name)
             .SetKey("Layer_" & LayerNum, WRDB.Project.clsWRDBIniFile.enumKey.LayerLineWidth, LineWidth.ToString)
             ' The pattern is stored as its enum name, e.g. "Dash", so it can be parsed back on
