@@ -52,7 +52,7 @@ Public Module modGIS
         With sf
             If .Features.Count > 0 And Not .Projection.Equals(NewProj) Then
                 'Reproject file (path and file name will remain constant)
-                Dim TargetFileName As String = .Filename.Replace(".shp", "-reproject.shp")
+                Dim TargetFileName As String = Path.Combine(Path.GetDirectoryName(.Filename), Path.GetFileNameWithoutExtension(.Filename) & "-reproject.shp")
                 ' An earlier target is removed with all its sidecar files so that SaveAs starts
                 ' fresh.
                 If My.Computer.FileSystem.FileExists(TargetFileName) Then DeleteShapeFiles(TargetFileName)
@@ -166,7 +166,7 @@ Public Module modGIS
         Dim OrigPath As String = "", RelPath As String = "", LocalPath As String = ""
         Dim FileCount As Integer = 0, Temp As String, Index As Integer
         ' Static keeps the value across calls for the life of the process.
-        Static DontDisplay As Boolean = True 'Display File Not Found Window or not
+        Static DontDisplay As Boolean = False 'Display File Not Found Window or not
 
         'Search original location as it could be a perfect match.
         If FullFilePath <> "" And My.Computer.FileSystem.FileExists(FullFilePath) Then
@@ -189,8 +189,9 @@ Public Module modGIS
             Temp = Path.GetFullPath(BaseDirectory & "\" & Path.GetFileName(FullFilePath))
             If My.Computer.FileSystem.FileExists(Temp) Then LocalPath = Temp : FileCount += 1
             'No bogus answer for when file found same place in different ways
-            If RelPath = LocalPath Then RelPath = "" : FileCount -= 1
-            If OrigPath = LocalPath Then OrigPath = "" : FileCount -= 1
+            If RelPath <> "" AndAlso RelPath = LocalPath Then RelPath = "" : FileCount -= 1
+            If OrigPath <> "" AndAlso OrigPath = LocalPath Then OrigPath = "" : FileCount -= 1
+            If RelPath <> "" AndAlso RelPath = OrigPath Then RelPath = "" : FileCount -= 1
         End If
         ' Order must match the option button and text box arrays below: original, relative, local.
         Dim FileNames() As String = {OrigPath, RelPath, LocalPath}
@@ -223,10 +224,12 @@ Public Module modGIS
                         ' The user's choice to suppress this form persists for later calls through
                         ' the Static flag.
                         DontDisplay = NewForm.chkDontDisplay.Checked
+                        NewForm.Dispose()
                         Return FileNames(Index)
                     End If
                 Next
             Else
+                NewForm.Dispose()
                 Return ""
             End If
             NewForm.Dispose()
