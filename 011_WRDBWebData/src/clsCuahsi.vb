@@ -38,10 +38,10 @@ Public Class clsCuahsi
             ' An empty area leaves the networks from the previous area in place.
             If value.IsEmpty Then
             Else
-                ' The catalog box is passed as Left, Bottom, Right, Top. A non-empty area
+                ' The catalog box is passed as Left, Top, Right, Bottom. A non-empty area
                 ' replaces every network. Each network is keyed by its NetworkName.
                 Dim objServices As WRDB.WebData.HISCentral.ServiceInfo() = HISCentralService.GetServicesInBox2( _
-                   AreaOfInterest.Left, AreaOfInterest.Bottom, AreaOfInterest.Right, AreaOfInterest.Top)
+                   AreaOfInterest.Left, AreaOfInterest.Top, AreaOfInterest.Right, AreaOfInterest.Bottom)
 
                 Me.dictNetworks.Clear()
                 For intCnt As Integer = 0 To objServices.Length - 1
@@ -188,10 +188,10 @@ Public Class clsCuahsi
                 ' Both dates are sent at midnight, for example 2010-03-05T00:00:00.
                 Dim strSeriesResponse As String = Me.Cuahsi.GetValues( _
                    .location, .VarCode, _
-                       StartDate.ToString("yyyy-MM-ddT00:00:00"), EndDate.ToString("yyyy-MM-ddT00:00:00"), "")
+                       StartDate.ToString("yyyy-MM-ddT00:00:00", System.Globalization.CultureInfo.InvariantCulture), EndDate.ToString("yyyy-MM-ddT00:00:00", System.Globalization.CultureInfo.InvariantCulture), "")
 
                 aDataSet.ReadXml(New System.IO.MemoryStream( _
-                                 New System.Text.ASCIIEncoding().GetBytes(strSeriesResponse)))
+                                 New System.Text.UTF8Encoding().GetBytes(strSeriesResponse)))
 
                 ' If either table is missing, the whole download stops and returns False.
                 ' Records already added for earlier series stay in lstData.
@@ -300,7 +300,7 @@ Public Class clsCuahsi
             End With
 
             objSeries = Me.HISCentralService.GetSeriesCatalogForBox(objBox, "", Me.SelectedNetworkIDs.ToArray, _
-                                                         Me.StartDate.ToString("MM/dd/yyyy"), Me.EndDate.ToString("MM/dd/yyyy"))
+                                                         Me.StartDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture), Me.EndDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))
 
             ' An empty catalog returns False, so GetStations also returns False and leaves its
             ' lists cleared.
