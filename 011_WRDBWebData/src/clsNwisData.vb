@@ -69,7 +69,10 @@ Partial Public Class clsNwisDv
         Dim lastlat As Double = Double.MaxValue
         Dim lastlon As Double = Double.MaxValue
         Dim lastyype As String = ""
+        If ds.Tables("site") IsNot Nothing Then
         For Each site_row As DataRow In ds.Tables("site").Rows
+            lastlat = Double.MaxValue
+            lastlon = Double.MaxValue
             ' Site information sits three levels deep: siteInfo, then siteCode and
             ' geolocation. Each variable holds the last value read at its level.
             For Each siteinfo_row As DataRow In site_row.GetChildRows("site_siteInfo")
@@ -106,6 +109,7 @@ Partial Public Class clsNwisDv
                                                                                                  "", _
                                                                                                  ""))
         Next
+        End If
         ' Agencies are rebuilt on every successful call and always hold a single USGS entry.
         dictAgencies.Clear()
         dictAgencies.Add("USGS", New clsWebProvider.clsAgency("USGS", "U.S. Geological Survey"))
@@ -295,6 +299,7 @@ Partial Public Class clsNwisDv
                                     ' and the test below drops it.
                                     LastDate = GetValue(value_row, "datetime", Date.MinValue)
                                     Dim sValue As String = GetValue(value_row, "value_text", "")
+                                    CensoringCode = ""
                                     ' A non-numeric value has its first character dropped and
                                     ' the rest parsed. For example, "<0.5" becomes 0.5. The
                                     ' censoring sign is taken from the censorCode field, not
@@ -305,7 +310,7 @@ Partial Public Class clsNwisDv
                                         ' "lt" and "nd" become "<", "gt" becomes ">", "pnq"
                                         ' becomes "P", and "nc" becomes empty.
                                         CensoringCode = CensoringCode.Replace("lt", "<").Replace("gt", ">").Replace("nc", "").Replace("nd", "<").Replace("pnq", "P")
-                                        sValue = Val(sValue.Remove(0, 1))
+                                        sValue = sValue.Remove(0, 1)
                                     End If
                                     If IsNumeric(sValue) Then
                                         lastvalue = Val(sValue)
@@ -427,7 +432,7 @@ Partial Public Class clsNwisIV
             End If
             For Each iStation As String In Me.SelectedStations
 
-                Dim stationParameters As List(Of String) = Me.SelectedParameters
+                Dim stationParameters As List(Of String) = New List(Of String)(Me.SelectedParameters)
                 ' Selecting every parameter is reduced to a single empty entry. The URL then
                 ' leaves out parameterCd, so one request per station returns all parameters.
                 If stationParameters.Count = dictParameters.Count Then '   If they've selected them all ...
@@ -498,10 +503,11 @@ Partial Public Class clsNwisIV
                                 lastQual = GetValue(value_row, "qualifiers", "")
                                 LastDate = GetValue(value_row, "datetime", Date.MinValue)
                                 Dim sValue As String = GetValue(value_row, "value_text", "")
+                                CensoringCode = ""
                                 If sValue.Length > 0 AndAlso Not IsNumeric(sValue) Then
                                     CensoringCode = GetValue(value_row, "censorCode", "")
                                     CensoringCode = CensoringCode.Replace("lt", "<").Replace("gt", ">").Replace("nc", "").Replace("nd", "<").Replace("pnq", "P")
-                                    sValue = Val(sValue.Remove(0, 1))
+                                    sValue = sValue.Remove(0, 1)
                                 End If
                                 If IsNumeric(sValue) Then
                                     lastvalue = Val(sValue)
