@@ -45,9 +45,10 @@ Public Class clsNwisQw
 
             Dim Stations As NwisQwStation.OrganizationDataType()
             Try
-                ' A service failure returns False without setting LastException.
+                ' A service failure returns False with the error in LastException.
                 Stations = NwisQWSta.getStations(StationData)
             Catch ex As Exception
+                LastException = ex
                 Return False
             End Try
             Dim Agency As NwisQwStation.OrganizationDataType
@@ -118,6 +119,11 @@ Public Class clsNwisQw
         Dim SiteAgency As String = ""
 
         For Each StationRow As DataRow In SiteResponseData.Tables("site").Rows
+            SiteCode = ""
+            SiteName = ""
+            SiteLat = Double.MaxValue
+            SiteLong = Double.MaxValue
+            SiteAgency = ""
             Dim SiteInfoRow As DataRow
             For Each SiteInfoRow In StationRow.GetChildRows("site_siteInfo")
                 SiteName = GetValue(SiteInfoRow, "siteName", "")
@@ -205,9 +211,9 @@ Public Class clsNwisQw
                     .Siteid = New String() {SelectedStations.Item(StationNumber)}
                 End With
                 Dim Results As NwisQwResult.OrganizationDataType() = NwisQWRes.getResults(StationData)
-                ' A Nothing reply ends the loop over the remaining stations, but the records
-                ' already gathered stay in lstData and the function still returns True.
-                If Results Is Nothing Then Exit For
+                ' A Nothing reply skips this station and the loop goes on with the remaining
+                ' stations; the records already gathered stay in lstData.
+                If Results Is Nothing Then Continue For
 
                 For Each Station As NwisQwResult.OrganizationDataType In Results
                     For Each activity As ActivityDataType In Station.Activity
@@ -227,9 +233,9 @@ Public Class clsNwisQw
                             Dim dtString As String = CStr(TestNull(activity.ActivityDescription.ActivityStartDate, "1/1/1900"))
                             If Not (activity.ActivityDescription.ActivityStartTime Is Nothing) Then dtString &= " " & CStr(activity.ActivityDescription.ActivityStartTime.Time)
                             CollectDateTime = CDate(dtString)
-                            ' Reformatting to "MM/dd/yyyy HH:mm" and parsing back drops seconds,
+                            ' Rebuilding the date without its seconds drops them,
                             ' so 14:35:42 is stored as 14:35.
-                            CollectDateTime = CDate(CollectDateTime.ToString("MM/dd/yyyy HH:mm"))
+                            CollectDateTime = New Date(CollectDateTime.Year, CollectDateTime.Month, CollectDateTime.Day, CollectDateTime.Hour, CollectDateTime.Minute, 0)
 
                             Dim DepthValue As String = ""
                             If Not (activity.ActivityDescription Is Nothing) AndAlso Not (activity.ActivityDescription.ActivityDepthHeightMeasure Is Nothing) Then
