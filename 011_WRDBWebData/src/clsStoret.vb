@@ -154,15 +154,15 @@ Public Class clsStoret
 
                 Dim parameterLimit As Integer = IIf(AllParameters, 0, SelectedParameters.Count - 1)
                 For pcount As Integer = 0 To parameterLimit
-                    Dim ParameterName As String = IIf(AllParameters, "", SelectedParameters(pcount))
+                    Dim ParameterName As String = If(AllParameters, "", SelectedParameters(pcount))
 
-                    ' Example: with 3 stations and 2 parameters, station index 1 reports step
-                    ' 2 of 6. A False return from SetProgress means cancel, and the results
+                    ' Example: with 3 stations and 2 parameters, station index 1 reports steps
+                    ' 2 and 3 of 6. A False return from SetProgress means cancel, and the results
                     ' gathered so far stay in lstData.
-                    If SetProgress((sta * (parameterLimit + 1)), (SelectedStations.Count * (parameterLimit + 1)), "Getting results for " & SelectedStations(sta) & IIf(ParameterName <> "", " (" & ParameterName & ")", "") & "; " & DataCount & " values so far...") = False Then Return False
+                    If SetProgress((sta * (parameterLimit + 1)) + pcount, (SelectedStations.Count * (parameterLimit + 1)), "Getting results for " & SelectedStations(sta) & IIf(ParameterName <> "", " (" & ParameterName & ")", "") & "; " & DataCount & " values so far...") = False Then Return False
                     Dim xmlFileName As String
                     With site
-                        Dim myXml As XmlNode() = StoretRes.getResults(.AgencyCode, .SiteID, "", StartDate.ToString("MM/dd/yyyy"), EndDate.ToString("MM/dd/yyyy"), "", "", "", "", ParameterName, "", profile)
+                        Dim myXml As XmlNode() = StoretRes.getResults(.AgencyCode, .SiteID, "", StartDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture), EndDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture), "", "", "", "", ParameterName, "", profile)
                         ' Every request writes to the same temp file and deletes it after
                         ' reading, so requests must run one at a time.
                         xmlFileName = System.String.Format("{0}\Storet.xml", clsProject.TempPath)
@@ -234,9 +234,9 @@ Public Class clsStoret
                     Dim AllParameters As Boolean = (dictParameters.Count = SelectedParameters.Count)
                     Dim parameterLimit As Integer = IIf(AllParameters, 0, SelectedParameters.Count - 1)
                     For pcount As Integer = 0 To parameterLimit
-                        Dim ParameterName As String = IIf(AllParameters, "", SelectedParameters(pcount))
+                        Dim ParameterName As String = If(AllParameters, "", SelectedParameters(pcount))
                         If SetProgress(pcount, parameterLimit, "Getting result count...") = False Then Return False
-                        DataCount += StoretRes.getResultCount(agencycode, sites, "", StartDate.ToString("MM/dd/yyyy"), EndDate.ToString("MM/dd/yyyy"), "", "", "", "", ParameterName, "", profile)
+                        DataCount += StoretRes.getResultCount(agencycode, sites, "", StartDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture), EndDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture), "", "", "", "", ParameterName, "", profile)
                     Next
                 End If
             Next
