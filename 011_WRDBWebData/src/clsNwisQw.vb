@@ -118,6 +118,7 @@ Public Class clsNwisQw
         Dim SiteLong As Double = Double.MaxValue
         Dim SiteAgency As String = ""
 
+        If SiteResponseData.Tables("site") IsNot Nothing Then
         For Each StationRow As DataRow In SiteResponseData.Tables("site").Rows
             SiteCode = ""
             SiteName = ""
@@ -152,6 +153,7 @@ Public Class clsNwisQw
                 dictStations.Add(CStr(SiteCode), New clsStation(SiteCode, SiteCode, SiteName, "", "USGS", "USGS", CStr(SiteLat), CStr(SiteLong), "", "", "", ""))
             End If
         Next
+        End If
 
         ' Agencies are replaced by the single USGS entry whatever the stations returned.
         dictAgencies.Clear()

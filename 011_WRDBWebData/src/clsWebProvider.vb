@@ -224,9 +224,8 @@ Public MustInherit Class clsWebProvider
 
     '--Avoids throwing exceptions when excluding columns in the data file
     Protected Function GetValue(ByVal dr As DataRow, ByVal ColumnName As String, Optional ByVal DefaultValue As String = "") As String
-        ' Only a missing column yields DefaultValue. A column that is present but holds DBNull is
-        ' not mapped to it.
-        If dr.Table.Columns.Contains(ColumnName) Then Return CStr(dr.Item(ColumnName)) Else Return DefaultValue
+        ' A missing column, or a column that is present but holds DBNull, yields DefaultValue.
+        If dr.Table.Columns.Contains(ColumnName) AndAlso Not IsDBNull(dr.Item(ColumnName)) Then Return CStr(dr.Item(ColumnName)) Else Return DefaultValue
     End Function
 
 
@@ -358,7 +357,7 @@ Public MustInherit Class clsWebProvider
             ds = New DataSet
             ' ds is replaced before downloading, so every return gives the caller a DataSet, empty
             ' if nothing was read.
-            If Not Me.DownloadWebPage(URL, sFileName) Then Return False
+            If Not Me.DownloadWebPage(URL, sFileName) Then Return DownloadNotFound
             ds.ReadXml(sFileName)
             Return True
         Catch ex As Exception
@@ -375,19 +374,23 @@ Public MustInherit Class clsWebProvider
 
     Protected Function DownloadNwisData(ByVal URL As String, ByRef FileContents As String) As Boolean
         '--Download the file from the web to a temporary file.
+        Dim sFileName As String = ""
         Try
             '--Download the contents to a temporary file
-            Dim sFileName As String = My.Computer.FileSystem.GetTempFileName
+            sFileName = My.Computer.FileSystem.GetTempFileName
             If Not Me.DownloadWebPage(URL, sFileName) Then Return False
             FileContents = My.Computer.FileSystem.ReadAllText(sFileName)
-            My.Computer.FileSystem.DeleteFile(sFileName)
             Return True
         Catch ex As Exception
             ' On any exception the caller gets an empty string rather than stale contents.
             FileContents = ""
             Return False
+        Finally
+            If sFileName <> "" Then My.Computer.FileSystem.DeleteFile(sFileName)
         End Try
     End Function
+
+    Private DownloadNotFound As Boolean = False
 
     '--Downloads a webpage to the filesystem
     Protected Function DownloadWebPage(ByVal URL As String, ByVal FileName As String) As Boolean
@@ -397,6 +400,7 @@ Public MustInherit Class clsWebProvider
 
         '--Attempt to connect to the URL.  On exception, return false because a connection could not be established and the data is not available.
 
+        DownloadNotFound = False
         Try
             Dim WebRequest As System.Net.HttpWebRequest = CType(Net.WebRequest.Create(New Uri(URL)), Net.HttpWebRequest)
             With WebRequest
@@ -405,10 +409,10 @@ Public MustInherit Class clsWebProvider
 
                 '--The server returns the website to the Response object, which is stored in the Stream and copied
                 '--to a file
-                Dim Response As Net.WebResponse = .GetResponse
+                Using Response As Net.WebResponse = .GetResponse
                 ' FileMode.Create overwrites the empty file GetTempFileName already made.
-                Dim localFile As New System.IO.FileStream(FileName, System.IO.FileMode.Create)
-                Dim responseStream As System.IO.Stream = Response.GetResponseStream
+                Using localFile As New System.IO.FileStream(FileName, System.IO.FileMode.Create)
+                Using responseStream As System.IO.Stream = Response.GetResponseStream
 
                 '--Buffer that reads/writes 1k for each loop.
                 Dim buffer(1023) As Byte
@@ -423,11 +427,15 @@ Public MustInherit Class clsWebProvider
                 Loop
                 localFile.Close()
                 responseStream.Close()
+                End Using
+                End Using
+                End Using
             End With
             Return True
         Catch ex As Net.WebException
             ' Only WebException is caught here; a malformed URL or a file error reaches the
             ' caller.
+            DownloadNotFound = TypeOf ex.Response Is Net.HttpWebResponse AndAlso CType(ex.Response, Net.HttpWebResponse).StatusCode = Net.HttpStatusCode.NotFound
             Return False
         End Try
 
