@@ -3231,6 +3231,8 @@ Public MustInherit Class clsDB
     Catch ex As Exception
       LastException = ex
       Throw New DbSqlException("Unable to add table.", ex)
+    Finally
+      IsQueryBusy = False
     End Try
 
   End Sub
