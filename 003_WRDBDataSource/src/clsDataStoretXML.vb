@@ -29,7 +29,7 @@ Public Class clsDataStoretXML
             mDataTable.Columns.Add(tColumn, GetType(System.String))
         Next
 
-        Using tFileStream As Object = New System.IO.FileStream(mFilename, IO.FileMode.Open)
+        Using tFileStream As Object = New System.IO.FileStream(mFilename, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
             Dim tread As XmlReadMode = mDataSet.ReadXml(tFileStream)
 
             If mDataSet.Tables.Count > 0 Then
