@@ -132,7 +132,7 @@ Friend Class clsSeriesProbability
     Private Sub AddPoints(ByVal dt As DataTable, ByVal zc As LineItem, ByRef min As Double, ByRef max As Double, ByRef avg As Double)
         zc.Clear()
         dt.DefaultView.Sort = "Result"
-        Dim sum As Single = 0
+        Dim sum As Double = 0
         Dim prob As Double
         ' Single extremes act as seeds for the running min and max; an empty table resets them
         ' to 0 below so the seeds never reach the stats.
@@ -184,7 +184,7 @@ Friend Class clsSeriesFlowDuration
         If _StationID <> "" And _PCode <> "" Then
             With ZedCurve
                 .Clear()
-                Dim sum As Single = 0
+                Dim sum As Double = 0
                 Dim vmin As Single = Single.MaxValue
                 Dim vmax As Single = Single.MinValue
                 Dim vals As New List(Of Double)

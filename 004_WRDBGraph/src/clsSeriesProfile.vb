@@ -50,7 +50,7 @@ Friend Class clsSeriesLongProfile : Inherits clsSeries
         If _PCode <> "" Then
             _ZedCurve.Clear()
 
-            Dim Mean As Single = 0.0, Min As Single = Single.MaxValue, Max As Single = Single.MinValue
+            Dim Mean As Double = 0.0, Min As Single = Single.MaxValue, Max As Single = Single.MinValue
             Dim minRM As Single = Single.MaxValue, maxRM As Single = Single.MinValue
             ' The window is centred on _DateTime. For example, a 60 minute window spans 30 minutes
             ' either side.
@@ -286,7 +286,7 @@ Friend Class clsSeriesDepthProfile : Inherits clsSeries
                     Case clsTable.enumTableType.CalibTarget, clsTable.enumTableType.SWLTargetVolumes
                         Exit Sub
                 End Select
-                Dim Mean As Single = 0.0, Min As Single = Single.MaxValue, Max As Single = Single.MinValue
+                Dim Mean As Double = 0.0, Min As Single = Single.MaxValue, Max As Single = Single.MinValue
                 Dim minZ As Single = Single.MaxValue, maxZ As Single = Single.MinValue
                 Dim tMin As Date = _DateTime.AddMinutes(-_TimeWindowMin(_TimeWindow) / 2)
                 ' The query reaches one minute beyond each end of the window. For example, a 60

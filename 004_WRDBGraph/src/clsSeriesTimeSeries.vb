@@ -203,7 +203,7 @@ Friend Class clsSeriesTimeSeries
                     ' _NeedsReload is cleared, so the stats text keeps its earlier value.
                     If dt_Station Is Nothing OrElse dt_Station.Rows.Count = 0 Then Exit Sub
 
-                    Dim _AvgValue As Single, minVal As Single = Single.MaxValue, maxVal As Single = Single.MinValue
+                    Dim _AvgValue As Double, minVal As Single = Single.MaxValue, maxVal As Single = Single.MinValue
                     Dim dt As DateTime
                     ' Sorting by date is needed for bars, which start at the previous row, and
                     ' for reading the first and last dates from the ends of the curve.

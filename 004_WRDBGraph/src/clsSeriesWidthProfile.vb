@@ -68,7 +68,7 @@ Friend Class clsSeriesWidthProfile
 
             Dim dblY As Double
             'loop once to get min/max values
-            Dim sum As Single = 0.0!
+            Dim sum As Double = 0.0
             Dim minY As Single = Single.MaxValue
             Dim maxY As Single = Single.MinValue
             Dim minX As Single = Single.MaxValue
