@@ -141,7 +141,7 @@ Partial Public Class frmGraph
 								.NoteBorder = ini.GetKeyText(strSectionName, "NoteBorder", True)
 								LoadFont(.NoteFont, ini, strSectionName, "Note", False)
 
-								.FillColor = Color.FromName(ini.GetKeyText(strSectionName, "BackgroundColor", SystemColors.Info.Name))
+								.FillColor = ColorFromName(ini.GetKeyText(strSectionName, "BackgroundColor", SystemColors.Info.Name))
 								.ZoomOption = ini.GetKeyText(strSectionName, "ZoomOption", 4)
 								.ScrollBars = ini.GetKeyText(strSectionName, "ScrollBars", False)
 								.ShowPoints = ini.GetKeyText(strSectionName, "ShowPoints", True)
@@ -159,15 +159,15 @@ Partial Public Class frmGraph
 										Dim Series As New clsSeriesTimeSeries(._Zed)
 										With Series
 											.SmoothCurve = ini.GetKeyText(strSectionName, "SmoothCurve", False)
-											.LineColor = Color.FromName(ini.GetKeyText(strSectionName, "LineColor", .LineColor.Name))
+											.LineColor = ColorFromName(ini.GetKeyText(strSectionName, "LineColor", .LineColor.Name))
 											.LineType = ini.GetKeyText(strSectionName, "LineType", 0)
 											.LineWidth = ini.GetKeyText(strSectionName, "LineWidth", 1)
 
 											.SymbolFill = ini.GetKeyText(strSectionName, "SymbolFill", False)
 											.SymbolType = ini.GetKeyText(strSectionName, "SymbolType", .SymbolType)
-											.SymbolBorderColor = Color.FromName(ini.GetKeyText(strSectionName, _
+											.SymbolBorderColor = ColorFromName(ini.GetKeyText(strSectionName, _
 												"SymbolBorderColor", .LineColor.Name))
-											.SymbolFillColor = Color.FromName(ini.GetKeyText(strSectionName, _
+											.SymbolFillColor = ColorFromName(ini.GetKeyText(strSectionName, _
 												"SymbolFillColor", .LineColor.Name))
 											.SymbolSize = ini.GetKeyText(strSectionName, "SymbolSize", 6)
 
@@ -651,7 +651,7 @@ TryAgain:
 							.NoteBorder = ini.GetKeyText(strSectionName, "NoteBorder", True)
 							LoadFont(.NoteFont, ini, strSectionName, "Note", True)
 
-							.FillColor = Color.FromName(ini.GetKeyText(strSectionName, "BackgroundColor", SystemColors.Info.Name))
+							.FillColor = ColorFromName(ini.GetKeyText(strSectionName, "BackgroundColor", SystemColors.Info.Name))
 							.ZoomOption = ini.GetKeyText(strSectionName, "ZoomOption", 4)
 							.ScrollBars = ini.GetKeyText(strSectionName, "ScrollBars", False)
 							.ShowPoints = ini.GetKeyText(strSectionName, "ShowPoints", True)
@@ -777,15 +777,15 @@ TryAgain:
 										.XAxis = ini.GetKeyText(strSectionName, "XAxis", 0)
 
 										.SmoothCurve = ini.GetKeyText(strSectionName, "SmoothCurve", False)
-										.LineColor = Color.FromName(ini.GetKeyText(strSectionName, "LineColor", .LineColor.Name))
+										.LineColor = ColorFromName(ini.GetKeyText(strSectionName, "LineColor", .LineColor.Name))
 										.LineType = ini.GetKeyText(strSectionName, "LineType", 0)
 										.LineWidth = ini.GetKeyText(strSectionName, "LineWidth", 1)
 
 										.SymbolFill = ini.GetKeyText(strSectionName, "SymbolFill", False)
 										.SymbolType = ini.GetKeyText(strSectionName, "SymbolType", .SymbolType)
-										.SymbolBorderColor = Color.FromName(ini.GetKeyText(strSectionName, _
+										.SymbolBorderColor = ColorFromName(ini.GetKeyText(strSectionName, _
 											"SymbolBorderColor", .SymbolBorderColor.Name))
-										.SymbolFillColor = Color.FromName(ini.GetKeyText(strSectionName, _
+										.SymbolFillColor = ColorFromName(ini.GetKeyText(strSectionName, _
 											"SymbolFillColor", .SymbolFillColor.Name))
 										.SymbolSize = ini.GetKeyText(strSectionName, "SymbolSize", 6)
 										.Visible = ini.GetKeyText(strSectionName, "Visible", "True")
@@ -840,15 +840,15 @@ TryAgain:
 													.XAxis = ini.GetKeyText(strSectionName, "XAxis", 0)
 
 													.SmoothCurve = ini.GetKeyText(strSectionName, "SmoothCurve", False)
-													.LineColor = Color.FromName(ini.GetKeyText(strSectionName, "LineColor", .LineColor.Name))
+													.LineColor = ColorFromName(ini.GetKeyText(strSectionName, "LineColor", .LineColor.Name))
 													.LineType = ini.GetKeyText(strSectionName, "LineType", 0)
 													.LineWidth = ini.GetKeyText(strSectionName, "LineWidth", 1)
 
 													.SymbolFill = ini.GetKeyText(strSectionName, "SymbolFill", False)
 													.SymbolType = ini.GetKeyText(strSectionName, "SymbolType", .SymbolType)
-													.SymbolBorderColor = Color.FromName(ini.GetKeyText(strSectionName, _
+													.SymbolBorderColor = ColorFromName(ini.GetKeyText(strSectionName, _
 														"SymbolBorderColor", .SymbolBorderColor.Name))
-													.SymbolFillColor = Color.FromName(ini.GetKeyText(strSectionName, _
+													.SymbolFillColor = ColorFromName(ini.GetKeyText(strSectionName, _
 														"SymbolFillColor", .SymbolFillColor.Name))
 													.SymbolSize = ini.GetKeyText(strSectionName, "SymbolSize", 6)
 													.Visible = ini.GetKeyText(strSectionName, "Visible", "True")
@@ -951,7 +951,7 @@ TryAgain:
 							Dim dblY1 As Double = ini.GetKeyText(strSectionName, "Y1")
 							Dim dblX2 As Double = ini.GetKeyText(strSectionName, "X2")
 							Dim dblY2 As Double = ini.GetKeyText(strSectionName, "Y2")
-							Dim objColor As Color = Color.FromName(ini.GetKeyText(strSectionName, "Color", "Black"))
+							Dim objColor As Color = ColorFromName(ini.GetKeyText(strSectionName, "Color", "Black"))
 							Dim GraphObjs As GraphObjList = GraphTab.Zed.GraphPane.GraphObjList
 							Dim GraphObj As GraphObj = Nothing
 							Select Case strType.ToUpper
