@@ -560,9 +560,9 @@ Partial Public Class frmGraph
         Dim PrintedImage As Image
         Dim CurFontFactor As Double
 
-        With Me.CreateGraphics()
-            drawingScale = CInt(.DpiX)
-        End With
+        Using ScreenGraphics As Graphics = Me.CreateGraphics()
+            drawingScale = CInt(ScreenGraphics.DpiX)
+        End Using
         printingScale = CInt(g.DpiX)
         PageSetup = PrintDoc.DefaultPageSettings
 

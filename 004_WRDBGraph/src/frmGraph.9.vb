@@ -407,7 +407,10 @@ Partial Public Class frmGraph
     Private Sub RenderGraphPane(ByVal Html As String, ByVal BaseDimension As Double, ByVal PrintWidth As Double, _
         ByVal PrintHeight As Double, ByVal XOffset As Double, ByVal YOffset As Double, ByVal Resolution As Integer, ByVal g As Graphics)
 
-        Dim Pixel As Integer = CType(Me.CreateGraphics().DpiX, Integer)
+        Dim Pixel As Integer
+        Using gMe As Graphics = Me.CreateGraphics()
+            Pixel = CType(gMe.DpiX, Integer)
+        End Using
         Dim WB As New WebBrowser
 
 
