@@ -277,9 +277,9 @@ Public Class CollapsibleSplitter
                     currentState = SplitterState.Collapsed
                     Me.Invalidate()
                 Else
-                    ' Moves one step toward the collapsing edge, clamped to 0..Width; for example,
+                    ' Moves one step toward the collapsing edge, clamped to 0..Width (Height when horizontal); for example,
                     ' distance 10 with step 20 on Panel1 gives 0, and the next tick stops.
-                    Me.SplitterDistance = Math.Max(0, Math.Min(Me.Width, Me.SplitterDistance + (m_animationStep * IIf(CollapsedDistance() = 0, -1, 1))))
+                    Me.SplitterDistance = Math.Max(0, Math.Min(If(Me.Orientation = Orientation.Horizontal, Me.Height, Me.Width), Me.SplitterDistance + (m_animationStep * IIf(CollapsedDistance() = 0, -1, 1))))
                 End If
                 'expand
             Case SplitterState.Expanding
@@ -290,7 +290,7 @@ Public Class CollapsibleSplitter
                     currentState = SplitterState.Expanded
                     Me.Invalidate()
                 Else
-                    Me.SplitterDistance = System.Math.Max(0, Math.Min(Me.Width, Me.SplitterDistance + (m_animationStep * IIf(CollapsedDistance() = 0, 1, -1))))
+                    Me.SplitterDistance = System.Math.Max(0, Math.Min(If(Me.Orientation = Orientation.Horizontal, Me.Height, Me.Width), Me.SplitterDistance + (m_animationStep * IIf(CollapsedDistance() = 0, 1, -1))))
                 End If
         End Select
         'do the magic! making the form responsive even from inside the working event
