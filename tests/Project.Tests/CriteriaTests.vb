@@ -9,7 +9,8 @@ Public Class CriteriaTests
 
     ''' <summary>
     ''' Project with data for S1/TP and S1/DO; PCodes TP (limit 0.2, 0-1) and DO (limit 0.5, 5-99);
-    ''' RCode "&lt;" (non-detect result, multiplier 0.5); a Criteria row for station S1, TP: 0.01-0.1, group "Trout".
+    ''' RCode "&lt;" (non-detect result, multiplier 0.5); Criteria rows for station S1, TP: 0.01-0.1, group "Trout", and for July
+    ''' at the same priority 0.02-0.08, group "Warm".
     ''' </summary>
     Private Shared Function NewCriteria() As clsCriteria
         Dim dir As String = Path.Combine(Path.GetTempPath, "wrdbcrit_" & Guid.NewGuid.ToString("N"))
@@ -29,6 +30,17 @@ Public Class CriteriaTests
             .CreateTable("Criteria", st.Concat({"PCode", "Month_List", "CritGroup", "Priority", "Min_Criteria", "Max_Criteria"}).ToArray,
                          Array.ConvertAll(st, Function(x) S).Concat({S, S, S, D, D, D}).ToArray)
             .ExecuteNonQuery("INSERT INTO Criteria (Station_ID, PCode, Month_List, CritGroup, Priority, Min_Criteria, Max_Criteria) VALUES ('S1', 'TP', '', 'Trout', 1, 0.01, 0.1)")
+            .Connection.Open()
+            Using cmd As Common.DbCommand = .Connection.CreateCommand()
+                cmd.CommandText = "INSERT INTO Criteria (Station_ID, PCode, Month_List, CritGroup, Priority, Min_Criteria, Max_Criteria) VALUES (?, ?, ?, ?, ?, ?, ?)"
+                For Each v As Object In {"S1", "TP", "7", "Warm", 1, 0.02, 0.08}
+                    Dim prm As Common.DbParameter = cmd.CreateParameter()
+                    prm.Value = v
+                    cmd.Parameters.Add(prm)
+                Next
+                cmd.ExecuteNonQuery()
+            End Using
+            .Connection.Close()
         End With
         Dim dt As New clsDataTable(prj, "Data")
         dt.InsertRecordFast(New clsDataRecord("S1", #5/1/2020#, "TP", 0.05, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing))
@@ -45,6 +57,10 @@ Public Class CriteriaTests
             Assert.Equal(0.01, min)
             Assert.Equal(0.1, max)
             Assert.Equal("Trout", group)
+            ' In July the month's row comes before the year-round row of the same priority
+            Assert.True(crit.TryGetCriteria("S1", "TP", #7/1/2020#, "", result, min, max, group))
+            Assert.Equal("Warm", group)
+            Assert.Equal(0.08, max)
             ' Without a Criteria row the PCode's own range applies
             Assert.True(crit.TryGetCriteria("S1", "DO", #5/1/2020#, "", result, min, max, group))
             Assert.Equal(5.0, min)
