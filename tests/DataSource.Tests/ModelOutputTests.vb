@@ -104,6 +104,9 @@ Public Class ModelOutputTests
         Assert.Equal(1, dt.Rows.Count)
         Assert.Equal(#2/1/2001 1:00:00 AM#, dt.Rows(0)("Date_Time"))
         Assert.Equal(14.0F, dt.Rows(0)("Result"))
+        'a station file of one record ends on that record
+        d.ActiveStationID = "102"
+        Assert.Equal(#2/1/2001 1:00:00 AM#, d.MaxDate)
         d.Close()
     End Sub
 
