@@ -5,10 +5,10 @@ Imports Xunit
 Public Class ModelOutputTests
 
     ''' <summary>Two segments, two variables, three hourly times; value = 100*t + 10*s + v.</summary>
-    Private Shared Function WriteBMD(ByVal InRam As Boolean) As String
+    Private Shared Function WriteBMD(ByVal InRam As Boolean, Optional ByVal DOName As String = "DO") As String
         Dim f As String = Path.ChangeExtension(TextReaderTests.NewFile("model.tmp"), ".bmd")
         Dim b As New clsBMD(f, True, 2000, InRam, 3, 2, 2)
-        b.VarName(0) = "DO" : b.VarUnits(0) = "mg/L"
+        b.VarName(0) = DOName : b.VarUnits(0) = "mg/L"
         b.VarName(1) = "TEMP" : b.VarUnits(1) = ""
         b.SegmentName(0) = "Seg1" : b.SegmentName(1) = "Seg2"
         For t As Integer = 0 To 2
@@ -63,6 +63,11 @@ Public Class ModelOutputTests
         Assert.Equal(110.0F, dt.Rows(0)("Result"))
         Assert.Equal(200.0F, dt.Rows(3)("Result"))
         d.Close()
+        'a name longer than its 18 characters is cut, and its units and the records after it stay in place
+        b = New clsBMD(WriteBMD(True, "DISSOLVED_OXYGEN_CONC"), False)
+        Assert.Equal({"DISSOLVED_OXYGEN_C", "mg/L", "TEMP"}, {b.VarName(0), b.VarUnits(0), b.VarName(1)})
+        Assert.Equal(211.0F, b.Conc("TEMP", "Seg2", 2))
+        b.Close()
     End Sub
 
     <Fact>
