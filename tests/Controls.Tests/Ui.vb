@@ -32,7 +32,7 @@ Friend Class DialogDriver
         For Each f As Form In Application.OpenForms
             If f.Visible AndAlso f.Modal Then top = f
         Next
-        If top Is Nothing Then Exit Sub
+        If top Is Nothing OrElse Loading(top) Then Exit Sub
         Dim txt = top.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         If txt IsNot Nothing Then Messages.Add(CStr(txt.GetValue(top)))
         If Steps.Count > 0 AndAlso Steps.Peek()(top) Then
@@ -41,6 +41,12 @@ Friend Class DialogDriver
             top.DialogResult = DialogResult.OK      ' an unexpected message box: note it and go on
         End If
     End Sub
+
+    ''' <summary>True while the form's own Load handler runs: Mono shows a modal form before its Load, and a DoEvents there
+    ''' runs this timer, so a step waits until Load has filled the form.</summary>
+    Friend Shared Function Loading(ByVal f As Form) As Boolean
+        Return New StackTrace().GetFrames().Any(Function(fr) fr.GetMethod().DeclaringType Is f.GetType() AndAlso fr.GetMethod().Name.EndsWith("_Load"))
+    End Function
 
     ''' <summary>An InputBox: type the answer and press OK.</summary>
     Friend Shared Function Input(ByVal answer As String) As Func(Of Form, Boolean)

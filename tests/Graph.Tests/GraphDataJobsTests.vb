@@ -74,6 +74,7 @@ Public Class GraphDataJobsTests
             For Each f As Form In Application.OpenForms
                 If f.Visible AndAlso f.Modal Then top = f
             Next
+            If top IsNot Nothing AndAlso DialogDriver.Loading(top) Then Exit Sub
             Busy = True
             Try
                 If top IsNot Nothing AndAlso Steps.Count > 0 AndAlso Steps.Peek()(top) Then

@@ -56,7 +56,7 @@ Public Class GraphProjectJobsTests
         Dim tmr As New Timer With {.Interval = 150}
         AddHandler tmr.Tick, Sub()
                                  Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.Modal)
-                                 If top Is Nothing OrElse q.Count = 0 Then Exit Sub
+                                 If top Is Nothing OrElse q.Count = 0 OrElse DialogDriver.Loading(top) Then Exit Sub
                                  Dim s = q.Dequeue
                                  If Not s(top) Then q = New Queue(Of Func(Of Form, Boolean))({s}.Concat(q))
                              End Sub
