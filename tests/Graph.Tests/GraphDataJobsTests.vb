@@ -172,12 +172,12 @@ Public Class GraphDataJobsTests
     End Sub
 
 
-    ''' <summary>model.bmd: DO and River Mile at Seg1 (RM 10) and Seg2 (RM 5), two hourly times; DO = 6 + t + s.</summary>
-    Private Shared Function MakeBMD() As String
+    ''' <summary>model.bmd: DO and River Mile (or, without it, TEMP) at Seg1 (RM 10) and Seg2 (RM 5), two hourly times; DO = 6 + t + s.</summary>
+    Private Shared Function MakeBMD(Optional ByVal WithRiverMile As Boolean = True) As String
         Dim fn As String = Path.ChangeExtension(MakeCsv(), ".bmd")
         Dim b As New WRDB.DataSource.clsBMD(fn, True, 2020, True, 2, 2, 2)
         b.VarName(0) = "DO" : b.VarUnits(0) = "mg/L"
-        b.VarName(1) = "River Mile" : b.VarUnits(1) = "mi"
+        b.VarName(1) = If(WithRiverMile, "River Mile", "TEMP") : b.VarUnits(1) = "mi"
         b.SegmentName(0) = "Seg1" : b.SegmentName(1) = "Seg2"
         For t As Integer = 0 To 1
             b.Time(t) = #1/1/2020#.AddHours(t)
@@ -209,6 +209,16 @@ Public Class GraphDataJobsTests
             Dim Max As Double = ActiveGraphTab.Zed.GraphPane.XAxis.Scale.Max
             f.mnuGraphRMileRange.DropDownItems(4).PerformClick() '5 miles
             Assert.Equal(Max - 5, ActiveGraphTab.Zed.GraphPane.XAxis.Scale.Min)
+        Finally
+            CloseGraph(f)
+        End Try
+        'a model file without river miles: all branches are drawn by segment number
+        tbl = New clsTable("", True)
+        Assert.True(tbl.CreateBMDTable(MakeBMD(False)))
+        f = ShowGraph(tbl)
+        Try
+            Assert.True(f.ChangeGraphType(enumGraphType.LongProfile))
+            Assert.Equal("(1,7) (2,8)", Pts(AddSeries(tbl, "All Branches", "DO", #1/1/2020 1:00:00 AM#).ZedCurve))
         Finally
             CloseGraph(f)
         End Try
@@ -385,6 +395,11 @@ Public Class GraphDataJobsTests
             Dim Notes As String = String.Join("|", ActiveGraphTab.Zed.GraphPane.GraphObjList.OfType(Of ZedGraph.TextObj).Select(Function(t) t.Text))
             Assert.Contains("Count: 4", Notes)
             Assert.Contains("Mean Value: 6.625", Notes)
+            'drawn as bars, each value four points: the same statistics
+            ActiveGraphTab.Series(0).LineType = clsSeries.enumLineType.Bars
+            ActiveGraphTab.Series(0).GetData()
+            Assert.Contains("Count: 4", ActiveGraphTab.Series(0).StatsText)
+            Assert.Contains("Mean Value: 6.625", ActiveGraphTab.Series(0).StatsText)
         Finally
             StatsForm = Nothing
             CloseGraph(f)
