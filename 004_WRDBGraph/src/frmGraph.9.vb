@@ -25,32 +25,32 @@ Partial Public Class frmGraph
             Dim sbAllTabs As Boolean
 
             Dim Width, Height As Double
-            Dim NewwThumb As New frmImage
+            Dim ImageDialog As New frmImage
 
 
-            NewwThumb.cboLayout.Text = ActiveLayoutName
+            ImageDialog.cboLayout.Text = ActiveLayoutName
 
-            If NewwThumb.ShowDialog(GraphForm) = Windows.Forms.DialogResult.OK Then
-                Resize = NewwThumb.chkResize.Checked
-                Resolution = CInt(Val(NewwThumb.txtResolution.Text))
-                Format = CType(NewwThumb.cboFormat.SelectedIndex, frmImage.enumFormat)
+            If ImageDialog.ShowDialog(GraphForm) = Windows.Forms.DialogResult.OK Then
+                Resize = ImageDialog.chkResize.Checked
+                Resolution = CInt(Val(ImageDialog.txtResolution.Text))
+                Format = CType(ImageDialog.cboFormat.SelectedIndex, frmImage.enumFormat)
                 ' These settings are saved as soon as the dialog is accepted, even if the export
                 ' later stops.
                 SaveSetting("WRDBGRAPH", "SendToImage", "Resize", CStr(Resize))
                 SaveSetting("WRDBGRAPH", "SendToImage", "Resolution", CStr(Resolution))
                 SaveSetting("WRDBGRAPH", "SendToImage", "Format", CStr(Format))
 
-                Width = Val(NewwThumb.txtWidth.Text)
-                Height = Val(NewwThumb.txtHeight.Text)
-                LayoutName = NewwThumb.cboLayout.Text
-                sbAllTabs = NewwThumb.chkAllGraphs.Checked
-                NewwThumb.Dispose()
+                Width = Val(ImageDialog.txtWidth.Text)
+                Height = Val(ImageDialog.txtHeight.Text)
+                LayoutName = ImageDialog.cboLayout.Text
+                sbAllTabs = ImageDialog.chkAllGraphs.Checked
+                ImageDialog.Dispose()
             Else
-                NewwThumb.Dispose()
+                ImageDialog.Dispose()
                 Exit Sub
 
             End If
-            NewwThumb = Nothing
+            ImageDialog = Nothing
 
             'Create/get layout
             Dim NewLayout As clsLayout = Nothing
