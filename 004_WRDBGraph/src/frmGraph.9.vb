@@ -229,16 +229,16 @@ Partial Public Class frmGraph
                         If ExpertMode And Not FirstImage Then
                             Img.Save(sFile, FileImageType)
                         Else
-                            Dim SavageDialog As New SaveFileDialog
-                            SavageDialog.AddExtension = True
-                            SavageDialog.InitialDirectory = CType(GetSetting("WRDBGRAPH", "SendToImage", "Directory", AppDataPath), String)
-                            SavageDialog.FileName = sFile
-                            SavageDialog.Filter = "JPEG|*.jpg|BMP|*.bmp|GIF|*.gif|PNG|*.png|TIFF|*.tif"
-                            SavageDialog.FileName = sFile
+                            Dim SaveImageDialog As New SaveFileDialog
+                            SaveImageDialog.AddExtension = True
+                            SaveImageDialog.InitialDirectory = CType(GetSetting("WRDBGRAPH", "SendToImage", "Directory", AppDataPath), String)
+                            SaveImageDialog.FileName = sFile
+                            SaveImageDialog.Filter = "JPEG|*.jpg|BMP|*.bmp|GIF|*.gif|PNG|*.png|TIFF|*.tif"
+                            SaveImageDialog.FileName = sFile
 
-                            If SavageDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                            If SaveImageDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
-                                Dim ext As String = (System.IO.Path.GetExtension(SavageDialog.FileName).ToUpper)
+                                Dim ext As String = (System.IO.Path.GetExtension(SaveImageDialog.FileName).ToUpper)
                                 ' An extension outside this list keeps the JPEG format but still
                                 ' uses the typed name.
                                 Select Case ext
@@ -254,7 +254,7 @@ Partial Public Class frmGraph
                                         FileImageType = Imaging.ImageFormat.Tiff
                                 End Select
 
-                                sFile = SavageDialog.FileName
+                                sFile = SaveImageDialog.FileName
                                 Img.Save(sFile, FileImageType)
 
                                 SaveSetting("WRDBGRAPH", "SendToImage", "Directory", System.IO.Path.GetDirectoryName(sFile))
@@ -262,12 +262,12 @@ Partial Public Class frmGraph
                             Else
                                 ' Cancelling ends the whole export, including any pages still to
                                 ' come.
-                                SavageDialog.Dispose()
+                                SaveImageDialog.Dispose()
                                 Exit Sub
 
                             End If
-                            SavageDialog.Dispose()
-                            SavageDialog = Nothing
+                            SaveImageDialog.Dispose()
+                            SaveImageDialog = Nothing
 
                         End If
 
