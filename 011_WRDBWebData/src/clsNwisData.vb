@@ -68,7 +68,7 @@ Partial Public Class clsNwisDv
         ' is present, and a missing latitude or longitude field reads as 0.
         Dim lastlat As Double = Double.MaxValue
         Dim lastlon As Double = Double.MaxValue
-        Dim lastyype As String = ""
+        Dim lastNetwork As String = ""
         If ds.Tables("site") IsNot Nothing Then
         For Each site_row As DataRow In ds.Tables("site").Rows
             lastlat = Double.MaxValue
@@ -78,7 +78,7 @@ Partial Public Class clsNwisDv
             For Each siteinfo_row As DataRow In site_row.GetChildRows("site_siteInfo")
                 StationName = GetValue(siteinfo_row, "siteName", "")
                 For Each sitecode_row As DataRow In siteinfo_row.GetChildRows("siteInfo_siteCode")
-                    lastyype = GetValue(sitecode_row, "network", "")
+                    lastNetwork = GetValue(sitecode_row, "network", "")
                     lastSiteNo = GetValue(sitecode_row, "sitecode_text", "")
                 Next
                 For Each geolocation_row As DataRow In siteinfo_row.GetChildRows("siteInfo_geolocation")
@@ -92,7 +92,7 @@ Partial Public Class clsNwisDv
             Next
             ' The key is network:sitecode. When a site has several siteCode rows, only the
             ' last one read builds the key.
-            lastSiteNo = lastyype & ":" & lastSiteNo
+            lastSiteNo = lastNetwork & ":" & lastSiteNo
             ' Duplicate keys are skipped, so the first site returned for a code is the one
             ' kept.
             If Not dictStations.ContainsKey(lastSiteNo) Then dictStations.Add(lastSiteNo, _
