@@ -20,6 +20,14 @@ Namespace Global.WRDB
         Return Value
     End Function
 
+    ''' <summary>The colour saved under its Color.Name: a named colour, or one without a name by its ARGB hex</summary>
+    Public Function ColorFromName(ByVal Name As String) As Color
+        Dim c As Color = Color.FromName(Name)
+        Dim argb As Integer
+        If Not c.IsKnownColor AndAlso Integer.TryParse(Name, NumberStyles.HexNumber, CultureInfo.InvariantCulture, argb) Then c = Color.FromArgb(argb)
+        Return c
+    End Function
+
     Public Function FormatSQL(ByVal Sql As String) As String
         ' Only uppercase keywords with single spaces on both sides match.
         Return Sql.Replace(" FROM ", vbCrLf & "  FROM ").Replace(" WHERE ", vbCrLf & "  WHERE ").Replace(" AND ", vbCrLf & "    AND ").Replace(" ORDER ", vbCrLf & "  ORDER " _

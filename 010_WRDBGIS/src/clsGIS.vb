@@ -219,10 +219,7 @@ Public Class clsLayerPoint : Inherits clsLayer
         With IniFile
 
             'load settings
-            Dim cs As String = .GetKey("Layer_" & LayerNum, Project.clsWRDBIniFile.enumKey.keyMapLayerPointColor, "Unknown")
-            Dim clr As Color = Color.FromName(cs)
-            Dim argb As Integer
-            If Not clr.IsKnownColor AndAlso Integer.TryParse(cs, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then clr = Color.FromArgb(argb)
+            Dim clr As Color = ColorFromName(.GetKey("Layer_" & LayerNum, Project.clsWRDBIniFile.enumKey.keyMapLayerPointColor, "Unknown"))
             If clr.IsKnownColor OrElse clr.A <> 0 Then PointColor = clr
             PointSize = .GetKey("Layer_" & LayerNum, Project.clsWRDBIniFile.enumKey.keyMapLayerPointSize, "10")
             ' A point symbolizer with the ellipse shape is built before the saved type is read.

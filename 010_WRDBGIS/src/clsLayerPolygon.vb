@@ -25,11 +25,7 @@ Public Class clsLayerPolygon
         With IniFile
             ' FillColor must be loaded before Filled, because setting Filled to True reapplies
             ' PreviousColor, which the FillColor setter has just set to the loaded color.
-            Dim cs As String = .GetKey("Layer_" & LayerNum, WRDB.Project.clsWRDBIniFile.enumKey.LayerFillColor, "White")
-            Dim c As Color = Color.FromName(cs)
-            Dim argb As Integer
-            If Not c.IsKnownColor AndAlso Integer.TryParse(cs, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then c = Color.FromArgb(argb)
-            FillColor = c
+            FillColor = ColorFromName(.GetKey("Layer_" & LayerNum, WRDB.Project.clsWRDBIniFile.enumKey.LayerFillColor, "White"))
             ' The ini text is converted implicitly, so "True"/"False" and "1" are expected; text
             ' that cannot be converted throws.
             Filled = .GetKey("Layer_" & LayerNum, WRDB.Project.clsWRDBIniFile.enumKey.LayerFillFilled, "True")

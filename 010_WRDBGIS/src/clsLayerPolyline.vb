@@ -20,11 +20,7 @@ Public Class clsLayerPolyline
             ' Color, width and pattern are applied one after another. Each setter builds its
             ' stroke from the other two current values, so every step keeps what the earlier steps
             ' set.
-            Dim cs As String = .GetKey("Layer_" & LayerNum, WRDB.Project.clsWRDBIniFile.enumKey.LayerColor, "Black")
-            Dim c As Color = Color.FromName(cs)
-            Dim argb As Integer
-            If Not c.IsKnownColor AndAlso Integer.TryParse(cs, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, argb) Then c = Color.FromArgb(argb)
-            LineColor = c
+            LineColor = ColorFromName(.GetKey("Layer_" & LayerNum, WRDB.Project.clsWRDBIniFile.enumKey.LayerColor, "Black"))
             ' The stored text is converted implicitly; a missing key gives width 0.
             LineWidth = .GetKey("Layer_" & LayerNum, WRDB.Project.clsWRDBIniFile.enumKey.LayerLineWidth, "0")
             LinePattern = Drawing.Drawing2D.DashStyle.Solid
@@ -38,7 +34,7 @@ Public Class clsLayerPolyline
     Friend Overrides Sub Save(ByVal IniFile As WRDB.Project.clsWRDBIniFile, ByVal LayerNum As Integer)
         MyBase.Save(IniFile, LayerNum)
         With IniFile
-            ' Colors are stored by Color.Name and read back with Color.FromName, or as ARGB hex
+            ' Colors are stored by Color.Name and read back with ColorFromName, or as ARGB hex
             ' when the name is not a known color.
             .SetKey("Layer_" & LayerNum, WRDB.Project.clsWRDBIniFile.enumKey.LayerColor, LineColor.Name)
             .SetKey("Layer_" & LayerNum, WRDB.Project.clsWRDBIniFile.enumKey.LayerLineWidth, LineWidth.ToString)
