@@ -180,9 +180,6 @@ Friend Class clsSeriesLongProfile : Inherits clsSeries
             Q25 = lst(0)
             Q75 = lst(0)
             Exit Sub
-        ElseIf lst.Count Mod 4 = 0 Then
-            Q25 = lst(Math.Floor((lst.Count - 1) / 4.0)) + (lst(Math.Ceiling((lst.Count - 1) / 4.0)) - lst(Math.Floor((lst.Count - 1) / 4.0))) * ((lst.Count - 1) / 4.0 - Math.Floor((lst.Count - 1) / 4.0))
-            Q75 = lst(Math.Floor((lst.Count - 1) * 3 / 4.0)) + (lst(Math.Ceiling((lst.Count - 1) * 3 / 4.0)) - lst(Math.Floor((lst.Count - 1) * 3 / 4.0))) * ((lst.Count - 1) * 3 / 4.0 - Math.Floor((lst.Count - 1) * 3 / 4.0))
         Else
             Dim i As Double
             Dim fl, fh As Integer
