@@ -143,7 +143,10 @@ Public Class clsDataOleDB
 
     Public Overrides Sub Rewind()
         MyBase.Rewind()
-        ActiveTable = MyBase.ActiveTable
+        ' The stored name is bracketed; it is cleared so the setter opens the table's reader again.
+        Dim Name As String = RemoveBrackets(MyBase.ActiveTable)
+        mActiveTable = ""
+        ActiveTable = Name
     End Sub
 
     Public Overrides Property ActiveTable() As String
@@ -264,7 +267,7 @@ Public Class clsDataOleDB
             ' Unlike the table-wide list, this PCode list is limited to the station and left
             ' unsorted.
             While Not DataReader Is Nothing And DataReader.Read()
-                mPCodes.Add(CStr(DataReader.GetValue(0)))
+                If Not DataReader.IsDBNull(0) Then mPCodes.Add(CStr(DataReader.GetValue(0)))
             End While
             DataReader.Close()
             cmd.Dispose()
@@ -304,6 +307,9 @@ Public Class clsDataOleDB
 
         Dim cTable As DataTable = SetupDataTable(clsData.enumDataTableColumns.Station_Result)
 
+        ' The connection holds one open reader at a time, and Read closes it at the end of the rows.
+        If mDataReader IsNot Nothing AndAlso Not mDataReader.IsClosed Then mDataReader.Close()
+        If mConnection.State = ConnectionState.Closed Then mConnection.Open()
         Dim lCommand As New OleDbCommand()
         lCommand.Connection = mConnection
         ' The PCODE/RESULT query wins whenever both columns exist, even if a column named PCode
@@ -337,7 +343,7 @@ Public Class clsDataOleDB
 
     Public Overrides Sub Close()
         MyBase.Close()
-        mDataReader.Close()
+        If mDataReader IsNot Nothing Then mDataReader.Close()
         mConnection.Close()
     End Sub
 
