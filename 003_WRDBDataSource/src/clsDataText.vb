@@ -57,6 +57,7 @@ Public Class clsDataText
             mDelimiters = _Delimiters
             mHasHeaders = _HasHeaders
             mIsTabular = _IsTabular
+            mIsCSV = False
 
             If Not sr Is Nothing Then
                 sr.Close()
@@ -390,7 +391,9 @@ Public Class clsDataText
                     Exit For
                 End If
             Next
-            ' e2 is the character before the next line break. If none is found, it stays 0.
+            ' e2 is the character before the next line break. If none is found, it is the buffer's
+            ' last character.
+            e2 = .RawData.Length - 1
             For i As Integer = s To .RawData.Length - 1
                 If .RawData.Substring(i, 1) = vbCr Or .RawData.Substring(i, 1) = vbLf Then
                     e2 = i - 1

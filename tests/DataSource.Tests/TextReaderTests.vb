@@ -112,4 +112,29 @@ Public Class TextReaderTests
         d.Close()
     End Sub
 
+    <Fact>
+    Public Sub ReopenWithSeveralDelimitersAfterOne()
+        Dim f As String = NewFile("re.dat", "Station_ID;Date_Time|Result", "A;03/01/2019 12:00|7.2")
+        Dim d As New clsDataText
+        d.Initialize(f, ",", True, True)
+        d.Reopen(";|", True)
+        Assert.Equal(3, d.FieldNames.Count)
+        Assert.True(d.Read())
+        Assert.Equal("7.2", d(2))
+        d.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CsvParseErrorOnLastLineIsReported()
+        Dim f As String = NewFile("bad.csv", "Station_ID,Note")
+        IO.File.AppendAllText(f, "A,""two" & vbLf & "lines"",extra")
+        Using dlg As New DialogDriver()
+            Dim d As New clsDataText
+            d.Initialize(f, ",", True, True)
+            Assert.False(d.Read())
+            d.Close()
+            Assert.Contains(dlg.Messages, Function(m) m.Contains("Unable to parse import file") AndAlso m.Contains("lines"",extra"))
+        End Using
+    End Sub
+
 End Class
