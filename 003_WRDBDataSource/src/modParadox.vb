@@ -347,7 +347,7 @@ Module modParadox
                 ' byte flipped; text types are used as stored.
                 Case enumFieldType.pxfDate, enumFieldType.pxfShort, enumFieldType.pxfLong, enumFieldType.pxfCurrency, enumFieldType.pxfNumber, enumFieldType.pxfLogical, enumFieldType.pxfTime, enumFieldType.pxfTimestamp, enumFieldType.pxfAutoInc
                     If Not AllBytesZero Then
-                        If .fType = enumFieldType.pxfNumber Then
+                        If .fType = enumFieldType.pxfNumber Or .fType = enumFieldType.pxfCurrency Then
                             ' Check for negative numbers: sign bit not set
                             PosNumber = ((DataBytes(0) And &H80) <> &H80)
                             If PosNumber Then
@@ -381,7 +381,7 @@ Module modParadox
                         GetField = BitConverter.ToInt32(DataBytes, 0)
 
                     Case enumFieldType.pxfCurrency
-                        GetField = BitConverter.ToDouble(DataBytes, 0)
+                        GetField = BitConverter.ToDouble(DataBytes, 0) * If(PosNumber, 1, -1)
 
                     Case enumFieldType.pxfNumber
                         NumDbl = BitConverter.ToDouble(DataBytes, 0)
@@ -398,7 +398,8 @@ Module modParadox
                         Else
                             ' Stored values are milliseconds since 1/1/0001 plus one day. Example:
                             ' 172800000 ms gives 1/3/0001, and the subtraction yields 1/2/0001.
-                            DateCalc = DateCalc.AddMilliseconds(BitConverter.ToDouble(DataBytes, 0))
+                            ' A 4-byte date field holds days instead, with day 1 being 1/1/0001.
+                            If FieldSize = 4 Then DateCalc = DateCalc.AddDays(BitConverter.ToInt32(DataBytes, 0)) Else DateCalc = DateCalc.AddMilliseconds(BitConverter.ToDouble(DataBytes, 0))
                             DateCalc = DateCalc.AddDays(-1)
                         End If
                         GetField = DateCalc
@@ -580,8 +581,8 @@ Module modParadox
 
                     Case enumFieldType.pxfCurrency, enumFieldType.pxfNumber
                         IsNumNegative = (Val(Value) < 0)
-                        ' The sign is kept apart and only the magnitude is converted; for
-                        ' pxfNumber the bytes are inverted below when IsNumNegative is set.
+                        ' The sign is kept apart and only the magnitude is converted; the bytes
+                        ' are inverted below when IsNumNegative is set.
                         DataBytes = BitConverter.GetBytes(CDbl(Math.Abs(Val(Value))))
 
                     Case enumFieldType.pxfLogical
@@ -621,7 +622,7 @@ Module modParadox
                     ' Reverse bytes for integers and doubles and toggle the signed bit
                     If Not AllBytesZero Then
                         System.Array.Reverse(DataBytes)
-                        If .fType = enumFieldType.pxfNumber Then
+                        If .fType = enumFieldType.pxfNumber Or .fType = enumFieldType.pxfCurrency Then
                             ' Negative numbers are stored with all bits inverted
                             If IsNumNegative Then
                                 For ByteIndex = 0 To FieldSize - 1
