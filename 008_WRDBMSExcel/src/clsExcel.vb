@@ -29,6 +29,8 @@ Public Class clsExcel
   Private Sheet As Worksheet
   Private Chart As Microsoft.Office.Interop.Excel.Chart
   Private mFileName As String
+  Private mAttached As Boolean                                    '...TRUE when App is the user's running Excel...
+  Private mOpened As Boolean                                      '...TRUE when Book is an existing file that was opened...
 
   ''' <summary>
   ''' Create a default object with no filename attached.
@@ -38,9 +40,10 @@ Public Class clsExcel
     Try
       '...try to create the Excel application...
       Try
-        ' Attaches to a running Excel if there is one, or else starts a new one. Close later quits
-        ' whichever instance App refers to.
+        ' Attaches to a running Excel if there is one, or else starts a new one. Close quits only an
+        ' instance started here.
         App = CType(GetObject(, "Excel.Application"), Microsoft.Office.Interop.Excel.Application)
+        mAttached = True
       Catch ExError As Exception
         Try
           App = CType(CreateObject("Excel.Application"), Microsoft.Office.Interop.Excel.Application)
@@ -79,6 +82,7 @@ Public Class clsExcel
       mFileName = FileName
       If My.Computer.FileSystem.FileExists(mFileName) Then
         Book = App.Workbooks.Open(mFileName)                        '...open this one...
+        mOpened = True
       Else
         Book = App.Workbooks.Add                                    '...add a new book...
         App.SheetsInNewWorkbook = 1
@@ -105,12 +109,13 @@ Public Class clsExcel
       '...build the file...
       App.Visible = False
       mFileName = NewFileName
-      ' Any existing file at this path is deleted now; the workbook itself is not saved here.
+      ' Any existing file at this path is deleted now, and the workbook is saved under its name.
       If My.Computer.FileSystem.FileExists(mFileName) Then My.Computer.FileSystem.DeleteFile(mFileName)
       Book = App.Workbooks.Add
 
       '...create a worksheet with this name...
       AddSheet(NewSheetName)
+      Book.SaveAs(mFileName, 39, , , , , XlSaveAsAccessMode.xlNoChange)  '...save it with the correct file name...
 
     Catch Ex As Exception
       ErrorMsg("", Ex)
@@ -553,10 +558,12 @@ Public Class clsExcel
       App.DisplayAlerts = False
       ' Deleting runs from the last worksheet down so the remaining indexes stay valid. Only
       ' worksheet 1 survives, so the Data sheet must be first. Chart sheets are not in Worksheets
-      ' and are kept.
-      For x As Integer = Book.Worksheets.Count To 2 Step -1
-        Book.Worksheets(x).delete
-      Next
+      ' and are kept, and so are the sheets of a workbook that was opened from its file.
+      If Not mOpened Then
+        For x As Integer = Book.Worksheets.Count To 2 Step -1
+          Book.Worksheets(x).delete
+        Next
+      End If
       App.DisplayAlerts = True
 
       App.WindowState = XlWindowState.xlNormal
@@ -754,10 +761,10 @@ Public Class clsExcel
         Book.Close(False)
         System.Runtime.InteropServices.Marshal.ReleaseComObject(Book)
         Book = Nothing
-        App.Workbooks.Close()
+        If Not mAttached Then App.Workbooks.Close()
       End If
 
-      If Not App Is Nothing Then
+      If Not App Is Nothing AndAlso Not mAttached Then
         App.DisplayAlerts = False
         App.Quit()
       End If
@@ -769,9 +776,9 @@ Public Class clsExcel
       GC.Collect()
       GC.WaitForPendingFinalizers()
 
-      ' Any Excel window still carrying TempCaption is closed or killed. An exception thrown in
-      ' there is reported by the Catch below.
-      EnsureProcessKilled(IntPtr.Zero, TempCaption)
+      ' Any Excel window still carrying TempCaption is closed or killed, unless it is the user's
+      ' own Excel. An exception thrown in there is reported by the Catch below.
+      If Not mAttached Then EnsureProcessKilled(IntPtr.Zero, TempCaption)
 
     Catch Ex As Exception
       ErrorMsg("", Ex)

@@ -104,4 +104,33 @@ Public Class ExcelTests
             End Using
         End Using
     End Sub
+    <Fact>
+    Public Sub NewNamedWorkbookIsWrittenOnClose()
+        Dim file As String = Path.Combine(Path.GetTempPath, "wrdbxl_" & Guid.NewGuid.ToString("N") & ".xls")
+        Using d As New DialogDriver()
+            ' Close saves first; releasing the stand-in's objects as COM objects then reports an error.
+            Dim xl As New clsExcel(file, "Results")
+            xl.Close()
+        End Using
+        Assert.Contains("[Results]", IO.File.ReadAllLines(file))
+    End Sub
+
+    <Fact>
+    Public Sub ChartIntoOpenedWorkbookKeepsItsSheets()
+        Dim file As String = Path.Combine(Path.GetTempPath, "wrdbxl_" & Guid.NewGuid.ToString("N") & ".xls")
+        IO.File.WriteAllLines(file, {"[Notes]", "kept", "[More]", "also kept"})
+        Using frm As New Form, zed As New ZedGraph.ZedGraphControl
+            frm.Controls.Add(zed)
+            zed.GraphPane.AddCurve("S1", New Double() {1, 2}, New Double() {5, 6}, Color.Blue)
+            Using d As New DialogDriver()
+                Dim xl As New clsExcel(file)
+                Assert.True(xl.ExportZedChart(zed, "Test"))
+                xl.Close()
+            End Using
+        End Using
+        Dim lines() As String = IO.File.ReadAllLines(file)
+        Assert.Contains("[Notes]", lines)
+        Assert.Contains("also kept", lines)
+        Assert.Contains("[Test Data]", lines)
+    End Sub
 End Class
