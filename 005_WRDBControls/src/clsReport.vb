@@ -767,8 +767,8 @@ Public Class clsReport
 					y = New PdfDocument(.FileName)
 				End If
 				Dim cont As Boolean = True
-				' From here on, every measure, format and font call goes through the XGraphics
-				' branches.
+				' Until the pages are drawn, every measure, format and font call goes through the
+				' XGraphics branches.
 				If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso PdfSharp.Fonts.GlobalFontSettings.FontResolver Is Nothing Then PdfSharp.Fonts.GlobalFontSettings.FontResolver = New DejaVuFontResolver
 				Me.sendToPDF = True
 				For Each s As clsSection In sectionList
@@ -785,6 +785,7 @@ Public Class clsReport
 					Dim x As XGraphics = XGraphics.FromPdfPage(pg)
 					PrintPage(x, cont)
 				End While
+				Me.sendToPDF = False
 
 				Try
 					If AppendPDF Then

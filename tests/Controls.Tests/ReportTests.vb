@@ -83,6 +83,41 @@ Public Class ReportTests
         Assert.InRange(Double.Parse(word.Groups(2).Value, Globalization.CultureInfo.InvariantCulture) - Double.Parse(word.Groups(1).Value, Globalization.CultureInfo.InvariantCulture), 30.0, 33.0)
     End Sub
 
+    ' The report's own PDF export, its file dialog answered with pdf.
+    Private Shared Sub ExportPdf(ByVal rpt As clsReport, ByVal pdf As String)
+        Using d As New DialogDriver(DialogDriver.SaveAs(pdf))
+            rpt.PrintReportToPDF()
+            Assert.Empty(d.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PreviewAfterPdfOfSameReport()
+        FakeOpener()
+        Using frm As New Form, dgv As New DataGridView With {.Dock = DockStyle.Fill}, doc As New PrintDocument
+            frm.Controls.Add(dgv)
+            frm.Show()
+            dgv.Columns.Add("Station", "Station")
+            dgv.Rows.Add("Preview station")
+            Dim rpt As New clsReport(doc)
+            rpt.AddDataGridView(dgv)
+            ExportPdf(rpt, Path.Combine(Path.GetTempPath, "wrdbsame_" & Guid.NewGuid.ToString("N") & ".pdf"))
+            Dim pages As Integer = 0
+            AddHandler doc.PrintPage, Sub(s, e) pages += 1
+            Dim close As Func(Of Form, Boolean) =
+                Function(f)
+                    If Not TypeOf f Is MyPrintPreviewDialog OrElse pages = 0 Then Return False
+                    f.DialogResult = DialogResult.Cancel
+                    Return True
+                End Function
+            Using d As New DialogDriver(close)
+                rpt.PrintReport(True)
+                Assert.Empty(d.Messages)
+                Assert.True(d.Done)
+            End Using
+        End Using
+    End Sub
+
     <Fact>
     Public Sub GridToPdf()
         Dim opened As String = FakeOpener()
