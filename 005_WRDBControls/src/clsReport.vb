@@ -734,7 +734,9 @@ Public Class clsReport
 			.Title = "Save to PDF"
 
 			If .ShowDialog() = Windows.Forms.DialogResult.OK Then
-				'PDF uses points (1/72 inch); margins are in hundredths of an inch.
+				'PDF uses points (1/72 inch); margins are in hundredths of an inch. A copy is scaled,
+				'so the document's own margins stay as they are.
+				m_PrintMargins = CType(m_PrintMargins.Clone, Margins)
 				Dim mgns As Margins = m_PrintMargins
 				With mgns
 					.Left *= 0.72

@@ -115,6 +115,10 @@ Public Class ReportTests
                 Assert.Empty(d.Messages)
                 Assert.True(d.Done)
             End Using
+            ' A PDF of it again leaves the document's margins (hundredths of an inch) as they were
+            Dim mgns As Margins = CType(doc.DefaultPageSettings.Margins.Clone, Margins)
+            ExportPdf(rpt, Path.Combine(Path.GetTempPath, "wrdbsame_" & Guid.NewGuid.ToString("N") & ".pdf"))
+            Assert.Equal(mgns, doc.DefaultPageSettings.Margins)
         End Using
     End Sub
 
