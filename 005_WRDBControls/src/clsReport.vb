@@ -985,8 +985,8 @@ Public Class clsReport
 	End Sub
 
 	Private Sub PrintPage(ByRef graphics As Object, ByRef HasMorePages As Boolean)
-		' Header and footer heights are summed only when page 1 is measured and are kept between
-		' calls through Static.
+		' Header and footer heights are summed afresh when page 1 is measured and are kept for the
+		' later pages through Static.
 		Static SectionsHeaderHeight As Single
 		Static SectionsFooterHeight As Single
 		Dim pos As Single
@@ -999,6 +999,8 @@ Public Class clsReport
 		' Measuring needs a live Graphics or XGraphics, so it happens on the first page and not
 		' during setup.
 		If CurrentPage = 1 Then
+			SectionsHeaderHeight = 0
+			SectionsFooterHeight = 0
 			For Each s As clsSection In sectionList
 				s.MeasurePrintArea(graphics)
 

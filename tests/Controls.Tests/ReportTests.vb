@@ -123,6 +123,30 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub HeaderInPlaceWhenExportedAgain()
+        FakeOpener()
+        Using frm As New Form, dgv As New DataGridView With {.Dock = DockStyle.Fill}, doc As New PrintDocument
+            frm.Controls.Add(dgv)
+            frm.Show()
+            dgv.Columns.Add("Station", "Station")
+            dgv.Rows.Add("ST1")
+            ' The report's own margins on the document too, so both exports lay out the same page
+            doc.DefaultPageSettings.Margins = New Margins(60, 60, 40, 40)
+            Dim rpt As New clsReport(doc)
+            rpt.AddTextbox("Heading", New Font("DejaVu Sans", 10), Color.Black, HorizontalAlignment.Left, clsReport.enumRepeatAllPages.Header)
+            rpt.AddDataGridView(dgv)
+            Dim tops As New List(Of String)
+            For i As Integer = 1 To 2
+                Dim pdf As String = Path.Combine(Path.GetTempPath, "wrdbhead_" & Guid.NewGuid.ToString("N") & ".pdf")
+                ExportPdf(rpt, pdf)
+                tops.Add(Regex.Match(Run("pdftotext", "-bbox " & pdf & " -"), "yMin=""([\d.]+)""[^>]*>Heading<").Groups(1).Value)
+            Next
+            Assert.NotEmpty(tops(0))
+            Assert.Equal(tops(0), tops(1))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GridToPdf()
         Dim opened As String = FakeOpener()
         Dim pdf As String = Path.Combine(Path.GetTempPath, "wrdbgrid_" & Guid.NewGuid.ToString("N") & ".pdf")
