@@ -995,7 +995,7 @@ Public Class DGVEditor
                             Dim CurrCol As Integer = MinCol
                             For z As Integer = 0 To MaxCol - MinCol
                                 Dim RowIndex As Integer = MinRow + y
-                                If RowIndex <= dgv.RowCount - 1 AndAlso CurrCol <= dgv.ColumnCount - 1 AndAlso Not dgv.Item(CurrCol, RowIndex).ReadOnly Then
+                                If RowIndex <= dgv.RowCount - 1 AndAlso CurrCol <= dgv.ColumnCount - 1 AndAlso dgv.Item(CurrCol, RowIndex).Selected AndAlso Not dgv.Item(CurrCol, RowIndex).ReadOnly Then
                                     AddUndo(CurrCol, RowIndex, enumUndoAction.ChangeCell, x)
                                     dgv.Item(CurrCol, RowIndex).Value = ar1(z Mod ar1.Length)
                                 End If
@@ -1015,7 +1015,7 @@ Public Class DGVEditor
                     ' Clear ALL selected values.
                     For y As Integer = MinRow To MaxRow
                         For z As Integer = MinCol To MaxCol
-                            If Not dgv.Item(z, y).ReadOnly Then
+                            If dgv.Item(z, y).Selected AndAlso Not dgv.Item(z, y).ReadOnly Then
                                 AddUndo(z, y, enumUndoAction.ChangeCell, x)
                                 dgv.Item(z, y).Value = DBNull.Value
                             End If

@@ -118,6 +118,21 @@ Public Class DGVEditorTests
         Assert.Equal(2.0, CDbl(dgv(2, 5).Value))
     End Sub
 
+    <Fact>
+    Public Sub DeleteAndPasteOnlyInCtrlClickedCells()
+        SelectBlock(0, 0, 0, 0)
+        dgv(2, 1).Selected = True
+        Menu("Delete")
+        Assert.Equal({DBNull.Value, DBNull.Value}, {dgv(0, 0).Value, dgv(2, 1).Value})
+        Assert.Equal({"ST1", 1.0}, {dgv(0, 1).Value, dgv(2, 0).Value})
+        Clipboard.SetText("9")
+        SelectBlock(0, 2, 0, 2)
+        dgv(2, 3).Selected = True
+        Menu("Paste")
+        Assert.Equal({"9", "9"}, {CStr(dgv(0, 2).Value), CStr(dgv(2, 3).Value)})
+        Assert.Equal({"ST3", 3.0}, {dgv(0, 3).Value, dgv(2, 2).Value})
+    End Sub
+
     ' A mouse-down or key-down on the grid as Windows Forms raises it (the grid's own handling included).
     Private Sub Raise(ByVal method As String, ByVal e As EventArgs)
         GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv, New Object() {e})
