@@ -534,8 +534,8 @@ Partial Public Class frmGraph
                 Next
             Next
 
-            'Update the current page to print next time
-            CurrentPageNum += 1
+            'Update the current page to print next time (with AutoAssign it already moved once per cell)
+            If Not Layout.AutoAssign Then CurrentPageNum += 1
 
             'Update the print document about further pages
             If Layout.AutoAssign Then

@@ -139,6 +139,23 @@ Public Class GraphPrintJobsTests
         End Try
     End Sub
 
+    ''' <summary>An auto-assigned layout of one graph a page prints each of the three graph tabs on its own page.</summary>
+    <Fact>
+    Public Sub AutoAssignPrintsEveryTab()
+        f.mnuTabCopy.PerformClick() : f.mnuTabCopy.PerformClick()
+        Layouts("One up") = New clsLayout("One up") With {.NumRows = 1, .NumCols = 1, .AutoAssign = True}
+        Dim preview As New PreviewPrintController
+        Try
+            f.ActiveLayoutName = "One up"
+            f.PrintDoc.PrintController = preview
+            f.CurrentPageNum = 1 : f.MaxPageNum = 3 'All pages, as the print dialog sets them
+            f.PrintDoc.Print()
+            Assert.Equal(3, preview.GetPreviewPageInfo.Length)
+        Finally
+            Layouts.Remove("One up")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub SendToExcelShowsSeriesData()
         Using d As New DialogDriver()
