@@ -503,6 +503,8 @@ Public Class clsTable
     Public Function CreateWRDB4Table(ByVal WRDB4ProjectName As String) As Boolean
         Dim dr As System.Data.Common.DbDataReader = Nothing
         Try
+            ' A graph file saves ProjectName, which already carries the WRDB4_ prefix.
+            If WRDB4ProjectName.StartsWith("WRDB4_") Then WRDB4ProjectName = WRDB4ProjectName.Substring(6)
             _DataSource = WRDB4ProjectName
             _ProjectName = "WRDB4_" & WRDB4ProjectName
             Dim sWinDir As String = Environment.GetFolderPath(Environment.SpecialFolder.System)

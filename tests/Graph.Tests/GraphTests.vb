@@ -183,6 +183,17 @@ Public Class GraphTests
         Assert.True(IsAuto) : Assert.Equal(2.5, Value)
     End Sub
 
+    ''' <summary>A WRDB 4 table opened under the project name a graph file saves for it (WRDB4_ and the project) keeps that name.</summary>
+    <Fact>
+    Public Sub WRDB4TableKeepsSavedProjectName()
+        Dim tbl As New clsTable("", True)
+        Using New DialogDriver() 'the project's .prj file is not here: its error box is answered
+            tbl.CreateWRDB4Table("WRDB4_Lake") 'as the graph file's loaders pass the saved ProjectName
+        End Using
+        Assert.Equal("WRDB4_Lake", tbl.ProjectName)
+        Assert.Equal("Lake", tbl.DataSource)
+    End Sub
+
     ''' <summary>A data file moved together with its graph file is found by its saved relative path.</summary>
     <Fact>
     Public Sub MovedDataFileFoundByRelativePath()
