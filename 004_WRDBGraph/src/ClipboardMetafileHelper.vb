@@ -58,9 +58,9 @@ Public Class ClipboardMetafileHelper
                             ' after which the clipboard owns the clone, so it is not deleted here.
                             Dim hRes As IntPtr = SetClipboardData(14, hEmfClone)
                             bResult = hRes.Equals(hEmfClone)
-                            CloseClipboard()
 
                         End If
+                        CloseClipboard()
 
                     End If
 
