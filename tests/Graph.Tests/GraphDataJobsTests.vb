@@ -480,6 +480,42 @@ Public Class GraphDataJobsTests
     End Sub
 
 
+    ''' <summary>File > Open Group of a database file: only the table picked in frmSelectTable opens, and Manage Series opens once for it.</summary>
+    <Fact>
+    Public Sub OpenGroupOfDatabaseFileOpensPickedTable()
+        Dim db As String = MakeSdb(), Managed As Integer = 0
+        Dim f As frmGraph = ShowGraph()
+        Try
+            Using New Answer(Function(d As Form)
+                                 If Not TypeOf d Is frmSeries Then Return False
+                                 Managed += 1 : DirectCast(d, frmSeries).btnClose.PerformClick()
+                                 Return False 'stays to close every Manage Series
+                             End Function)
+                Using a As New Answer(Function(d As Form)
+                                          Dim Open As Button = DialogDriver.AllControls(d).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Open")
+                                          If Open Is Nothing Then Return False
+                                          DialogDriver.AllControls(d).OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = db
+                                          Open.PerformClick()
+                                          Return True
+                                      End Function,
+                                      Function(d As Form)
+                                          If Not TypeOf d Is frmSelectTable OrElse DirectCast(d, frmSelectTable).lstTables.Items.Count = 0 Then Return False
+                                          DirectCast(d, frmSelectTable).lstTables.SelectedItem = "Results"
+                                          DirectCast(d, frmSelectTable).btnOK.PerformClick()
+                                          Return True
+                                      End Function)
+                    f.mnuFileOpenGroup.PerformClick()
+                    Assert.True(a.Done)
+                End Using
+            End Using
+            Assert.Equal({"Results"}, OpenTables.Select(Function(t) t.TableName).ToArray)
+            Assert.Equal(1, Managed)
+        Finally
+            CloseGraph(f)
+        End Try
+    End Sub
+
+
     ''' <summary>Opens Tools > Manage Series on a graph of the given type, adds the station and PCode, runs Calc, closes, runs After
     ''' in the graph window; returns the calculated series.</summary>
     Private Shared Function Calculate(ByVal Type As enumGraphType, ByVal sta As String, ByVal pcode As String, ByVal Calc As Action(Of frmSeries), Optional ByVal After As Action(Of frmGraph) = Nothing) As clsSeries
