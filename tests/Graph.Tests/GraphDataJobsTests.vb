@@ -605,7 +605,7 @@ Public Class GraphDataJobsTests
 
     ''' <summary>File > Manage External Databases opens the connection manager (009); a table of a connection made there (an
     ''' outside MySQL table with its own column names, on the server of tests/DBProviders.Tests/mariadb-server.sh, mapped onto
-    ''' the WRDB fields) opens as a graph table and is drawn, and is drawn again from the .graph file saved with it.</summary>
+    ''' the WRDB fields) opens as a graph table and is drawn, is read back from the section it saves, and is drawn again from the .graph file saved with it.</summary>
     <Fact>
     Public Sub ExternalConnectionTableDrawn()
         Dim dir As String = Path.GetDirectoryName(MakeCsv()), name As String = "wrdbgraph_" & Guid.NewGuid.ToString("N")
@@ -640,6 +640,11 @@ Public Class GraphDataJobsTests
             Assert.True(tbl.CreateExternalTable("Lab", "Res"))
             OpenTables.Add(tbl)
             Assert.Equal("(43831.25,6) (43832.5,5)", Pts(AddSeries(tbl, "S1", "DO").ZedCurve))
+            Dim Section As New WRDB.IniFile.clsIniFile(Path.Combine(dir, "Table.ini"), True)
+            tbl.SaveSettings(Section, "Table0")
+            Dim tbl2 As New clsTable("", True)
+            tbl2.LoadSettings(Section, "Table0") 'the table's own reader of the section it writes
+            Assert.Equal(clsTable.enumTableType.External, tbl2.TableType)
             f.SaveSettings(GraphFile, False, False)
             CloseGraph(f)
             f = New frmGraph With {.LoadFile = GraphFile}
