@@ -92,38 +92,7 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub PreviewAfterPdfOfSameReport()
-        FakeOpener()
-        Using frm As New Form, dgv As New DataGridView With {.Dock = DockStyle.Fill}, doc As New PrintDocument
-            frm.Controls.Add(dgv)
-            frm.Show()
-            dgv.Columns.Add("Station", "Station")
-            dgv.Rows.Add("Preview station")
-            Dim rpt As New clsReport(doc)
-            rpt.AddDataGridView(dgv)
-            ExportPdf(rpt, Path.Combine(Path.GetTempPath, "wrdbsame_" & Guid.NewGuid.ToString("N") & ".pdf"))
-            Dim pages As Integer = 0
-            AddHandler doc.PrintPage, Sub(s, e) pages += 1
-            Dim close As Func(Of Form, Boolean) =
-                Function(f)
-                    If Not TypeOf f Is MyPrintPreviewDialog OrElse pages = 0 Then Return False
-                    f.DialogResult = DialogResult.Cancel
-                    Return True
-                End Function
-            Using d As New DialogDriver(close)
-                rpt.PrintReport(True)
-                Assert.Empty(d.Messages)
-                Assert.True(d.Done)
-            End Using
-            ' A PDF of it again leaves the document's margins (hundredths of an inch) as they were
-            Dim mgns As Margins = CType(doc.DefaultPageSettings.Margins.Clone, Margins)
-            ExportPdf(rpt, Path.Combine(Path.GetTempPath, "wrdbsame_" & Guid.NewGuid.ToString("N") & ".pdf"))
-            Assert.Equal(mgns, doc.DefaultPageSettings.Margins)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub HeaderInPlaceWhenExportedAgain()
+    Public Sub PdfOfSameReportAgainThenPreview()
         FakeOpener()
         Using frm As New Form, dgv As New DataGridView With {.Dock = DockStyle.Fill}, doc As New PrintDocument
             frm.Controls.Add(dgv)
@@ -143,6 +112,23 @@ Public Class ReportTests
             Next
             Assert.NotEmpty(tops(0))
             Assert.Equal(tops(0), tops(1))
+            ' The document's margins (hundredths of an inch) are as they were
+            Assert.Equal(New Margins(60, 60, 40, 40), doc.DefaultPageSettings.Margins)
+
+            ' The same report previews after its PDF
+            Dim pages As Integer = 0
+            AddHandler doc.PrintPage, Sub(s, e) pages += 1
+            Dim close As Func(Of Form, Boolean) =
+                Function(f)
+                    If Not TypeOf f Is MyPrintPreviewDialog OrElse pages = 0 Then Return False
+                    f.DialogResult = DialogResult.Cancel
+                    Return True
+                End Function
+            Using d As New DialogDriver(close)
+                rpt.PrintReport(True)
+                Assert.Empty(d.Messages)
+                Assert.True(d.Done)
+            End Using
         End Using
     End Sub
 
