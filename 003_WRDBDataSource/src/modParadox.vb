@@ -603,7 +603,8 @@ Module modParadox
                         ' 86400000 is one day in milliseconds, matching the day GetField
                         ' subtracts. Example: 1/2/0001 is 86400000 ms after 1/1/0001 and is stored
                         ' as 172800000.
-                        DataBytes = BitConverter.GetBytes(CDbl(DateTick.TotalMilliseconds + 86400000))
+                        ' A 4-byte date field holds the day number instead, 1/1/0001 being day 1.
+                        If FieldSize = 4 Then DataBytes = BitConverter.GetBytes(CInt(Math.Floor(DateTick.TotalDays)) + 1) Else DataBytes = BitConverter.GetBytes(CDbl(DateTick.TotalMilliseconds + 86400000))
 
                     Case Else
                         ' Non-empty values of other field types end here, as CBool of this text

@@ -74,7 +74,7 @@ Public Class FileFormatTests
     Public Sub ParadoxNegativeCurrencyAndFourByteDate()
         Dim txt As String = TextReaderTests.NewFile("costs.txt",
             "Station_ID" & vbTab & "Cost" & vbTab & "Day",
-            "ST1" & vbTab & "-12.5" & vbTab & (#6/1/2010# - #1/1/0001#).Days + 1)
+            "ST1" & vbTab & "-12.5" & vbTab & "06/01/2010 09:30")
         Dim db As String = Path.Combine(Path.GetDirectoryName(txt), "COSTS.DB")
         Dim template As New DataTable
         template.Columns.Add("Station_ID", GetType(String)).MaxLength = 10
@@ -86,12 +86,10 @@ Public Class FileFormatTests
         Dim b() As Byte = File.ReadAllBytes(db)
         Dim at As Integer = Enumerable.Range(0, b.Length - 5).First(Function(i) b(i) = 1 AndAlso b(i + 1) = 10 AndAlso b(i + 2) = 6 AndAlso b(i + 3) = 8 AndAlso b(i + 4) = 4 AndAlso b(i + 5) = 4)
         b(at + 2) = 5
+        b(at + 4) = 2
         File.WriteAllBytes(db, b)
         Dim n As Integer
         Assert.True(clsDBParadox.ImportFromText(db, txt, n))
-        b = File.ReadAllBytes(db)
-        b(at + 4) = 2
-        File.WriteAllBytes(db, b)
 
         Dim d As clsData = clsData.Instantiate(db)
         Assert.True(d.Read())
