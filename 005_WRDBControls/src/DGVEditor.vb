@@ -1043,7 +1043,7 @@ Public Class DGVEditor
                     Else
                         ' CurrentCol holds a row index and CurrentRow a column index here. The
                         ' search walks down each column and then moves right, starting just
-                        ' below the current cell.
+                        ' below the current cell and at the top of each later column.
                         CurrentCol = dgv.CurrentCell.RowIndex + 1
                         CurrentRow = dgv.CurrentCell.ColumnIndex
                         If CurrentCol > dgv.RowCount - 1 Then
@@ -1066,6 +1066,7 @@ Public Class DGVEditor
 
                             End If
                         Next
+                        CurrentCol = 0
                     Next
                     MessageBox.Show("No more occurrences of '" & LastFind & "' were found.", "Find", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 ElseIf c = "Replace" Then

@@ -190,6 +190,14 @@ Public Class DGVEditorTests
         End Using
         Assert.Equal("abcQ", dgv(0, 2).Value)
         Assert.Equal("Q3", dgv(0, 3).Value)
+        ' Find Next from low in a column goes on at the top of the next columns
+        Using d As New DialogDriver(DialogDriver.Input("*3*"))
+            Menu("Find")
+            Assert.Equal(3, dgv.CurrentCell.RowIndex)
+            Menu("FindNext")
+            Assert.Empty(d.Messages)
+        End Using
+        Assert.Equal(New Point(2, 2), dgv.CurrentCellAddress)
     End Sub
 
     <Fact>
