@@ -1933,7 +1933,8 @@ Public Class DGVEditor
     End Sub
     ''' <summary>
     ''' Checks run in a fixed order, and the first failure sets the colour and tooltip and
-    ''' stops: missing value, wrong type, hard limits in red, then recommended range in yellow.
+    ''' stops: missing value (an allowed empty one passes), wrong type, hard limits in red, then
+    ''' recommended range in yellow.
     ''' </summary>
     Private Sub ValidateCell(ByVal ColumnIndex As Integer, ByVal RowIndex As Integer, ByRef CellStyle As DataGridViewCellStyle, ByRef Value As Object)
         'This appears NOT to work with a virtual-mode grid.  It should work with one, but it doesn't.
@@ -1954,11 +1955,14 @@ Public Class DGVEditor
                 ' mark.
                 CellStyle.BackColor = dgv.DefaultCellStyle.BackColor
                 cell.ToolTipText = ""
-                If Not x.AllowNull AndAlso Value Is Nothing Then
+                ' An empty cell holds Nothing, DBNull or empty text.
+                Dim NoValue As Boolean = Value Is Nothing OrElse IsDBNull(Value) OrElse Value.ToString = ""
+                If Not x.AllowNull AndAlso NoValue Then
                     CellStyle.BackColor = Drawing.Color.Red
                     cell.ToolTipText = String.Format("You must enter a value.")
                     Exit Sub
                 End If
+                If NoValue Then Exit Sub
                 If x.ValidationType Is GetType(Double) OrElse x.ValidationType Is GetType(Single) Then
                     ' Single and double are represented as numbers and decimal is also, but not required.
                     If Not IsNumeric(Value) Then

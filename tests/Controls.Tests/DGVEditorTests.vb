@@ -81,6 +81,11 @@ Public Class DGVEditorTests
         dgv(2, 1).Value = "x"
         Dim unused = dgv(2, 1).FormattedValue
         Assert.Equal("You must enter a valid number.", dgv(2, 1).ToolTipText)
+        ' An empty cell passes where the rule allows no value
+        ed.SetColumnValidation(2, GetType(Double), True)
+        dgv(2, 4).Value = DBNull.Value
+        unused = dgv(2, 4).FormattedValue
+        Assert.Equal("", dgv(2, 4).ToolTipText)
     End Sub
 
     <Fact>
