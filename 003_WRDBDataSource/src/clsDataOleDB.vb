@@ -214,8 +214,8 @@ Public Class clsDataOleDB
                 DataReader = cmd.ExecuteReader
                 While DataReader IsNot Nothing AndAlso DataReader.Read()
                     If Not DataReader.IsDBNull(0) Then
-                        ' GetString requires PCODE to be a text column.
-                        mPCodes.Add(DataReader.GetString(0))
+                        ' A numeric PCODE column is read as text, as the station IDs are.
+                        mPCodes.Add(CStr(DataReader.GetValue(0)))
                     End If
                 End While
                 DataReader.Close()
