@@ -372,7 +372,7 @@ Public Class clsExcel
             '...relitively complex coding for the LINE (note 'Border' is just a color, Style and Width holder)...
             If XLine.Line.Style <> System.Drawing.Drawing2D.DashStyle.Solid Then
               sr.Border.Color = ColorTranslator.ToWin32(XLine.Line.Color)
-              sr.Border.LineStyle = XLine.Line.Style
+              sr.Border.LineStyle = IIf(XLine.Line.Style = System.Drawing.Drawing2D.DashStyle.Dot, XlLineStyle.xlDot, XlLineStyle.xlDash)
               sr.Border.Weight = XLine.Line.Width
             End If
           End If

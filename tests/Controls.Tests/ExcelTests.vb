@@ -76,7 +76,7 @@ Public Class ExcelTests
             With zed.GraphPane
                 .Title.Text = "DO at two stations"
                 .YAxis.Title.Text = "DO (mg/L)"
-                .AddCurve("S1", New Double() {1, 2, 3}, New Double() {5, 6, 7}, Color.Blue, ZedGraph.SymbolType.Circle)
+                .AddCurve("S1", New Double() {1, 2, 3}, New Double() {5, 6, 7}, Color.Blue, ZedGraph.SymbolType.Circle).Line.Style = Drawing2D.DashStyle.Dash
                 .AddCurve("S2", New Double() {1, 2}, New Double() {8, Double.MaxValue}, Color.Red, ZedGraph.SymbolType.None)
                 zed.AxisChange()
             End With
@@ -98,6 +98,7 @@ Public Class ExcelTests
                     Assert.Equal("S1", .Name)
                     Assert.Equal("Test Data!R2C1:R4C1", .XValues.ToString)
                     Assert.Equal(Excel.XlMarkerStyle.xlMarkerStyleCircle, .MarkerStyle)
+                    Assert.Equal(Excel.XlLineStyle.xlDash, .Border.LineStyle)
                 End With
                 Assert.Equal(Excel.XlChartType.xlXYScatterLinesNoMarkers, ch.SeriesCollection(2).ChartType)
                 Assert.Equal("DO (mg/L)", ch.Axes(2, 1).AxisTitle.Text)
