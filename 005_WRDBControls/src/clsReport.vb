@@ -981,7 +981,10 @@ Public Class clsReport
 			e.Graphics.PageUnit = GraphicsUnit.Point
 			e.Graphics.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
 		End If
-		PrintPage(e.Graphics, e.HasMorePages)
+		' Pages before the range are laid out undrawn on the same sheet, so no blank sheet comes out for them.
+		Do
+			PrintPage(e.Graphics, e.HasMorePages)
+		Loop While e.HasMorePages AndAlso CurrentPage < fromPage
 	End Sub
 
 	Private Sub PrintPage(ByRef graphics As Object, ByRef HasMorePages As Boolean)
@@ -1093,6 +1096,7 @@ Public Class clsReport
 			End If
 		Next
 		sec = Nothing
+		If CurrentPage >= toPage Then HasMorePages = False
 
 		' After the last page, paging state is rebuilt so a preview or reprint starts from page 1.
 		If Not HasMorePages Then

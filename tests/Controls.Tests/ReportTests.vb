@@ -72,15 +72,68 @@ Public Class ReportTests
     ''' <summary>Quick Print in the preview sends the job to the default (cups-pdf) printer, which writes it as a PDF to ~/PDF.</summary>
     <Fact>
     Public Sub QuickPrintFromPreviewReachesPrinter()
-        Dim start As Date = Now.AddSeconds(-1)
-        Dim outDir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim before As String() = PrintedFiles()
         PrintFromPreview(1)
-        Dim printed As Func(Of String) = Function() If(Directory.Exists(outDir), Directory.GetFiles(outDir, "*.pdf").FirstOrDefault(Function(pdf) File.GetLastWriteTime(pdf) > start AndAlso File.ReadAllText(pdf).TrimEnd.EndsWith("%%EOF")), Nothing)
-        Assert.True(WaitFor(Function() printed() IsNot Nothing, 30))
-        Assert.Contains("Preview station", Run("pdftotext", printed() & " -"))
+        Dim printed As String = NewPrinted(before)
+        Assert.Contains("Preview station", Run("pdftotext", printed & " -"))
         ' The text prints at its own size, as in the preview: "Preview" in DejaVu Sans 8 pt is 8 x 3.932 em = 31.5 pt wide
-        Dim word As Match = Regex.Match(Run("pdftotext", "-bbox " & printed() & " -"), "xMin=""([\d.]+)"" yMin=""[\d.]+"" xMax=""([\d.]+)""[^>]*>Preview<")
+        Dim word As Match = Regex.Match(Run("pdftotext", "-bbox " & printed & " -"), "xMin=""([\d.]+)"" yMin=""[\d.]+"" xMax=""([\d.]+)""[^>]*>Preview<")
         Assert.InRange(Double.Parse(word.Groups(2).Value, Globalization.CultureInfo.InvariantCulture) - Double.Parse(word.Groups(1).Value, Globalization.CultureInfo.InvariantCulture), 30.0, 33.0)
+    End Sub
+
+    Private Shared Function PrintedFiles() As String()
+        Dim outDir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Return If(Directory.Exists(outDir), Directory.GetFiles(outDir, "*.pdf"), New String() {})
+    End Function
+
+    ' The file the default (cups-pdf) printer wrote to ~/PDF that is not among before, once it is complete.
+    Private Shared Function NewPrinted(ByVal before As String()) As String
+        Dim printed As Func(Of String) = Function() PrintedFiles.FirstOrDefault(Function(pdf) Not before.Contains(pdf) AndAlso File.ReadAllText(pdf).TrimEnd.EndsWith("%%EOF"))
+        Assert.True(WaitFor(Function() printed() IsNot Nothing, 30))
+        Return printed()
+    End Function
+
+    ' The print dialog: with page, print that page alone; else all; then OK.
+    Private Shared Function PrintDialogOk(Optional ByVal page As String = Nothing) As Func(Of Form, Boolean)
+        Return Function(f As Form)
+                   Dim ctl As List(Of Control) = DialogDriver.AllControls(f).ToList
+                   Dim range As RadioButton = ctl.OfType(Of RadioButton).FirstOrDefault(Function(b) b.Text = "Pa&ges")
+                   If range Is Nothing Then Return False
+                   If page IsNot Nothing Then
+                       range.Checked = True
+                       For Each fromTo As TextBox In ctl.OfType(Of TextBox).Where(Function(t) t.GetType Is GetType(TextBox))
+                           fromTo.Text = page
+                       Next
+                   End If
+                   ctl.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                   Return True
+               End Function
+    End Function
+
+    <Fact>
+    Public Sub PageRangePrintsOnlyItsPages()
+        Dim before As String() = PrintedFiles()
+        Using frm As New Form, dgv As New DataGridView With {.Dock = DockStyle.Fill}, doc As New PrintDocument
+            frm.Controls.Add(dgv)
+            frm.Show()
+            dgv.Columns.Add("Station", "Station")
+            For r As Integer = 1 To 300
+                dgv.Rows.Add("ST" & r)
+            Next
+            Dim rpt As New clsReport(doc)
+            rpt.AddDataGridView(dgv)
+            Using d As New DialogDriver(PrintDialogOk("2"))
+                rpt.PrintReport()
+                Assert.Empty(d.Messages)
+                Assert.True(d.Done)
+            End Using
+        End Using
+        ' One sheet, with the second page's rows
+        Dim printed As String = NewPrinted(before)
+        Assert.Matches("Pages: +1\n", Run("pdfinfo", printed))
+        Dim txt As String = Run("pdftotext", printed & " -")
+        Assert.Matches("\bST\d+\b", txt)
+        Assert.DoesNotMatch("\bST1\b|\bST300\b", txt)
     End Sub
 
     ' The report's own PDF export, its file dialog answered with pdf.
