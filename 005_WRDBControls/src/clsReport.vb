@@ -304,9 +304,10 @@ Public Class clsReport
 					For i As Integer = 0 To RowsToPrint.Count - 1
 						For j As Integer = 0 To ColsToPrint.Count - 1
 							row = CType(RowsToPrint(i), DataGridViewRow)
-							f = row.Cells(j).InheritedStyle.Font
+							col = CType(ColsToPrint(j), DataGridViewColumn)
+							f = row.Cells(col.Name).InheritedStyle.Font
 
-							rowHeights(i) = Max(New Single() {rowHeights(i), rpt.MeasureStringHeight(g, row.Cells(j).EditedFormattedValue.ToString(), f, Me.colWidths(j))})
+							rowHeights(i) = Max(New Single() {rowHeights(i), rpt.MeasureStringHeight(g, row.Cells(col.Name).EditedFormattedValue.ToString(), f, Me.colWidths(j))})
 						Next
 					Next
 				End If
@@ -1049,10 +1050,13 @@ Public Class clsReport
 		HasMorePages = True
 		Dim sect As clsSection = sectionList(CurrentSection)
 		' A section of one row or less always prints without a fit test. Otherwise the next row
-		' must end above the footer area and bottom margin.
-		Do While sect.RowCount <= 1 OrElse pos + sect.rowHeights(sect.LastRowPrinted + 1) < pageHeight - SectionsFooterHeight - m_PrintMargins.Bottom
+		' must end above the footer area and bottom margin, or be the first on its page.
+		Dim pageTop As Single = pos
+		Do While sect.RowCount <= 1 OrElse pos + sect.rowHeights(sect.LastRowPrinted + 1) < pageHeight - SectionsFooterHeight - m_PrintMargins.Bottom OrElse pos = pageTop
 
-			If pv Then
+			If sect.RowCount = 0 Then
+				' A section with no rows (a grid with none) prints nothing and hands on to the next.
+			ElseIf pv Then
 				sect.PrintRow(graphics, pos)
 			Else
 				sect.LastRowPrinted += 1

@@ -136,6 +136,38 @@ Public Class ReportTests
         Assert.DoesNotMatch("\bST1\b|\bST300\b", txt)
     End Sub
 
+    <Fact>
+    Public Sub GridsWithNoRowsAndWrapBesideHiddenColumnPrint()
+        Using frm As New Form, empty As New DataGridView With {.AllowUserToAddRows = False}, dgv As New DataGridView With {.AllowUserToAddRows = False}, doc As New PrintDocument
+            frm.Controls.Add(empty)
+            frm.Controls.Add(dgv)
+            frm.Show()
+            empty.Columns.Add("Station", "Station")
+            ' A long note in a hidden column, first in the grid
+            dgv.Columns.Add("Notes", "Notes")
+            dgv.Columns(0).Visible = False
+            dgv.Columns.Add("Station", "Station")
+            For r As Integer = 1 To 20
+                dgv.Rows.Add(String.Join(" ", Enumerable.Repeat("note", 20)), "ST" & r)
+            Next
+            ' and a row taller than a page
+            dgv.Rows.Add("", String.Join(vbCr, Enumerable.Repeat("tall", 100)))
+            doc.PrintController = New PreviewPrintController
+            Dim rpt As New clsReport(doc)
+            rpt.AddDataGridView(empty)
+            rpt.AddDataGridView(dgv, False, False, True)
+            Dim pages As Integer = 0
+            AddHandler doc.PrintPage, Sub(s, e) pages += 1
+            Using d As New DialogDriver(PrintDialogOk())
+                rpt.PrintReport()
+                Assert.Empty(d.Messages)
+                Assert.True(d.Done)
+            End Using
+            ' The rows are as tall as the shown cells: all on one page, and the tall row on a page of its own
+            Assert.Equal(2, pages)
+        End Using
+    End Sub
+
     ' The report's own PDF export, its file dialog answered with pdf.
     Private Shared Sub ExportPdf(ByVal rpt As clsReport, ByVal pdf As String)
         Using d As New DialogDriver(DialogDriver.SaveAs(pdf))
